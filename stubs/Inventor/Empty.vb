@@ -1,0 +1,2 @@
+Namespace Inventor
+End Namespace
