@@ -1,0 +1,1778 @@
+' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): declarations of the
+' types and members the add-in names that the stand-in does not do yet. Each throws
+' NotImplementedException until a job needs it and it is given real behaviour elsewhere.
+
+Friend Module Missing
+    Function Nope(name As String) As Object
+        Throw New NotImplementedException(name)
+    End Function
+End Module
+
+Partial Public Class AssemblyComponentDefinition
+    Public Property [BOM](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyComponentDefinition.BOM")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyComponentDefinition.BOM")
+        End Set
+    End Property
+    Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
+        End Set
+    End Property
+    Public Property [Constraints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyComponentDefinition.Constraints")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyComponentDefinition.Constraints")
+        End Set
+    End Property
+    Public Property [Parent](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyComponentDefinition.Parent")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyComponentDefinition.Parent")
+        End Set
+    End Property
+    Public Property [RepresentationsManager](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyComponentDefinition.RepresentationsManager")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyComponentDefinition.RepresentationsManager")
+        End Set
+    End Property
+End Class
+
+Partial Public Class AssemblyConstraint
+    Public Function [ConvertToFlushConstraint](ParamArray a() As Object) As Object
+        Return Nope("AssemblyConstraint.ConvertToFlushConstraint")
+    End Function
+    Public Function [ConvertToMateConstraint](ParamArray a() As Object) As Object
+        Return Nope("AssemblyConstraint.ConvertToMateConstraint")
+    End Function
+    Public Property [EntityOne](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyConstraint.EntityOne")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyConstraint.EntityOne")
+        End Set
+    End Property
+    Public Property [HealthStatus](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyConstraint.HealthStatus")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyConstraint.HealthStatus")
+        End Set
+    End Property
+    Public Property [Offset](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyConstraint.Offset")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyConstraint.Offset")
+        End Set
+    End Property
+End Class
+
+Partial Public Class AssemblyDocument
+    Public Property [AppearanceAssets](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyDocument.AppearanceAssets")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyDocument.AppearanceAssets")
+        End Set
+    End Property
+    Public Property [Assets](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyDocument.Assets")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyDocument.Assets")
+        End Set
+    End Property
+    Public Property [CreateHighlightSet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyDocument.CreateHighlightSet")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyDocument.CreateHighlightSet")
+        End Set
+    End Property
+    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyDocument.GraphicsDataSetsCollection")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyDocument.GraphicsDataSetsCollection")
+        End Set
+    End Property
+    Public Property [LevelOfDetailName](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyDocument.LevelOfDetailName")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyDocument.LevelOfDetailName")
+        End Set
+    End Property
+End Class
+
+Partial Public Class Asset
+    Public Property [Item](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Asset.Item")
+        End Get
+        Set(v As Object)
+            Nope("Asset.Item")
+        End Set
+    End Property
+End Class
+
+Partial Public Class BOMRow
+    Public Property [BOMStructure](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOMRow.BOMStructure")
+        End Get
+        Set(v As Object)
+            Nope("BOMRow.BOMStructure")
+        End Set
+    End Property
+    Public Property [ChildRows](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOMRow.ChildRows")
+        End Get
+        Set(v As Object)
+            Nope("BOMRow.ChildRows")
+        End Set
+    End Property
+    Public Property [ComponentDefinitions](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOMRow.ComponentDefinitions")
+        End Get
+        Set(v As Object)
+            Nope("BOMRow.ComponentDefinitions")
+        End Set
+    End Property
+    Public Property [ItemNumber](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOMRow.ItemNumber")
+        End Get
+        Set(v As Object)
+            Nope("BOMRow.ItemNumber")
+        End Set
+    End Property
+    Public Property [TotalQuantity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOMRow.TotalQuantity")
+        End Get
+        Set(v As Object)
+            Nope("BOMRow.TotalQuantity")
+        End Set
+    End Property
+End Class
+
+Partial Public Class BOMRowsEnumerator
+    Inherits InvList(Of BOMRow)
+    Public Property [Count](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOMRowsEnumerator.Count")
+        End Get
+        Set(v As Object)
+            Nope("BOMRowsEnumerator.Count")
+        End Set
+    End Property
+End Class
+
+Partial Public Class BOMView
+    Public Property [BOMRows](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOMView.BOMRows")
+        End Get
+        Set(v As Object)
+            Nope("BOMView.BOMRows")
+        End Set
+    End Property
+End Class
+
+Partial Public Class Balloon
+    Public Property [Attached](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Balloon.Attached")
+        End Get
+        Set(v As Object)
+            Nope("Balloon.Attached")
+        End Set
+    End Property
+    Public Function [Delete](ParamArray a() As Object) As Object
+        Return Nope("Balloon.Delete")
+    End Function
+End Class
+
+Partial Public Class Centerline
+    Public Property [Attached](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Centerline.Attached")
+        End Get
+        Set(v As Object)
+            Nope("Centerline.Attached")
+        End Set
+    End Property
+    Public Function [Delete](ParamArray a() As Object) As Object
+        Return Nope("Centerline.Delete")
+    End Function
+End Class
+
+Partial Public Class Centermark
+    Public Property [Attached](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Centermark.Attached")
+        End Get
+        Set(v As Object)
+            Nope("Centermark.Attached")
+        End Set
+    End Property
+    Public Property [AttachedEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Centermark.AttachedEntity")
+        End Get
+        Set(v As Object)
+            Nope("Centermark.AttachedEntity")
+        End Set
+    End Property
+    Public Function [Delete](ParamArray a() As Object) As Object
+        Return Nope("Centermark.Delete")
+    End Function
+End Class
+
+Partial Public Class ClientGraphics
+    Inherits InvList(Of GraphicsNode)
+    Public Property [AddNode](ParamArray a() As Object) As Object
+        Get
+            Return Nope("ClientGraphics.AddNode")
+        End Get
+        Set(v As Object)
+            Nope("ClientGraphics.AddNode")
+        End Set
+    End Property
+    Public Property [Count](ParamArray a() As Object) As Object
+        Get
+            Return Nope("ClientGraphics.Count")
+        End Get
+        Set(v As Object)
+            Nope("ClientGraphics.Count")
+        End Set
+    End Property
+    Public Function [Delete](ParamArray a() As Object) As Object
+        Return Nope("ClientGraphics.Delete")
+    End Function
+End Class
+
+Partial Public Class ClientGraphicsCollection
+    Inherits InvList(Of ClientGraphics)
+    Public Function [Add](ParamArray a() As Object) As Object
+        Return Nope("ClientGraphicsCollection.Add")
+    End Function
+End Class
+
+Partial Public Class ColorAssetValue
+    Public Property [Value](ParamArray a() As Object) As Object
+        Get
+            Return Nope("ColorAssetValue.Value")
+        End Get
+        Set(v As Object)
+            Nope("ColorAssetValue.Value")
+        End Set
+    End Property
+End Class
+
+Partial Public Class ComponentDefinition
+    Public Property [SurfaceBodies](ParamArray a() As Object) As Object
+        Get
+            Return Nope("ComponentDefinition.SurfaceBodies")
+        End Get
+        Set(v As Object)
+            Nope("ComponentDefinition.SurfaceBodies")
+        End Set
+    End Property
+End Class
+
+Partial Public Class ComponentOccurrence
+    Public Property [Constraints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("ComponentOccurrence.Constraints")
+        End Get
+        Set(v As Object)
+            Nope("ComponentOccurrence.Constraints")
+        End Set
+    End Property
+    Public Property [ReferencedDocumentDescriptor](ParamArray a() As Object) As Object
+        Get
+            Return Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
+        End Get
+        Set(v As Object)
+            Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
+        End Set
+    End Property
+End Class
+
+Partial Public Class CurveGraphics
+    Public Property [LineScale](ParamArray a() As Object) As Object
+        Get
+            Return Nope("CurveGraphics.LineScale")
+        End Get
+        Set(v As Object)
+            Nope("CurveGraphics.LineScale")
+        End Set
+    End Property
+    Public Property [LineWeight](ParamArray a() As Object) As Object
+        Get
+            Return Nope("CurveGraphics.LineWeight")
+        End Get
+        Set(v As Object)
+            Nope("CurveGraphics.LineWeight")
+        End Set
+    End Property
+End Class
+
+Partial Public Class DerivedPartComponent
+End Class
+
+Partial Public Class DerivedPartDefinition
+    Public Property [DeriveStyle](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DerivedPartDefinition.DeriveStyle")
+        End Get
+        Set(v As Object)
+            Nope("DerivedPartDefinition.DeriveStyle")
+        End Set
+    End Property
+    Public Function [ExcludeAll](ParamArray a() As Object) As Object
+        Return Nope("DerivedPartDefinition.ExcludeAll")
+    End Function
+    Public Property [IncludeAllSolids](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DerivedPartDefinition.IncludeAllSolids")
+        End Get
+        Set(v As Object)
+            Nope("DerivedPartDefinition.IncludeAllSolids")
+        End Set
+    End Property
+    Public Property [Solids](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DerivedPartDefinition.Solids")
+        End Get
+        Set(v As Object)
+            Nope("DerivedPartDefinition.Solids")
+        End Set
+    End Property
+End Class
+
+Partial Public Class DerivedPartEntity
+    Public Property [IncludeEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DerivedPartEntity.IncludeEntity")
+        End Get
+        Set(v As Object)
+            Nope("DerivedPartEntity.IncludeEntity")
+        End Set
+    End Property
+    Public Property [ReferencedEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DerivedPartEntity.ReferencedEntity")
+        End Get
+        Set(v As Object)
+            Nope("DerivedPartEntity.ReferencedEntity")
+        End Set
+    End Property
+End Class
+
+Partial Public Class Document
+    Public Property [ReferencedDocumentDescriptors](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Document.ReferencedDocumentDescriptors")
+        End Get
+        Set(v As Object)
+            Nope("Document.ReferencedDocumentDescriptors")
+        End Set
+    End Property
+    Public Property [ReferencedDocuments](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Document.ReferencedDocuments")
+        End Get
+        Set(v As Object)
+            Nope("Document.ReferencedDocuments")
+        End Set
+    End Property
+    Public Property [activematerial](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Document.activematerial")
+        End Get
+        Set(v As Object)
+            Nope("Document.activematerial")
+        End Set
+    End Property
+End Class
+
+Partial Public Class DrawingCurve
+    Public Property [CenterPoint](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingCurve.CenterPoint")
+        End Get
+        Set(v As Object)
+            Nope("DrawingCurve.CenterPoint")
+        End Set
+    End Property
+    Public Property [CurveType](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingCurve.CurveType")
+        End Get
+        Set(v As Object)
+            Nope("DrawingCurve.CurveType")
+        End Set
+    End Property
+    Public Property [EndPoint](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingCurve.EndPoint")
+        End Get
+        Set(v As Object)
+            Nope("DrawingCurve.EndPoint")
+        End Set
+    End Property
+    Public Property [ModelGeometry](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingCurve.ModelGeometry")
+        End Get
+        Set(v As Object)
+            Nope("DrawingCurve.ModelGeometry")
+        End Set
+    End Property
+    Public Property [Parent](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingCurve.Parent")
+        End Get
+        Set(v As Object)
+            Nope("DrawingCurve.Parent")
+        End Set
+    End Property
+    Public Property [StartPoint](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingCurve.StartPoint")
+        End Get
+        Set(v As Object)
+            Nope("DrawingCurve.StartPoint")
+        End Set
+    End Property
+End Class
+
+Partial Public Class DrawingCurvesEnumerator
+    Inherits InvList(Of DrawingCurve)
+End Class
+
+Partial Public Class DrawingDimension
+    Public Property [Attached](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDimension.Attached")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDimension.Attached")
+        End Set
+    End Property
+    Public Function [Delete](ParamArray a() As Object) As Object
+        Return Nope("DrawingDimension.Delete")
+    End Function
+    Public Property [DimensionLine](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDimension.DimensionLine")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDimension.DimensionLine")
+        End Set
+    End Property
+    Public Property [Text](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDimension.Text")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDimension.Text")
+        End Set
+    End Property
+    Public Property [Type](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDimension.Type")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDimension.Type")
+        End Set
+    End Property
+End Class
+
+Partial Public Class DrawingDocument
+    Public Property [ActiveSheet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDocument.ActiveSheet")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDocument.ActiveSheet")
+        End Set
+    End Property
+    Public Property [ReferencedDocumentDescriptors](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDocument.ReferencedDocumentDescriptors")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDocument.ReferencedDocumentDescriptors")
+        End Set
+    End Property
+    Public Property [ReferencedDocuments](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDocument.ReferencedDocuments")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDocument.ReferencedDocuments")
+        End Set
+    End Property
+    Public Function [SaveAsInventorDWG](ParamArray a() As Object) As Object
+        Return Nope("DrawingDocument.SaveAsInventorDWG")
+    End Function
+    Public Property [SheetFormats](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDocument.SheetFormats")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDocument.SheetFormats")
+        End Set
+    End Property
+    Public Property [Sheets](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingDocument.Sheets")
+        End Get
+        Set(v As Object)
+            Nope("DrawingDocument.Sheets")
+        End Set
+    End Property
+End Class
+
+Partial Public Class DrawingView
+    Public Property [Center](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.Center")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.Center")
+        End Set
+    End Property
+    Public Property [DrawingCurves](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.DrawingCurves")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.DrawingCurves")
+        End Set
+    End Property
+    Public Property [GeneralDimensionType](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.GeneralDimensionType")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.GeneralDimensionType")
+        End Set
+    End Property
+    Public Property [Height](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.Height")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.Height")
+        End Set
+    End Property
+    Public Property [Name](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.Name")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.Name")
+        End Set
+    End Property
+    Public Property [ParentView](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.ParentView")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.ParentView")
+        End Set
+    End Property
+    Public Property [Position](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.Position")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.Position")
+        End Set
+    End Property
+    Public Property [Scale](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.Scale")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.Scale")
+        End Set
+    End Property
+    Public Property [ScaleFromBase](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.ScaleFromBase")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.ScaleFromBase")
+        End Set
+    End Property
+    Public Property [ScaleString](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.ScaleString")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.ScaleString")
+        End Set
+    End Property
+    Public Function [SetIncludeStatus](ParamArray a() As Object) As Object
+        Return Nope("DrawingView.SetIncludeStatus")
+    End Function
+    Public Function [SetVisibility](ParamArray a() As Object) As Object
+        Return Nope("DrawingView.SetVisibility")
+    End Function
+    Public Property [Width](ParamArray a() As Object) As Object
+        Get
+            Return Nope("DrawingView.Width")
+        End Get
+        Set(v As Object)
+            Nope("DrawingView.Width")
+        End Set
+    End Property
+End Class
+
+Partial Public Class ExtrudeDefinition
+    Public Property [AffectedBodies](ParamArray a() As Object) As Object
+        Get
+            Return Nope("ExtrudeDefinition.AffectedBodies")
+        End Get
+        Set(v As Object)
+            Nope("ExtrudeDefinition.AffectedBodies")
+        End Set
+    End Property
+    Public Function [SetDistanceExtent](ParamArray a() As Object) As Object
+        Return Nope("ExtrudeDefinition.SetDistanceExtent")
+    End Function
+End Class
+
+Partial Public Class ExtrudeFeature
+    Public Property [Faces](ParamArray a() As Object) As Object
+        Get
+            Return Nope("ExtrudeFeature.Faces")
+        End Get
+        Set(v As Object)
+            Nope("ExtrudeFeature.Faces")
+        End Set
+    End Property
+End Class
+
+Partial Public Class Face
+    Public Property [InternalName](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Face.InternalName")
+        End Get
+        Set(v As Object)
+            Nope("Face.InternalName")
+        End Set
+    End Property
+    Public Property [IsParamReversed](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Face.IsParamReversed")
+        End Get
+        Set(v As Object)
+            Nope("Face.IsParamReversed")
+        End Set
+    End Property
+    Public Property [ThreadInfos](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Face.ThreadInfos")
+        End Get
+        Set(v As Object)
+            Nope("Face.ThreadInfos")
+        End Set
+    End Property
+End Class
+
+Partial Public Class FilletDefinition
+    Public Function [AddFaceSet](ParamArray a() As Object) As Object
+        Return Nope("FilletDefinition.AddFaceSet")
+    End Function
+End Class
+
+Partial Public Class FilletFeature
+    Public Property [Faces](ParamArray a() As Object) As Object
+        Get
+            Return Nope("FilletFeature.Faces")
+        End Get
+        Set(v As Object)
+            Nope("FilletFeature.Faces")
+        End Set
+    End Property
+End Class
+
+Partial Public Class FlushConstraint
+    Inherits AssemblyConstraint
+    Public Property [AttributeSets](ParamArray a() As Object) As Object
+        Get
+            Return Nope("FlushConstraint.AttributeSets")
+        End Get
+        Set(v As Object)
+            Nope("FlushConstraint.AttributeSets")
+        End Set
+    End Property
+End Class
+
+Partial Public Class GeometryIntent
+    Public Property [PointOnSheet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GeometryIntent.PointOnSheet")
+        End Get
+        Set(v As Object)
+            Nope("GeometryIntent.PointOnSheet")
+        End Set
+    End Property
+End Class
+
+Partial Public Class GraphicsColorSet
+    Public Function [Add](ParamArray a() As Object) As Object
+        Return Nope("GraphicsColorSet.Add")
+    End Function
+End Class
+
+Partial Public Class GraphicsCoordinateSet
+    Public Function [PutCoordinates](ParamArray a() As Object) As Object
+        Return Nope("GraphicsCoordinateSet.PutCoordinates")
+    End Function
+End Class
+
+Partial Public Class GraphicsDataSets
+    Public Property [CreateColorSet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsDataSets.CreateColorSet")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsDataSets.CreateColorSet")
+        End Set
+    End Property
+    Public Property [CreateCoordinateSet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsDataSets.CreateCoordinateSet")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsDataSets.CreateCoordinateSet")
+        End Set
+    End Property
+End Class
+
+Partial Public Class GraphicsNode
+    Inherits InvList(Of Object)
+    Public Property [AddLineGraphics](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsNode.AddLineGraphics")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsNode.AddLineGraphics")
+        End Set
+    End Property
+    Public Property [AddLineStripGraphics](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsNode.AddLineStripGraphics")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsNode.AddLineStripGraphics")
+        End Set
+    End Property
+    Public Property [AddTextGraphics](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsNode.AddTextGraphics")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsNode.AddTextGraphics")
+        End Set
+    End Property
+    Public Property [Count](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsNode.Count")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsNode.Count")
+        End Set
+    End Property
+    Public Function [Delete](ParamArray a() As Object) As Object
+        Return Nope("GraphicsNode.Delete")
+    End Function
+    Public Property [DisplayName](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsNode.DisplayName")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsNode.DisplayName")
+        End Set
+    End Property
+    Public Property [Item](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsNode.Item")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsNode.Item")
+        End Set
+    End Property
+    Public Property [Selectable](ParamArray a() As Object) As Object
+        Get
+            Return Nope("GraphicsNode.Selectable")
+        End Get
+        Set(v As Object)
+            Nope("GraphicsNode.Selectable")
+        End Set
+    End Property
+End Class
+
+Partial Public Class HighlightSet
+    Public Function [AddItem](ParamArray a() As Object) As Object
+        Return Nope("HighlightSet.AddItem")
+    End Function
+    Public Function [Clear](ParamArray a() As Object) As Object
+        Return Nope("HighlightSet.Clear")
+    End Function
+    Public Property [Color](ParamArray a() As Object) As Object
+        Get
+            Return Nope("HighlightSet.Color")
+        End Get
+        Set(v As Object)
+            Nope("HighlightSet.Color")
+        End Set
+    End Property
+End Class
+
+Partial Public Class InterferenceResults
+End Class
+
+Partial Public Class LevelOfDetailRepresentation
+    Public Function [Activate](ParamArray a() As Object) As Object
+        Return Nope("LevelOfDetailRepresentation.Activate")
+    End Function
+End Class
+
+Partial Public Class LineGraphics
+    Public Property [BurnThrough](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineGraphics.BurnThrough")
+        End Get
+        Set(v As Object)
+            Nope("LineGraphics.BurnThrough")
+        End Set
+    End Property
+    Public Property [ColorSet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineGraphics.ColorSet")
+        End Get
+        Set(v As Object)
+            Nope("LineGraphics.ColorSet")
+        End Set
+    End Property
+    Public Property [CoordinateSet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineGraphics.CoordinateSet")
+        End Get
+        Set(v As Object)
+            Nope("LineGraphics.CoordinateSet")
+        End Set
+    End Property
+    Public Property [LineScale](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineGraphics.LineScale")
+        End Get
+        Set(v As Object)
+            Nope("LineGraphics.LineScale")
+        End Set
+    End Property
+    Public Property [LineWeight](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineGraphics.LineWeight")
+        End Get
+        Set(v As Object)
+            Nope("LineGraphics.LineWeight")
+        End Set
+    End Property
+End Class
+
+Partial Public Class LineStripGraphics
+    Public Property [BurnThrough](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineStripGraphics.BurnThrough")
+        End Get
+        Set(v As Object)
+            Nope("LineStripGraphics.BurnThrough")
+        End Set
+    End Property
+    Public Property [ColorSet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineStripGraphics.ColorSet")
+        End Get
+        Set(v As Object)
+            Nope("LineStripGraphics.ColorSet")
+        End Set
+    End Property
+    Public Property [CoordinateSet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineStripGraphics.CoordinateSet")
+        End Get
+        Set(v As Object)
+            Nope("LineStripGraphics.CoordinateSet")
+        End Set
+    End Property
+    Public Property [LineWeight](ParamArray a() As Object) As Object
+        Get
+            Return Nope("LineStripGraphics.LineWeight")
+        End Get
+        Set(v As Object)
+            Nope("LineStripGraphics.LineWeight")
+        End Set
+    End Property
+End Class
+
+Partial Public Class MaterialAsset
+End Class
+
+Partial Public Class PartComponentDefinition
+    Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartComponentDefinition.ClientGraphicsCollection")
+        End Get
+        Set(v As Object)
+            Nope("PartComponentDefinition.ClientGraphicsCollection")
+        End Set
+    End Property
+    Public Property [Features](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartComponentDefinition.Features")
+        End Get
+        Set(v As Object)
+            Nope("PartComponentDefinition.Features")
+        End Set
+    End Property
+    Public Property [MassProperties](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartComponentDefinition.MassProperties")
+        End Get
+        Set(v As Object)
+            Nope("PartComponentDefinition.MassProperties")
+        End Set
+    End Property
+    Public Property [RangeBox](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartComponentDefinition.RangeBox")
+        End Get
+        Set(v As Object)
+            Nope("PartComponentDefinition.RangeBox")
+        End Set
+    End Property
+    Public Property [ReferenceComponents](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartComponentDefinition.ReferenceComponents")
+        End Get
+        Set(v As Object)
+            Nope("PartComponentDefinition.ReferenceComponents")
+        End Set
+    End Property
+    Public Property [SketchBlockDefinitions](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartComponentDefinition.SketchBlockDefinitions")
+        End Get
+        Set(v As Object)
+            Nope("PartComponentDefinition.SketchBlockDefinitions")
+        End Set
+    End Property
+    Public Property [Sketches](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartComponentDefinition.Sketches")
+        End Get
+        Set(v As Object)
+            Nope("PartComponentDefinition.Sketches")
+        End Set
+    End Property
+End Class
+
+Partial Public Class PartDocument
+    Public Property [ActiveMaterial](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartDocument.ActiveMaterial")
+        End Get
+        Set(v As Object)
+            Nope("PartDocument.ActiveMaterial")
+        End Set
+    End Property
+    Public Property [Assets](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartDocument.Assets")
+        End Get
+        Set(v As Object)
+            Nope("PartDocument.Assets")
+        End Set
+    End Property
+    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartDocument.GraphicsDataSetsCollection")
+        End Get
+        Set(v As Object)
+            Nope("PartDocument.GraphicsDataSetsCollection")
+        End Set
+    End Property
+End Class
+
+Partial Public Class PartFeatures
+    Public Property [iFeatures](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PartFeatures.iFeatures")
+        End Get
+        Set(v As Object)
+            Nope("PartFeatures.iFeatures")
+        End Set
+    End Property
+End Class
+
+Partial Public Class Path
+    Public Property [GetFileNameWithoutExtension](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Path.GetFileNameWithoutExtension")
+        End Get
+        Set(v As Object)
+            Nope("Path.GetFileNameWithoutExtension")
+        End Set
+    End Property
+End Class
+
+Partial Public Class PlanarSketch
+    Inherits Sketch
+    Public Property [AddByProjectingEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.AddByProjectingEntity")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.AddByProjectingEntity")
+        End Set
+    End Property
+    Public Property [AddStraightSlotBySlotCenter](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.AddStraightSlotBySlotCenter")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.AddStraightSlotBySlotCenter")
+        End Set
+    End Property
+    Public Property [AxisEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.AxisEntity")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.AxisEntity")
+        End Set
+    End Property
+    Public Property [AxisIsX](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.AxisIsX")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.AxisIsX")
+        End Set
+    End Property
+    Public Property [DimensionConstraints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.DimensionConstraints")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.DimensionConstraints")
+        End Set
+    End Property
+    Public Property [GeometricConstraints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.GeometricConstraints")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.GeometricConstraints")
+        End Set
+    End Property
+    Public Property [ModelToSketchSpace](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.ModelToSketchSpace")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.ModelToSketchSpace")
+        End Set
+    End Property
+    Public Property [Name](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.Name")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.Name")
+        End Set
+    End Property
+    Public Property [NaturalAxisDirection](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.NaturalAxisDirection")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.NaturalAxisDirection")
+        End Set
+    End Property
+    Public Property [PlanarEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.PlanarEntity")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.PlanarEntity")
+        End Set
+    End Property
+    Public Property [Profiles](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.Profiles")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.Profiles")
+        End Set
+    End Property
+    Public Property [Shared](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.Shared")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.Shared")
+        End Set
+    End Property
+    Public Property [SketchBlocks](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.SketchBlocks")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.SketchBlocks")
+        End Set
+    End Property
+    Public Property [SketchCircles](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.SketchCircles")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.SketchCircles")
+        End Set
+    End Property
+    Public Property [SketchLines](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.SketchLines")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.SketchLines")
+        End Set
+    End Property
+    Public Property [SketchPoints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.SketchPoints")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.SketchPoints")
+        End Set
+    End Property
+    Public Property [Visible](ParamArray a() As Object) As Object
+        Get
+            Return Nope("PlanarSketch.Visible")
+        End Get
+        Set(v As Object)
+            Nope("PlanarSketch.Visible")
+        End Set
+    End Property
+End Class
+
+Partial Public Class PlanarSketchProxy
+    Inherits PlanarSketch
+End Class
+
+Partial Public Class Profile
+End Class
+
+Partial Public Class RectangularPatternFeature
+    Public Property [Faces](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RectangularPatternFeature.Faces")
+        End Get
+        Set(v As Object)
+            Nope("RectangularPatternFeature.Faces")
+        End Set
+    End Property
+    Public Property [PatternElements](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RectangularPatternFeature.PatternElements")
+        End Get
+        Set(v As Object)
+            Nope("RectangularPatternFeature.PatternElements")
+        End Set
+    End Property
+End Class
+
+Partial Public Class RectangularPatternFeatureDefinition
+    Public Property [AffectedBodies](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RectangularPatternFeatureDefinition.AffectedBodies")
+        End Get
+        Set(v As Object)
+            Nope("RectangularPatternFeatureDefinition.AffectedBodies")
+        End Set
+    End Property
+    Public Property [NaturalYDirection](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RectangularPatternFeatureDefinition.NaturalYDirection")
+        End Get
+        Set(v As Object)
+            Nope("RectangularPatternFeatureDefinition.NaturalYDirection")
+        End Set
+    End Property
+    Public Property [YCount](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RectangularPatternFeatureDefinition.YCount")
+        End Get
+        Set(v As Object)
+            Nope("RectangularPatternFeatureDefinition.YCount")
+        End Set
+    End Property
+    Public Property [YDirectionEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RectangularPatternFeatureDefinition.YDirectionEntity")
+        End Get
+        Set(v As Object)
+            Nope("RectangularPatternFeatureDefinition.YDirectionEntity")
+        End Set
+    End Property
+    Public Property [YSpacing](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RectangularPatternFeatureDefinition.YSpacing")
+        End Get
+        Set(v As Object)
+            Nope("RectangularPatternFeatureDefinition.YSpacing")
+        End Set
+    End Property
+End Class
+
+Partial Public Class RepresentationsManager
+    Public Property [ActiveLevelOfDetailRepresentation](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RepresentationsManager.ActiveLevelOfDetailRepresentation")
+        End Get
+        Set(v As Object)
+            Nope("RepresentationsManager.ActiveLevelOfDetailRepresentation")
+        End Set
+    End Property
+    Public Property [LevelOfDetailRepresentations](ParamArray a() As Object) As Object
+        Get
+            Return Nope("RepresentationsManager.LevelOfDetailRepresentations")
+        End Get
+        Set(v As Object)
+            Nope("RepresentationsManager.LevelOfDetailRepresentations")
+        End Set
+    End Property
+End Class
+
+Partial Public Class Sheet
+    Public Property [Balloons](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sheet.Balloons")
+        End Get
+        Set(v As Object)
+            Nope("Sheet.Balloons")
+        End Set
+    End Property
+    Public Property [Centerlines](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sheet.Centerlines")
+        End Get
+        Set(v As Object)
+            Nope("Sheet.Centerlines")
+        End Set
+    End Property
+    Public Property [Centermarks](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sheet.Centermarks")
+        End Get
+        Set(v As Object)
+            Nope("Sheet.Centermarks")
+        End Set
+    End Property
+    Public Property [CreateGeometryIntent](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sheet.CreateGeometryIntent")
+        End Get
+        Set(v As Object)
+            Nope("Sheet.CreateGeometryIntent")
+        End Set
+    End Property
+    Public Property [DrawingDimensions](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sheet.DrawingDimensions")
+        End Get
+        Set(v As Object)
+            Nope("Sheet.DrawingDimensions")
+        End Set
+    End Property
+    Public Property [DrawingViews](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sheet.DrawingViews")
+        End Get
+        Set(v As Object)
+            Nope("Sheet.DrawingViews")
+        End Set
+    End Property
+    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sheet.GraphicsDataSetsCollection")
+        End Get
+        Set(v As Object)
+            Nope("Sheet.GraphicsDataSetsCollection")
+        End Set
+    End Property
+    Public Property [PartsLists](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sheet.PartsLists")
+        End Get
+        Set(v As Object)
+            Nope("Sheet.PartsLists")
+        End Set
+    End Property
+End Class
+
+Partial Public Class SheetMetalComponentDefinition
+    Public Property [ActiveSheetMetalStyle](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
+        End Get
+        Set(v As Object)
+            Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
+        End Set
+    End Property
+    Public Property [Features](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SheetMetalComponentDefinition.Features")
+        End Get
+        Set(v As Object)
+            Nope("SheetMetalComponentDefinition.Features")
+        End Set
+    End Property
+End Class
+
+Partial Public Class Sketch
+    Public Property [AddByProjectingEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sketch.AddByProjectingEntity")
+        End Get
+        Set(v As Object)
+            Nope("Sketch.AddByProjectingEntity")
+        End Set
+    End Property
+    Public Function [Delete](ParamArray a() As Object) As Object
+        Return Nope("Sketch.Delete")
+    End Function
+    Public Property [DimensionConstraints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sketch.DimensionConstraints")
+        End Get
+        Set(v As Object)
+            Nope("Sketch.DimensionConstraints")
+        End Set
+    End Property
+    Public Property [Name](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sketch.Name")
+        End Get
+        Set(v As Object)
+            Nope("Sketch.Name")
+        End Set
+    End Property
+    Public Property [SketchPoints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("Sketch.SketchPoints")
+        End Get
+        Set(v As Object)
+            Nope("Sketch.SketchPoints")
+        End Set
+    End Property
+End Class
+
+Partial Public Class SketchBlock
+    Public Property [Definition](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchBlock.Definition")
+        End Get
+        Set(v As Object)
+            Nope("SketchBlock.Definition")
+        End Set
+    End Property
+    Public Property [Name](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchBlock.Name")
+        End Get
+        Set(v As Object)
+            Nope("SketchBlock.Name")
+        End Set
+    End Property
+    Public Property [Position](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchBlock.Position")
+        End Get
+        Set(v As Object)
+            Nope("SketchBlock.Position")
+        End Set
+    End Property
+End Class
+
+Partial Public Class SketchBlockDefinition
+    Public Property [CopyTo](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchBlockDefinition.CopyTo")
+        End Get
+        Set(v As Object)
+            Nope("SketchBlockDefinition.CopyTo")
+        End Set
+    End Property
+    Public Property [DimensionConstraints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchBlockDefinition.DimensionConstraints")
+        End Get
+        Set(v As Object)
+            Nope("SketchBlockDefinition.DimensionConstraints")
+        End Set
+    End Property
+    Public Property [Name](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchBlockDefinition.Name")
+        End Get
+        Set(v As Object)
+            Nope("SketchBlockDefinition.Name")
+        End Set
+    End Property
+End Class
+
+Partial Public Class SketchCircle
+    Inherits SketchEntity
+End Class
+
+Partial Public Class SketchEntitiesEnumerator
+End Class
+
+Partial Public Class SketchEntity
+End Class
+
+Partial Public Class SketchLine
+    Inherits SketchEntity
+    Public Property [EndSketchPoint](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchLine.EndSketchPoint")
+        End Get
+        Set(v As Object)
+            Nope("SketchLine.EndSketchPoint")
+        End Set
+    End Property
+    Public Property [Geometry](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchLine.Geometry")
+        End Get
+        Set(v As Object)
+            Nope("SketchLine.Geometry")
+        End Set
+    End Property
+    Public Property [Geometry3d](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchLine.Geometry3d")
+        End Get
+        Set(v As Object)
+            Nope("SketchLine.Geometry3d")
+        End Set
+    End Property
+    Public Property [OverrideColor](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchLine.OverrideColor")
+        End Get
+        Set(v As Object)
+            Nope("SketchLine.OverrideColor")
+        End Set
+    End Property
+    Public Property [Parent](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchLine.Parent")
+        End Get
+        Set(v As Object)
+            Nope("SketchLine.Parent")
+        End Set
+    End Property
+    Public Property [ReferencedEntity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchLine.ReferencedEntity")
+        End Get
+        Set(v As Object)
+            Nope("SketchLine.ReferencedEntity")
+        End Set
+    End Property
+    Public Property [StartSketchPoint](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchLine.StartSketchPoint")
+        End Get
+        Set(v As Object)
+            Nope("SketchLine.StartSketchPoint")
+        End Set
+    End Property
+End Class
+
+Partial Public Class SketchPoint
+    Inherits SketchEntity
+    Public Property [Geometry](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchPoint.Geometry")
+        End Get
+        Set(v As Object)
+            Nope("SketchPoint.Geometry")
+        End Set
+    End Property
+    Public Property [HoleCenter](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SketchPoint.HoleCenter")
+        End Get
+        Set(v As Object)
+            Nope("SketchPoint.HoleCenter")
+        End Set
+    End Property
+End Class
+
+Partial Public Class SplitFeature
+    Public Property [Faces](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SplitFeature.Faces")
+        End Get
+        Set(v As Object)
+            Nope("SplitFeature.Faces")
+        End Set
+    End Property
+    Public Property [RangeBox](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SplitFeature.RangeBox")
+        End Get
+        Set(v As Object)
+            Nope("SplitFeature.RangeBox")
+        End Set
+    End Property
+    Public Property [SurfaceBodies](ParamArray a() As Object) As Object
+        Get
+            Return Nope("SplitFeature.SurfaceBodies")
+        End Get
+        Set(v As Object)
+            Nope("SplitFeature.SurfaceBodies")
+        End Set
+    End Property
+End Class
+
+Partial Public Class TextGraphics
+    Public Property [Anchor](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TextGraphics.Anchor")
+        End Get
+        Set(v As Object)
+            Nope("TextGraphics.Anchor")
+        End Set
+    End Property
+    Public Property [Bold](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TextGraphics.Bold")
+        End Get
+        Set(v As Object)
+            Nope("TextGraphics.Bold")
+        End Set
+    End Property
+    Public Property [Font](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TextGraphics.Font")
+        End Get
+        Set(v As Object)
+            Nope("TextGraphics.Font")
+        End Set
+    End Property
+    Public Property [FontSize](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TextGraphics.FontSize")
+        End Get
+        Set(v As Object)
+            Nope("TextGraphics.FontSize")
+        End Set
+    End Property
+    Public Property [HorizontalAlignment](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TextGraphics.HorizontalAlignment")
+        End Get
+        Set(v As Object)
+            Nope("TextGraphics.HorizontalAlignment")
+        End Set
+    End Property
+    Public Property [Italic](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TextGraphics.Italic")
+        End Get
+        Set(v As Object)
+            Nope("TextGraphics.Italic")
+        End Set
+    End Property
+    Public Function [PutTextColor](ParamArray a() As Object) As Object
+        Return Nope("TextGraphics.PutTextColor")
+    End Function
+    Public Property [Text](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TextGraphics.Text")
+        End Get
+        Set(v As Object)
+            Nope("TextGraphics.Text")
+        End Set
+    End Property
+    Public Property [VerticalAlignment](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TextGraphics.VerticalAlignment")
+        End Get
+        Set(v As Object)
+            Nope("TextGraphics.VerticalAlignment")
+        End Set
+    End Property
+End Class
+
+Partial Public Class TwoPointDistanceDimConstraint
+    Public Property [Parameter](ParamArray a() As Object) As Object
+        Get
+            Return Nope("TwoPointDistanceDimConstraint.Parameter")
+        End Get
+        Set(v As Object)
+            Nope("TwoPointDistanceDimConstraint.Parameter")
+        End Set
+    End Property
+End Class
+
+Partial Public Class VirtualComponentDefinition
+End Class
+
+Partial Public Class WorkAxes
+    Public Property [AddByNormalToSurface](ParamArray a() As Object) As Object
+        Get
+            Return Nope("WorkAxes.AddByNormalToSurface")
+        End Get
+        Set(v As Object)
+            Nope("WorkAxes.AddByNormalToSurface")
+        End Set
+    End Property
+End Class
+
+Partial Public Class WorkAxis
+    Public Property [Definition](ParamArray a() As Object) As Object
+        Get
+            Return Nope("WorkAxis.Definition")
+        End Get
+        Set(v As Object)
+            Nope("WorkAxis.Definition")
+        End Set
+    End Property
+End Class
+
+Partial Public Class WorkPlanes
+    Public Property [AddByPlaneAndOffset](ParamArray a() As Object) As Object
+        Get
+            Return Nope("WorkPlanes.AddByPlaneAndOffset")
+        End Get
+        Set(v As Object)
+            Nope("WorkPlanes.AddByPlaneAndOffset")
+        End Set
+    End Property
+End Class
+
+Partial Public Class iFeature
+    Public Property [Parameters](ParamArray a() As Object) As Object
+        Get
+            Return Nope("iFeature.Parameters")
+        End Get
+        Set(v As Object)
+            Nope("iFeature.Parameters")
+        End Set
+    End Property
+    Public Property [Sketches](ParamArray a() As Object) As Object
+        Get
+            Return Nope("iFeature.Sketches")
+        End Get
+        Set(v As Object)
+            Nope("iFeature.Sketches")
+        End Set
+    End Property
+End Class
+
+Partial Public Class iFeatureDefinition
+    Public Property [iFeatureInputs](ParamArray a() As Object) As Object
+        Get
+            Return Nope("iFeatureDefinition.iFeatureInputs")
+        End Get
+        Set(v As Object)
+            Nope("iFeatureDefinition.iFeatureInputs")
+        End Set
+    End Property
+End Class
+
+Partial Public Class iFeatureEntityInput
+    Inherits iFeatureInput
+    Public Property [Entity](ParamArray a() As Object) As Object
+        Get
+            Return Nope("iFeatureEntityInput.Entity")
+        End Get
+        Set(v As Object)
+            Nope("iFeatureEntityInput.Entity")
+        End Set
+    End Property
+End Class
+
+Partial Public Class iFeatureInput
+    Public Property [Name](ParamArray a() As Object) As Object
+        Get
+            Return Nope("iFeatureInput.Name")
+        End Get
+        Set(v As Object)
+            Nope("iFeatureInput.Name")
+        End Set
+    End Property
+End Class
+
+Partial Public Class iFeatureParameterInput
+    Inherits iFeatureInput
+    Public Property [Expression](ParamArray a() As Object) As Object
+        Get
+            Return Nope("iFeatureParameterInput.Expression")
+        End Get
+        Set(v As Object)
+            Nope("iFeatureParameterInput.Expression")
+        End Set
+    End Property
+End Class
+
+Partial Public Class iFeatureSketchPlaneInput
+    Inherits iFeatureInput
+    Public Property [PlaneInput](ParamArray a() As Object) As Object
+        Get
+            Return Nope("iFeatureSketchPlaneInput.PlaneInput")
+        End Get
+        Set(v As Object)
+            Nope("iFeatureSketchPlaneInput.PlaneInput")
+        End Set
+    End Property
+End Class

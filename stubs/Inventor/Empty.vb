@@ -1,2 +1,0 @@
-Namespace Inventor
-End Namespace

@@ -1,0 +1,145 @@
+' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): its main window. It shows
+' the ribbon of the active document's kind (tabs, panels, buttons: a click runs the button) and a
+' tree of the active document (occurrences, bodies, faces, edges): a click on an entity picks it for
+' the running selection, a right-click on an occurrence opens the marking menu.
+Imports System.Windows.Forms
+
+Friend Class MainWindow
+    Inherits Form
+
+    Private ReadOnly app As Application
+    Private ReadOnly ribbon As New TabControl With {.Dock = DockStyle.Top, .Height = 110}
+    Private ReadOnly tree As New TreeView With {.Dock = DockStyle.Fill}
+    Private ReadOnly status As New Label With {.Dock = DockStyle.Bottom, .Height = 20}
+
+    Friend Sub New(app As Application)
+        Me.app = app
+        Text = "Inventor (stand-in)"
+        Width = 1000
+        Height = 700
+        Controls.Add(tree)
+        Controls.Add(ribbon)
+        Controls.Add(status)
+        AddHandler app.ActiveDocumentChanged, AddressOf Refresh
+        AddHandler Activated, AddressOf Refresh
+        AddHandler tree.NodeMouseClick, AddressOf NodeClicked
+    End Sub
+
+    ''' <summary>The ribbon that Inventor shows for the active document.</summary>
+    Friend Function ActiveRibbon() As Ribbon
+        Dim name = "ZeroDoc"
+        If app.ActiveDocument IsNot Nothing Then
+            Select Case app.ActiveDocument.DocumentType
+                Case DocumentTypeEnum.kPartDocumentObject : name = "Part"
+                Case DocumentTypeEnum.kAssemblyDocumentObject : name = "Assembly"
+                Case DocumentTypeEnum.kDrawingDocumentObject : name = "Drawing"
+            End Select
+        End If
+        Return app.UserInterfaceManager.Ribbons.Item(name)
+    End Function
+
+    Public Overloads Sub Refresh()
+        ribbon.TabPages.Clear()
+        For Each tab As RibbonTab In ActiveRibbon().RibbonTabs
+            Dim page As New TabPage(tab.DisplayName) With {.Name = tab.InternalName}
+            Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
+            For Each panel As RibbonPanel In tab.RibbonPanels
+                If Not panel.Visible Then Continue For
+                Dim box As New GroupBox With {.Text = panel.DisplayName, .Name = panel.InternalName, .AutoSize = True, .Height = 70}
+                Dim inner As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True, .WrapContents = False}
+                For Each ctl As CommandControl In panel.CommandControls
+                    Dim def = ctl.ControlDefinition
+                    Dim b As New Button With {.Text = def.DisplayName, .Name = def.InternalName, .AutoSize = True, .Enabled = def.Enabled}
+                    AddHandler b.Click, Sub() Run(def)
+                    inner.Controls.Add(b)
+                Next
+                box.Controls.Add(inner)
+                flow.Controls.Add(box)
+            Next
+            page.Controls.Add(flow)
+            ribbon.TabPages.Add(page)
+        Next
+        FillTree()
+        status.Text = app.StatusBarText
+    End Sub
+
+    Private Shared Sub Run(def As ControlDefinition)
+        Dim b = TryCast(def, ButtonDefinition)
+        If b IsNot Nothing Then b.Execute()
+    End Sub
+
+    Private Sub FillTree()
+        tree.Nodes.Clear()
+        Dim doc = app.ActiveDocument
+        If doc Is Nothing Then Return
+        Dim root = tree.Nodes.Add(doc.DisplayName)
+        If TypeOf doc Is AssemblyDocument Then
+            For Each occ As ComponentOccurrence In CType(doc, AssemblyDocument).ComponentDefinition.Occurrences
+                AddOccurrence(root, occ)
+            Next
+        ElseIf TypeOf doc Is PartDocument Then
+            For Each body As SurfaceBody In CType(doc, PartDocument).ComponentDefinition.SurfaceBodies
+                AddBody(root, body)
+            Next
+        End If
+        root.Expand()
+    End Sub
+
+    Private Sub AddOccurrence(parent As TreeNode, occ As ComponentOccurrence)
+        Dim n = parent.Nodes.Add(occ.Name & If(occ.Suppressed, " (抑制)", ""))
+        n.Tag = occ
+        If occ.Suppressed Then Return
+        If occ.DefinitionDocumentType = DocumentTypeEnum.kAssemblyDocumentObject Then
+            For Each s As ComponentOccurrence In occ.SubOccurrences
+                AddOccurrence(n, s)
+            Next
+        Else
+            For Each body As SurfaceBody In occ.SurfaceBodies
+                AddBody(n, body)
+            Next
+        End If
+    End Sub
+
+    Private Shared Sub AddBody(parent As TreeNode, body As SurfaceBody)
+        Dim n = parent.Nodes.Add(body.Name)
+        n.Tag = body
+        Dim i = 0
+        For Each f As Face In body.Faces
+            i += 1
+            Dim fn = n.Nodes.Add("面" & i & " " & Describe(f.PointOnFace))
+            fn.Tag = f
+            Dim k = 0
+            For Each e As Edge In f.Edges
+                k += 1
+                fn.Nodes.Add("边" & k & " " & Describe(e.PointOnEdge)).Tag = e
+            Next
+        Next
+    End Sub
+
+    Private Shared Function Describe(p As Point) As String
+        Return String.Format("({0:0.##}, {1:0.##}, {2:0.##})", p.X, p.Y, p.Z)
+    End Function
+
+    Private Sub NodeClicked(sender As Object, e As TreeNodeMouseClickEventArgs)
+        Dim entity = e.Node.Tag
+        If entity Is Nothing Then Return
+        If e.Button = MouseButtons.Right Then
+            Dim menu = app.RaiseLinearMarkingMenu(entity)
+            Dim strip As New ContextMenuStrip
+            For Each ctl As CommandControl In menu
+                Dim def = ctl.ControlDefinition
+                strip.Items.Add(def.DisplayName, Nothing, Sub() Run(def))
+            Next
+            strip.Show(tree, e.Location)
+            Return
+        End If
+        Dim p As Point = Nothing
+        If TypeOf entity Is Face Then p = CType(entity, Face).PointOnFace
+        If TypeOf entity Is Edge Then p = CType(entity, Edge).PointOnEdge
+        Try
+            app.SelectEntity(entity, p)
+        Catch ex As InvalidOperationException
+            status.Text = ex.Message
+        End Try
+    End Sub
+End Class
