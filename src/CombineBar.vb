@@ -1,0 +1,3 @@
+Public Class CombineBar
+    Inherits System.Windows.Forms.Form
+End Class

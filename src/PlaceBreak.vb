@@ -1,0 +1,3 @@
+Public Class PlaceBreak
+    Inherits System.Windows.Forms.Form
+End Class

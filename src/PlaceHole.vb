@@ -1,0 +1,3 @@
+Public Class PlaceHole
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class PlaceMX
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class PlaceTP
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmEditTP
+    Inherits System.Windows.Forms.Form
+End Class
