@@ -293,7 +293,7 @@ Partial Module Util
             xlApp.Quit()
             ' The COM object is released and a collection is forced so that the Excel process is
             ' not held open by this program.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+            If System.Runtime.InteropServices.Marshal.IsComObject(xlApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
             GC.Collect() '手动执行垃圾回收
         End If
 
