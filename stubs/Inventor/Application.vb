@@ -40,7 +40,17 @@ Public Class Application
         UserInterfaceManager.Ribbons.Item("Part").RibbonTabs.Item("id_TabModel").RibbonPanels.Item("id_PanelP_ModelModify").CommandControls.AddButton(CommandManager.ControlDefinitions.Item("PartCombineCmd"))
     End Sub
 
-    Public Property ActiveDocument As Document
+    Private _active As Document
+
+    ''' <summary>Late-bound, as in Inventor: the add-in reads ComponentDefinition and the like from it.</summary>
+    Public Property ActiveDocument As Object
+        Get
+            Return _active
+        End Get
+        Set(v As Object)
+            _active = v
+        End Set
+    End Property
 
     Public ReadOnly Property ActiveEditDocument As Document
         Get
@@ -50,8 +60,8 @@ Public Class Application
 
     Public ReadOnly Property ActiveView As View
         Get
-            If ActiveDocument Is Nothing Then Return Nothing
-            Return ActiveDocument.View
+            If _active Is Nothing Then Return Nothing
+            Return _active.View
         End Get
     End Property
 

@@ -295,6 +295,12 @@ Partial Public Class ColorAssetValue
     End Property
 End Class
 
+Partial Public Class CommandManager
+    Public Function [DoSelect](ParamArray a() As Object) As Object
+        Return Nope("CommandManager.DoSelect")
+    End Function
+End Class
+
 Partial Public Class ComponentDefinition
     Public Property [SurfaceBodies](ParamArray a() As Object) As Object
         Get
