@@ -11,5 +11,5 @@ status=${PIPESTATUS[0]}
 
 # The runner's summary as one plain line: "tests: N passed, N failed".
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' tests/bin/run.log |
-  awk '{ t += $1; e += $2; f += $3; s += $4 } END { printf "tests: %d passed, %d failed, %d skipped\n", t - f - s, f + e, s }'
+  awk '{ t += $1; e += $2; f += $3; s += $4 } END { if (NR) printf "tests: %d passed, %d failed, %d skipped\n", t - f - s, f + e, s }'
 exit $status

@@ -34,8 +34,8 @@ Public Class LoadAddInTests
     Public Sub RenameFile_opens_its_form_in_an_assembly()
         Ui.Run(Sub()
                    Using host As New TestHost("cabinet/Cabinet.iam")
-                       host.App.CommandManager.ControlDefinitions.Item("RenameFileCmd").Execute()
-                       Assert.Single(Application.OpenForms.OfType(Of DALVEVIO.RenameTpFile)())
+                       host.Click("RenameFileCmd")
+                       Assert.Single(TestHost.Forms(Of DALVEVIO.RenameTpFile)())
                    End Using
                End Sub)
     End Sub
@@ -44,8 +44,8 @@ Public Class LoadAddInTests
     Public Sub RenameFile_does_nothing_in_a_part()
         Ui.Run(Sub()
                    Using host As New TestHost("cabinet/Bar.ipt")
-                       host.App.CommandManager.ControlDefinitions.Item("RenameFileCmd").Execute()
-                       Assert.Empty(Application.OpenForms.OfType(Of DALVEVIO.RenameTpFile)())
+                       host.Click("RenameFileCmd")
+                       Assert.Empty(TestHost.Forms(Of DALVEVIO.RenameTpFile)())
                    End Using
                End Sub)
     End Sub

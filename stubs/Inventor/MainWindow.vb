@@ -22,6 +22,7 @@ Friend Class MainWindow
         Controls.Add(status)
         AddHandler app.ActiveDocumentChanged, AddressOf Refresh
         AddHandler Activated, AddressOf Refresh
+        AddHandler Load, AddressOf Refresh
         AddHandler tree.NodeMouseClick, AddressOf NodeClicked
     End Sub
 
@@ -45,8 +46,8 @@ Friend Class MainWindow
             Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
             For Each panel As RibbonPanel In tab.RibbonPanels
                 If Not panel.Visible Then Continue For
-                Dim box As New GroupBox With {.Text = panel.DisplayName, .Name = panel.InternalName, .AutoSize = True, .Height = 70}
-                Dim inner As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True, .WrapContents = False}
+                Dim box As New GroupBox With {.Text = panel.DisplayName, .Name = panel.InternalName, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
+                Dim inner As New FlowLayoutPanel With {.Location = New Drawing.Point(3, 16), .AutoSize = True, .WrapContents = False}
                 For Each ctl As CommandControl In panel.CommandControls
                     Dim def = ctl.ControlDefinition
                     Dim b As New Button With {.Text = def.DisplayName, .Name = def.InternalName, .AutoSize = True, .Enabled = def.Enabled}

@@ -35,6 +35,16 @@ Public Class TestHost
         AddIn.Activate(New Inventor.ApplicationAddInSite(App), True)
     End Sub
 
+    ''' <summary>A click on the add-in's button of that internal name.</summary>
+    Public Sub Click(internalName As String)
+        DirectCast(App.CommandManager.ControlDefinitions.Item(internalName), Inventor.ButtonDefinition).Execute()
+    End Sub
+
+    ''' <summary>The open forms of type T.</summary>
+    Public Shared Function Forms(Of T As Form)() As T()
+        Return Application.OpenForms.OfType(Of T)().ToArray()
+    End Function
+
     ''' <summary>Each file folder/a/b becomes the one file work/prefix + "a\b".</summary>
     Private Shared Sub Lay(folder As String, prefix As String, work As String)
         If Not Directory.Exists(folder) Then Return
