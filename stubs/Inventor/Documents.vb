@@ -102,6 +102,8 @@ Public Class Document
     Public ReadOnly Property AttributeSets As New AttributeSets
     Public Property Dirty As Boolean
     Public ReadOnly Property SelectSet As New SelectSet
+    ''' <summary>The highlight sets the add-in created and has not deleted.</summary>
+    Public ReadOnly Property HighlightSets As New List(Of HighlightSet)
     Friend ReadOnly LevelsOfDetail As New List(Of String)
     ''' <summary>The raw JSON the document was read from, for parts of the format other files read.</summary>
     Friend Json As JObject
@@ -200,6 +202,12 @@ Public Class Document
     Public Sub Activate()
         App.SetActive(Me)
     End Sub
+
+    Public Function CreateHighlightSet() As HighlightSet
+        Dim h As New HighlightSet With {.Owner = Me}
+        HighlightSets.Add(h)
+        Return h
+    End Function
 
     Public Overridable Sub Update()
     End Sub
@@ -472,5 +480,20 @@ Public Class Attribute
 
     Public Sub Delete()
         owner.List.Remove(Me)
+    End Sub
+End Class
+
+''' <summary>Entities shown highlighted in a colour; recorded, not drawn.</summary>
+Public Class HighlightSet
+    Inherits ObjectCollection
+    Friend Owner As Document
+    Public Property Color As Color
+
+    Public Sub AddItem(Item As Object)
+        Add(Item)
+    End Sub
+
+    Public Sub Delete()
+        Owner.HighlightSets.Remove(Me)
     End Sub
 End Class

@@ -87,6 +87,11 @@ Public Class AssemblyDocument
         Return j
     End Function
 
+    ''' <summary>Solves the constraints again (parts' parameters may have moved their faces).</summary>
+    Public Overrides Sub Update()
+        ComponentDefinition.Constraints.SolveAll()
+    End Sub
+
     ''' <summary>The documents its occurrences reference, each once.</summary>
     Public ReadOnly Property ReferencedDocuments As DocumentsEnumerator
         Get
@@ -222,10 +227,12 @@ Public Class AssemblyComponentDefinition
     Inherits ComponentDefinition
 
     Public ReadOnly Property Occurrences As ComponentOccurrences
+    Public ReadOnly Property Constraints As AssemblyConstraints
 
     Friend Sub New(doc As Document)
         MyBase.New(doc)
         Occurrences = New ComponentOccurrences(Me)
+        Constraints = New AssemblyConstraints(Me)
     End Sub
 
     Friend Overrides Sub ReadJson(j As JObject)
@@ -235,11 +242,13 @@ Public Class AssemblyComponentDefinition
                 Occurrences.List.Add(ComponentOccurrence.FromJson(Me, o))
             Next
         End If
+        Constraints.ReadJson(TryCast(j("constraints"), JArray))
     End Sub
 
     Friend Overrides Sub WriteJson(j As JObject)
         MyBase.WriteJson(j)
         j("occurrences") = New JArray(Occurrences.List.Select(Function(o) o.ToJson()))
+        j("constraints") = Constraints.WriteJson()
     End Sub
 
     ''' <summary>The bodies of all its leaf occurrences, as proxies in this assembly's space.</summary>
@@ -406,6 +415,13 @@ Public Class ComponentOccurrence
         End Get
     End Property
 
+    ''' <summary>The assembly's constraints on this occurrence.</summary>
+    Public ReadOnly Property Constraints As AssemblyConstraintsEnumerator
+        Get
+            Return New AssemblyConstraintsEnumerator(Owner.Constraints.List.Where(Function(c) Me.Equals(c.OccurrenceOne) OrElse Me.Equals(c.OccurrenceTwo)))
+        End Get
+    End Property
+
     Public ReadOnly Property ParentOccurrence As ComponentOccurrence
         Get
             Return ParentOcc
@@ -477,6 +493,7 @@ Public Class ComponentOccurrence
     End Sub
 
     Public Sub Delete()
+        For Each c In Constraints.List : c.Delete() : Next
         Owner.Occurrences.Remove(Me)
         Owner.Document.Dirty = True
     End Sub

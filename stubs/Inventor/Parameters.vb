@@ -145,6 +145,8 @@ Public Class Parameter
     Public Property Comment As String = ""
     Public ReadOnly Property ExpressionList As New ExpressionList
     Friend IsUser As Boolean
+    ''' <summary>Called after the value changes (a constraint's offset solves again).</summary>
+    Friend Changed As Action
     Private _expression As String
 
     Friend Sub New(owner As Parameters)
@@ -163,6 +165,7 @@ Public Class Parameter
     Friend Sub SetExpression(v As String)
         If Units <> "Text" AndAlso Units <> "Boolean" Then owner.Evaluate(v, Units)
         _expression = v
+        If Changed IsNot Nothing Then Changed()
     End Sub
 
     ''' <summary>The value in database units; text for Text, a Boolean for Boolean parameters.</summary>
@@ -181,6 +184,7 @@ Public Class Parameter
                 Case Else
                     _expression = (CDbl(v) / ExpressionReader.UnitFactor(Units)).ToString("0.######", CultureInfo.InvariantCulture) & " " & Units
             End Select
+            If Changed IsNot Nothing Then Changed()
         End Set
     End Property
 
