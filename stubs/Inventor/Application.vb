@@ -84,7 +84,12 @@ Public Class Application
     ''' <summary>Raised when the active document changes, so the window can show its ribbon.</summary>
     Public Event ActiveDocumentChanged()
 
+    ''' <summary>The documents in the order they were last made active.</summary>
+    Friend ReadOnly Activated As New List(Of Document)
+
     Friend Sub SetActive(doc As Document)
+        Activated.Remove(doc)
+        If doc IsNot Nothing Then Activated.Add(doc)
         ActiveDocument = doc
         RaiseEvent ActiveDocumentChanged()
     End Sub

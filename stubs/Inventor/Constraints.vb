@@ -1,8 +1,9 @@
 ' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): assembly constraints.
 ' Constraints are recorded with their entities and offsets. A mate or flush between parallel planes
 ' (faces, work planes) or between axes moves the second entity's occurrence (the first's when the
-' second cannot move) so that it holds; the stand-in translates and never rotates, so a mate whose
-' normals point the same way, or a flush whose normals are opposite, is inconsistent and left as is.
+' second cannot move, or when the first was placed later) so that it holds; the stand-in
+' translates and never rotates, so a mate whose normals point the same way, or a flush whose
+' normals are opposite, is inconsistent and left as is.
 '
 ' The assembly's part of the document format (see Documents.vb):
 '   "constraints": [ { "type": "mate" | "flush", "name": "配合:1", "offset": "0 mm",
@@ -147,8 +148,10 @@ Public Class AssemblyConstraint
         If Suppressed Then Return
         Dim a = Refs.Shape(EntityOne), b = Refs.Shape(EntityTwo)
         If a Is Nothing OrElse b Is Nothing Then Return
-        Dim mover = OccurrenceTwo, towards = 1.0
-        If mover Is Nothing OrElse mover.Grounded Then
+        Dim mover = OccurrenceTwo, towards = 1.0, one = OccurrenceOne
+        ' Of two free occurrences the one placed later moves: the older one is positioned already.
+        Dim occs = Owner.Owner.Occurrences.List
+        If mover Is Nothing OrElse mover.Grounded OrElse (one IsNot Nothing AndAlso Not one.Grounded AndAlso occs.IndexOf(one) > occs.IndexOf(mover)) Then
             mover = OccurrenceOne
             towards = -1.0
         End If

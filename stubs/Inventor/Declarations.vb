@@ -25,14 +25,6 @@ Partial Public Class AssemblyComponentDefinition
             Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
         End Set
     End Property
-    Public Property [Parent](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.Parent")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.Parent")
-        End Set
-    End Property
     Public Property [RepresentationsManager](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyComponentDefinition.RepresentationsManager")
@@ -47,30 +39,6 @@ Partial Public Class AssemblyConstraint
 End Class
 
 Partial Public Class AssemblyDocument
-    Public Property [AppearanceAssets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.AppearanceAssets")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.AppearanceAssets")
-        End Set
-    End Property
-    Public Property [Assets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.Assets")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.Assets")
-        End Set
-    End Property
-    Public Property [CreateHighlightSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.CreateHighlightSet")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.CreateHighlightSet")
-        End Set
-    End Property
     Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyDocument.GraphicsDataSetsCollection")
@@ -90,14 +58,6 @@ Partial Public Class AssemblyDocument
 End Class
 
 Partial Public Class Asset
-    Public Property [Item](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Asset.Item")
-        End Get
-        Set(v As Object)
-            Nope("Asset.Item")
-        End Set
-    End Property
 End Class
 
 Partial Public Class BOMRow
@@ -247,14 +207,6 @@ Partial Public Class ClientGraphicsCollection
 End Class
 
 Partial Public Class ColorAssetValue
-    Public Property [Value](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ColorAssetValue.Value")
-        End Get
-        Set(v As Object)
-            Nope("ColorAssetValue.Value")
-        End Set
-    End Property
 End Class
 
 Partial Public Class CommandManager
@@ -264,14 +216,6 @@ Partial Public Class CommandManager
 End Class
 
 Partial Public Class ComponentDefinition
-    Public Property [SurfaceBodies](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ComponentDefinition.SurfaceBodies")
-        End Get
-        Set(v As Object)
-            Nope("ComponentDefinition.SurfaceBodies")
-        End Set
-    End Property
 End Class
 
 Partial Public Class ComponentOccurrence
@@ -371,14 +315,6 @@ Partial Public Class Document
         End Get
         Set(v As Object)
             Nope("Document.ReferencedDocuments")
-        End Set
-    End Property
-    Public Property [activematerial](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.activematerial")
-        End Get
-        Set(v As Object)
-            Nope("Document.activematerial")
         End Set
     End Property
 End Class
@@ -645,22 +581,6 @@ Partial Public Class ExtrudeFeature
 End Class
 
 Partial Public Class Face
-    Public Property [InternalName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Face.InternalName")
-        End Get
-        Set(v As Object)
-            Nope("Face.InternalName")
-        End Set
-    End Property
-    Public Property [IsParamReversed](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Face.IsParamReversed")
-        End Get
-        Set(v As Object)
-            Nope("Face.IsParamReversed")
-        End Set
-    End Property
     Public Property [ThreadInfos](ParamArray a() As Object) As Object
         Get
             Return Nope("Face.ThreadInfos")
@@ -690,14 +610,6 @@ End Class
 
 Partial Public Class FlushConstraint
     Inherits AssemblyConstraint
-    Public Property [AttributeSets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("FlushConstraint.AttributeSets")
-        End Get
-        Set(v As Object)
-            Nope("FlushConstraint.AttributeSets")
-        End Set
-    End Property
 End Class
 
 Partial Public Class GeometryIntent
@@ -958,22 +870,6 @@ Partial Public Class PartComponentDefinition
 End Class
 
 Partial Public Class PartDocument
-    Public Property [ActiveMaterial](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.ActiveMaterial")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.ActiveMaterial")
-        End Set
-    End Property
-    Public Property [Assets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.Assets")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.Assets")
-        End Set
-    End Property
     Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
         Get
             Return Nope("PartDocument.GraphicsDataSetsCollection")
@@ -1302,14 +1198,6 @@ Partial Public Class Sheet
 End Class
 
 Partial Public Class SheetMetalComponentDefinition
-    Public Property [ActiveSheetMetalStyle](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
-        End Get
-        Set(v As Object)
-            Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
-        End Set
-    End Property
     Public Property [Features](ParamArray a() As Object) As Object
         Get
             Return Nope("SheetMetalComponentDefinition.Features")
@@ -1636,14 +1524,6 @@ Partial Public Class WorkAxis
 End Class
 
 Partial Public Class WorkPlanes
-    Public Property [AddByPlaneAndOffset](ParamArray a() As Object) As Object
-        Get
-            Return Nope("WorkPlanes.AddByPlaneAndOffset")
-        End Get
-        Set(v As Object)
-            Nope("WorkPlanes.AddByPlaneAndOffset")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeature

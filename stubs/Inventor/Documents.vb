@@ -196,7 +196,9 @@ Public Class Document
 
     Public Sub Close(Optional SkipSave As Boolean = False)
         App.Documents.Remove(Me)
-        If App.ActiveDocument Is Me Then App.SetActive(If(App.Documents.Count > 0, App.Documents.List.Last(), Nothing))
+        App.Activated.Remove(Me)
+        ' As Inventor does, the document that was active before this one becomes active again.
+        If App.ActiveDocument Is Me Then App.SetActive(If(App.Activated.LastOrDefault(), If(App.Documents.Count > 0, App.Documents.List.Last(), Nothing)))
     End Sub
 
     Public Sub Activate()

@@ -509,6 +509,8 @@ Public Class Face
 
     Public Property Appearance As Asset
         Get
+            ' An occurrence's own appearance overrides its part's.
+            If Occ IsNot Nothing AndAlso Occ.Appearance IsNot Nothing Then Return Occ.Appearance
             Dim f = N
             Dim body = If(f.HoleOf IsNot Nothing, f.HoleOf.Body, f.Box.Body)
             Dim name = If(f.Box IsNot Nothing AndAlso f.Box.AppearanceName IsNot Nothing, f.Box.AppearanceName, body.AppearanceName)
