@@ -165,7 +165,7 @@ Partial Module Util
 
     Public Function AddComponentConstraints(addPartPath As String, oFace As FaceProxy, oEdge As EdgeProxy, len As Double) As ComponentOccurrence
         Dim _Occurrence As ComponentOccurrence = oFace.ContainingOccurrence
-        Dim fileName As String = _Occurrence.Definition.Document.FullFileName.ToString.Replace(_Occurrence.Name.Split(":")(0) & "ipt", "TP_I.ipt")
+        Dim fileName As String = _Occurrence.Definition.Document.FullFileName.ToString.Replace(_Occurrence.Name.Split(":")(0) & ".ipt", "TP_I.ipt")
 
         CreateNewFilePath(fileName)
         ' File.Copy without overwrite throws if newFPath already exists.
