@@ -109,7 +109,7 @@ Partial Class PlaceBreak
         'btnOK
         '
         Me.btnOK.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
-        Me.btnOK.Location = New System.Drawing.Point(522, 165)
+        Me.btnOK.Location = New System.Drawing.Point(522, 200)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(141, 61)
         Me.btnOK.TabIndex = 8
@@ -119,7 +119,7 @@ Partial Class PlaceBreak
         'btnCancel
         '
         Me.btnCancel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
-        Me.btnCancel.Location = New System.Drawing.Point(692, 165)
+        Me.btnCancel.Location = New System.Drawing.Point(692, 200)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(141, 61)
         Me.btnCancel.TabIndex = 9
@@ -130,7 +130,7 @@ Partial Class PlaceBreak
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(192.0!, 192.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(863, 261)
+        Me.ClientSize = New System.Drawing.Size(863, 291)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.tbOffset)

@@ -129,7 +129,7 @@ Partial Class PlaceMX
         'btnOK
         '
         Me.btnOK.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
-        Me.btnOK.Location = New System.Drawing.Point(522, 265)
+        Me.btnOK.Location = New System.Drawing.Point(522, 300)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(141, 61)
         Me.btnOK.TabIndex = 10
@@ -139,7 +139,7 @@ Partial Class PlaceMX
         'btnCancel
         '
         Me.btnCancel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
-        Me.btnCancel.Location = New System.Drawing.Point(692, 265)
+        Me.btnCancel.Location = New System.Drawing.Point(692, 300)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(141, 61)
         Me.btnCancel.TabIndex = 11
@@ -150,7 +150,7 @@ Partial Class PlaceMX
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(192.0!, 192.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(863, 361)
+        Me.ClientSize = New System.Drawing.Size(863, 391)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.tbOffsetEnd)
