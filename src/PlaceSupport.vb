@@ -39,6 +39,45 @@ Public Class PlaceSupport
         ' The style file must list at least one name without "N排", or index 0 does not exist here.
         cbxMxjType.SelectedIndex = 0
         cbxNpType.SelectedIndex = 0
+        oHL = g_inventorApplication.ActiveDocument.CreateHighlightSet
+        oBlue = g_inventorApplication.TransientObjects.CreateColor(141, 190, 66, 1)
+        oHL1 = g_inventorApplication.ActiveDocument.CreateHighlightSet
+        oGreen = g_inventorApplication.TransientObjects.CreateColor(222, 194, 191, 1)
+        oInteraction = g_inventorApplication.CommandManager.CreateInteractionEvents
+        oSelect = oInteraction.SelectEvents
+        oSelect.SingleSelectEnabled = True
+        oInteraction.Start()
+    End Sub
+
+    Private Sub btnTpFace_Click(sender As Object, e As EventArgs) Handles btnTpFace.Click
+        btnTpFace.FlatStyle = FlatStyle.Flat
+        btnTpFace.BackgroundImage = My.Resources.Selection1
+        btnReference.FlatStyle = FlatStyle.Standard
+        btnReference.BackgroundImage = My.Resources.Selection1
+        oHL.Clear()
+        faceTP = Nothing
+        oHL1.Clear()
+        edgeTP = Nothing
+        EnableSelection()
+        oInteraction.StatusBarText = "请选择铜排面..."
+        stateTpFace = 1
+        stateReference = 0
+        oSelect.ClearSelectionFilter()
+        oSelect.AddSelectionFilter(SelectionFilterEnum.kPartFacePlanarFilter)
+    End Sub
+
+    Private Sub btnReference_Click(sender As Object, e As EventArgs) Handles btnReference.Click
+        btnReference.FlatStyle = FlatStyle.Flat
+        btnReference.BackgroundImage = My.Resources.Selection1
+        oHL1.Clear()
+        edgeTP = Nothing
+        btnTpFace.FlatStyle = FlatStyle.Standard
+        EnableSelection()
+        oInteraction.StatusBarText = "请选择铜排宽度方向的边..."
+        stateReference = 1
+        stateTpFace = 0
+        oSelect.ClearSelectionFilter()
+        oSelect.AddSelectionFilter(SelectionFilterEnum.kPartEdgeLinearFilter)
     End Sub
 
     Private Sub cbxSupportPart_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxSupportPart.SelectedIndexChanged
@@ -164,7 +203,22 @@ Public Class PlaceSupport
             End If
             Call PlaceMXJ(oAsmDoc.ComponentDefinition, mxjPathLoc, npPathLoc, constraintValue)
         Else '铜排线夹
-
+            Dim oAsmDoc As AssemblyDocument = g_inventorApplication.ActiveDocument
+            Dim AsmDir As DirectoryInfo = New DirectoryInfo(oAsmDoc.FullFileName)
+            Dim mxjPath As String = WholePath & cbxMxjType.SelectedItem.ToString & ".ipt"
+            Dim mxjPathLoc As String = AsmDir.Parent.FullName & "\" & cbxMxjType.SelectedItem.ToString & ".ipt"
+            If System.IO.File.Exists(mxjPathLoc) = False Then
+                System.IO.File.Copy(mxjPath, mxjPathLoc)
+            End If
+            ' The clamp sits on the picked bar face and stands 距离 (mm) from the face on the other
+            ' side of the reference edge.
+            Dim oOcc As ComponentOccurrence = AddComponentPos(mxjPathLoc, 0, g_inventorApplication.TransientGeometry.CreatePoint(0, 0, 0))
+            AddConstraint(faceTP, GetObjForConstraint(oOcc, "WP_Bottom", "工作面"), "Flush", 0)
+            Dim sideFace As Face = Nothing
+            For Each oFace As Face In edgeTP.Faces
+                If Not oFace.Equals(faceTP) Then sideFace = oFace
+            Next
+            AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Left_Right", "工作面"), "Flush", tbOffset.Text / 10)
         End If
 
         ' Everything placed since StartTransaction undoes as one step.
@@ -174,7 +228,18 @@ Public Class PlaceSupport
     End Sub
 
     Private Sub PlaceSupport_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
-
+        oHL.Clear()
+        oHL1.Clear()
+        faceTP = Nothing
+        edgeTP = Nothing
+        If (oInteraction IsNot Nothing) Then
+            oSelect.ResetSelections()
+            oSelect.ClearSelectionFilter()
+            oSelect.Enabled = False
+            oInteraction.Stop()
+            oSelect = Nothing
+            oInteraction = Nothing
+        End If
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
