@@ -671,7 +671,8 @@ Public Class StandardAddInServer
     ''' </summary>
     Private Sub ALLPara_OnExecute(Context As NameValueMap) Handles ALLPara_Button.OnExecute
         If g_inventorApplication.ActiveDocument.DocumentType = DocumentTypeEnum.kAssemblyDocumentObject Then
-            frmALLPara = New ALLPara
+            frmALLPara = New AutoDesign
+            frmALLPara.oAsDOc = g_inventorApplication.ActiveDocument
             frmALLPara.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
         End If
     End Sub
