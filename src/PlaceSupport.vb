@@ -210,15 +210,15 @@ Public Class PlaceSupport
             If System.IO.File.Exists(mxjPathLoc) = False Then
                 System.IO.File.Copy(mxjPath, mxjPathLoc)
             End If
-            ' The clamp sits on the picked bar face and stands 距离 (mm) from the face on the other
-            ' side of the reference edge.
+            ' The clamp sits on the picked bar face, 距离 (mm) in from the face on the other side of
+            ' the reference edge; that face's normal points out of the bar, hence the negative offset.
             Dim oOcc As ComponentOccurrence = AddComponentPos(mxjPathLoc, 0, g_inventorApplication.TransientGeometry.CreatePoint(0, 0, 0))
             AddConstraint(faceTP, GetObjForConstraint(oOcc, "WP_Bottom", "工作面"), "Flush", 0)
             Dim sideFace As Face = Nothing
             For Each oFace As Face In edgeTP.Faces
                 If Not oFace.Equals(faceTP) Then sideFace = oFace
             Next
-            AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Left_Right", "工作面"), "Flush", tbOffset.Text / 10)
+            AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Left_Right", "工作面"), "Flush", -tbOffset.Text / 10)
         End If
 
         ' Everything placed since StartTransaction undoes as one step.

@@ -75,6 +75,7 @@ Public Enum GeneralDimensionTypeEnum
 End Enum
 
 Public Enum HealthStatusEnum
+    kUpToDateHealth = 0
     kInconsistentHealth = 1
 End Enum
 
