@@ -25,6 +25,14 @@ Partial Public Class AssemblyComponentDefinition
             Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
         End Set
     End Property
+    Public Property [Constraints](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyComponentDefinition.Constraints")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyComponentDefinition.Constraints")
+        End Set
+    End Property
     Public Property [Parent](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyComponentDefinition.Parent")
@@ -44,12 +52,26 @@ Partial Public Class AssemblyComponentDefinition
 End Class
 
 Partial Public Class AssemblyConstraint
+    Public Function [ConvertToFlushConstraint](ParamArray a() As Object) As Object
+        Return Nope("AssemblyConstraint.ConvertToFlushConstraint")
+    End Function
+    Public Function [ConvertToMateConstraint](ParamArray a() As Object) As Object
+        Return Nope("AssemblyConstraint.ConvertToMateConstraint")
+    End Function
     Public Property [EntityOne](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyConstraint.EntityOne")
         End Get
         Set(v As Object)
             Nope("AssemblyConstraint.EntityOne")
+        End Set
+    End Property
+    Public Property [HealthStatus](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyConstraint.HealthStatus")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyConstraint.HealthStatus")
         End Set
     End Property
     Public Property [Offset](ParamArray a() As Object) As Object
@@ -77,6 +99,14 @@ Partial Public Class AssemblyDocument
         End Get
         Set(v As Object)
             Nope("AssemblyDocument.Assets")
+        End Set
+    End Property
+    Public Property [CreateHighlightSet](ParamArray a() As Object) As Object
+        Get
+            Return Nope("AssemblyDocument.CreateHighlightSet")
+        End Get
+        Set(v As Object)
+            Nope("AssemblyDocument.CreateHighlightSet")
         End Set
     End Property
     Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
@@ -822,6 +852,20 @@ Partial Public Class GraphicsNode
 End Class
 
 Partial Public Class HighlightSet
+    Public Function [AddItem](ParamArray a() As Object) As Object
+        Return Nope("HighlightSet.AddItem")
+    End Function
+    Public Function [Clear](ParamArray a() As Object) As Object
+        Return Nope("HighlightSet.Clear")
+    End Function
+    Public Property [Color](ParamArray a() As Object) As Object
+        Get
+            Return Nope("HighlightSet.Color")
+        End Get
+        Set(v As Object)
+            Nope("HighlightSet.Color")
+        End Set
+    End Property
 End Class
 
 Partial Public Class InterferenceResults

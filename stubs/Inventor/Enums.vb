@@ -75,7 +75,6 @@ Public Enum GeneralDimensionTypeEnum
 End Enum
 
 Public Enum HealthStatusEnum
-    kUpToDateHealth = 0
     kInconsistentHealth = 1
 End Enum
 
