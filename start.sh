@@ -17,12 +17,14 @@ if [ -e stubs/erp/start ]; then bash stubs/erp/start; fi
 lay() {
   (cd "$1" && find . -type f) | while IFS= read -r f; do
     f=${f#./}
-    cp "$1/$f" "work/$2${f//\//\\}"
+    cp "$1/$f" "work/run/$2${f//\//\\}"
   done
 }
 
+# The host runs in work/run: a folder the code takes from DirectoryInfo(...).Parent is the full
+# path of work/run, so the files it writes there ("<that path>\name") land in work/.
 rm -rf work
-mkdir work
+mkdir -p work/run
 if [ -d files ]; then
   lay files 'D:\BELRIZO-File\Inventor\files\'
   lay files 'D:\BELRIZO-File\Inventor\Files\'
@@ -34,5 +36,5 @@ if [ -n "$doc" ]; then
   args=("D:\\Work\\$(basename "$doc")")
 fi
 
-cd work
-exec mono ../$exe "${args[@]}"
+cd work/run
+exec mono ../../$exe "${args[@]}"

@@ -20,8 +20,11 @@ Public Class TestHost
         Do Until File.Exists(Path.Combine(root, "tests", "DALVEVIO.Tests.vbproj"))
             root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
         Loop
-        Dim work As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
-        If Directory.Exists(work) Then Directory.Delete(work, True)
+        ' The documents sit in work/run: a folder the code takes from DirectoryInfo(...).Parent is
+        ' the full path of work/run, so the files it writes there land in work/, removed here too.
+        Dim top As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
+        If Directory.Exists(top) Then Directory.Delete(top, True)
+        Dim work As String = Path.Combine(top, "run")
         Directory.CreateDirectory(work)
         Lay(Path.Combine(root, "files"), "D:\BELRIZO-File\Inventor\files\", work)
         Lay(Path.Combine(root, "files"), "D:\BELRIZO-File\Inventor\Files\", work)
