@@ -320,9 +320,9 @@ Partial Module Util
         Dim tpCol As ObjectCollection = g_inventorApplication.TransientObjects.CreateObjectCollection
         For Each oComp As ComponentOccurrence In oDoc.ComponentDefinition.Occurrences
             Try
-                ' Reference parts are skipped. An occurrence that throws here is silently left out
-                ' of the rename.
-                If oComp.BOMStructure <> BOMStructureEnum.kReferenceBOMStructure Then
+                ' Reference parts are skipped, and a part placed more than once is taken once. An
+                ' occurrence that throws here is silently left out of the rename.
+                If oComp.BOMStructure <> BOMStructureEnum.kReferenceBOMStructure AndAlso Not tpCol.Cast(Of Object).Contains(oComp.Definition.Document) Then
                     '判断是否为铜排组件（即自制件）
                     tpCol.Add(oComp.Definition.Document)
                 End If
