@@ -11,6 +11,8 @@ Friend Class MainWindow
     Private ReadOnly ribbon As New TabControl With {.Dock = DockStyle.Top, .Height = 110}
     Private ReadOnly tree As New TreeView With {.Dock = DockStyle.Fill}
     Private ReadOnly status As New Label With {.Dock = DockStyle.Bottom, .Height = 20}
+    Private ReadOnly watch As New Timer With {.Interval = 1000}
+    Private shown As String
 
     Friend Sub New(app As Application)
         Me.app = app
@@ -24,7 +26,33 @@ Friend Class MainWindow
         AddHandler Activated, AddressOf Refresh
         AddHandler Load, AddressOf Refresh
         AddHandler tree.NodeMouseClick, AddressOf NodeClicked
+        ' A job changes the model without telling the window: the tree follows once a second.
+        AddHandler watch.Tick, Sub()
+                                   Try
+                                       If Outline() <> shown Then FillTree()
+                                   Catch ex As Exception
+                                       status.Text = ex.Message
+                                   End Try
+                               End Sub
+        watch.Start()
     End Sub
+
+    ''' <summary>What the tree shows, in short: occurrences with their places, bodies with their faces.</summary>
+    Private Function Outline() As String
+        Dim doc = TryCast(app.ActiveDocument, Document)
+        If doc Is Nothing Then Return ""
+        Dim s As New Text.StringBuilder(doc.FullFileName)
+        If TypeOf doc Is AssemblyDocument Then
+            For Each occ As ComponentOccurrence In CType(doc, AssemblyDocument).ComponentDefinition.Occurrences
+                s.Append(occ.Name).Append(occ.Suppressed).Append(occ.Transformation.Translation.ToString())
+            Next
+        ElseIf TypeOf doc Is PartDocument Then
+            For Each body As SurfaceBody In CType(doc, PartDocument).ComponentDefinition.SurfaceBodies
+                s.Append(body.Name).Append(body.Faces.Count).Append(body.RangeBox.MaxPoint.ToString())
+            Next
+        End If
+        Return s.ToString()
+    End Function
 
     ''' <summary>The ribbon that Inventor shows for the active document.</summary>
     Friend Function ActiveRibbon() As Ribbon
@@ -70,6 +98,7 @@ Friend Class MainWindow
     End Sub
 
     Private Sub FillTree()
+        shown = Outline()
         tree.Nodes.Clear()
         Dim doc = app.ActiveDocument
         If doc Is Nothing Then Return
