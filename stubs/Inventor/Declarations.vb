@@ -63,14 +63,6 @@ Partial Public Class AssemblyDocument
             Nope("AssemblyDocument.Assets")
         End Set
     End Property
-    Public Property [CreateHighlightSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.CreateHighlightSet")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.CreateHighlightSet")
-        End Set
-    End Property
     Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyDocument.GraphicsDataSetsCollection")
@@ -264,14 +256,6 @@ Partial Public Class CommandManager
 End Class
 
 Partial Public Class ComponentDefinition
-    Public Property [SurfaceBodies](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ComponentDefinition.SurfaceBodies")
-        End Get
-        Set(v As Object)
-            Nope("ComponentDefinition.SurfaceBodies")
-        End Set
-    End Property
 End Class
 
 Partial Public Class ComponentOccurrence

@@ -155,6 +155,13 @@ Public Class ComponentDefinition
         End Get
     End Property
 
+    ''' <summary>A part's bodies, or an assembly's bodies through its occurrences.</summary>
+    Public Overridable ReadOnly Property SurfaceBodies As SurfaceBodies
+        Get
+            Return New SurfaceBodies(Nothing)
+        End Get
+    End Property
+
     Friend Overridable Sub ReadJson(j As JObject)
         Parameters.ReadJson(TryCast(j("parameters"), JArray))
         If j("workPlanes") IsNot Nothing Then
@@ -194,11 +201,17 @@ End Class
 Public Class PartComponentDefinition
     Inherits ComponentDefinition
 
-    Public ReadOnly Property SurfaceBodies As SurfaceBodies
+    Private ReadOnly _surfaceBodies As SurfaceBodies
+
+    Public Overrides ReadOnly Property SurfaceBodies As SurfaceBodies
+        Get
+            Return _surfaceBodies
+        End Get
+    End Property
 
     Friend Sub New(doc As Document)
         MyBase.New(doc)
-        SurfaceBodies = New SurfaceBodies(Me)
+        _surfaceBodies = New SurfaceBodies(Me)
     End Sub
 
     Friend Overrides Sub ReadJson(j As JObject)
@@ -252,7 +265,7 @@ Public Class AssemblyComponentDefinition
     End Sub
 
     ''' <summary>The bodies of all its leaf occurrences, as proxies in this assembly's space.</summary>
-    Public ReadOnly Property SurfaceBodies As SurfaceBodies
+    Public Overrides ReadOnly Property SurfaceBodies As SurfaceBodies
         Get
             Dim s As New SurfaceBodies(Nothing)
             For Each o As ComponentOccurrence In Occurrences
@@ -354,7 +367,6 @@ Public Class ComponentOccurrence
     Public Property Grounded As Boolean
     Public Property Visible As Boolean = True
     Public Property BOMStructure As BOMStructureEnum = BOMStructureEnum.kDefaultBOMStructure
-    Public Property Appearance As Asset
     Public ReadOnly Property AttributeSets As New AttributeSets
     Private _doc As Document
     Private _transformation As New Matrix
@@ -376,6 +388,22 @@ Public Class ComponentOccurrence
             Return CallByName(_doc, "ComponentDefinition", CallType.Get)
         End Get
     End Property
+
+    ''' <summary>Its own appearance when it has one, else its part's (the first body's), else 默认.</summary>
+    Public Property Appearance As Asset
+        Get
+            If _appearance IsNot Nothing Then Return _appearance
+            Dim p = TryCast(_doc, PartDocument)
+            If p IsNot Nothing AndAlso p.ComponentDefinition.SurfaceBodies.Count > 0 AndAlso p.ComponentDefinition.SurfaceBodies(1).AppearanceName IsNot Nothing Then
+                Return New Asset(p.ComponentDefinition.SurfaceBodies(1).AppearanceName)
+            End If
+            Return New Asset("默认")
+        End Get
+        Set(v As Asset)
+            _appearance = v
+        End Set
+    End Property
+    Private _appearance As Asset
 
     Public ReadOnly Property DefinitionDocumentType As DocumentTypeEnum
         Get
@@ -434,7 +462,7 @@ Public Class ComponentOccurrence
             Dim l As New List(Of ComponentOccurrence)
             If TypeOf _doc Is AssemblyDocument Then
                 For Each s In CType(_doc, AssemblyDocument).ComponentDefinition.Occurrences.List
-                    Dim p As New ComponentOccurrence(s.Owner, s.ReferencedDocument) With {.Name = s.Name, .ParentOcc = Me, .Suppressed = s.Suppressed, .Appearance = s.Appearance}
+                    Dim p As New ComponentOccurrence(s.Owner, s.ReferencedDocument) With {.Name = s.Name, .ParentOcc = Me, .Suppressed = s.Suppressed, .Appearance = s._appearance}
                     p._transformation = s._transformation
                     p.native = s
                     l.Add(p)
@@ -553,7 +581,7 @@ Public Class ComponentOccurrence
             Case BOMStructureEnum.kNormalBOMStructure : o("bom") = "normal"
             Case BOMStructureEnum.kPhantomBOMStructure : o("bom") = "phantom"
         End Select
-        If Appearance IsNot Nothing Then o("appearance") = Appearance.DisplayName
+        If _appearance IsNot Nothing Then o("appearance") = _appearance.DisplayName
         o("attributes") = AttributeSets.WriteJson()
         Return o
     End Function
