@@ -17,14 +17,6 @@ Partial Public Class AssemblyComponentDefinition
             Nope("AssemblyComponentDefinition.BOM")
         End Set
     End Property
-    Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
-        End Set
-    End Property
     Public Property [Parent](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyComponentDefinition.Parent")
@@ -61,14 +53,6 @@ Partial Public Class AssemblyDocument
         End Get
         Set(v As Object)
             Nope("AssemblyDocument.Assets")
-        End Set
-    End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.GraphicsDataSetsCollection")
         End Set
     End Property
     Public Property [LevelOfDetailName](ParamArray a() As Object) As Object
@@ -208,36 +192,6 @@ Partial Public Class Centermark
     End Function
 End Class
 
-Partial Public Class ClientGraphics
-    Inherits InvList(Of GraphicsNode)
-    Public Property [AddNode](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ClientGraphics.AddNode")
-        End Get
-        Set(v As Object)
-            Nope("ClientGraphics.AddNode")
-        End Set
-    End Property
-    Public Property [Count](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ClientGraphics.Count")
-        End Get
-        Set(v As Object)
-            Nope("ClientGraphics.Count")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("ClientGraphics.Delete")
-    End Function
-End Class
-
-Partial Public Class ClientGraphicsCollection
-    Inherits InvList(Of ClientGraphics)
-    Public Function [Add](ParamArray a() As Object) As Object
-        Return Nope("ClientGraphicsCollection.Add")
-    End Function
-End Class
-
 Partial Public Class ColorAssetValue
     Public Property [Value](ParamArray a() As Object) As Object
         Get
@@ -265,25 +219,6 @@ Partial Public Class ComponentOccurrence
         End Get
         Set(v As Object)
             Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
-        End Set
-    End Property
-End Class
-
-Partial Public Class CurveGraphics
-    Public Property [LineScale](ParamArray a() As Object) As Object
-        Get
-            Return Nope("CurveGraphics.LineScale")
-        End Get
-        Set(v As Object)
-            Nope("CurveGraphics.LineScale")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("CurveGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("CurveGraphics.LineWeight")
         End Set
     End Property
 End Class
@@ -695,100 +630,6 @@ Partial Public Class GeometryIntent
     End Property
 End Class
 
-Partial Public Class GraphicsColorSet
-    Public Function [Add](ParamArray a() As Object) As Object
-        Return Nope("GraphicsColorSet.Add")
-    End Function
-End Class
-
-Partial Public Class GraphicsCoordinateSet
-    Public Function [PutCoordinates](ParamArray a() As Object) As Object
-        Return Nope("GraphicsCoordinateSet.PutCoordinates")
-    End Function
-End Class
-
-Partial Public Class GraphicsDataSets
-    Public Property [CreateColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsDataSets.CreateColorSet")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsDataSets.CreateColorSet")
-        End Set
-    End Property
-    Public Property [CreateCoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsDataSets.CreateCoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsDataSets.CreateCoordinateSet")
-        End Set
-    End Property
-End Class
-
-Partial Public Class GraphicsNode
-    Inherits InvList(Of Object)
-    Public Property [AddLineGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddLineGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddLineGraphics")
-        End Set
-    End Property
-    Public Property [AddLineStripGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddLineStripGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddLineStripGraphics")
-        End Set
-    End Property
-    Public Property [AddTextGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddTextGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddTextGraphics")
-        End Set
-    End Property
-    Public Property [Count](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Count")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Count")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("GraphicsNode.Delete")
-    End Function
-    Public Property [DisplayName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.DisplayName")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.DisplayName")
-        End Set
-    End Property
-    Public Property [Item](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Item")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Item")
-        End Set
-    End Property
-    Public Property [Selectable](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Selectable")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Selectable")
-        End Set
-    End Property
-End Class
-
 Partial Public Class HighlightSet
 End Class
 
@@ -801,96 +642,10 @@ Partial Public Class LevelOfDetailRepresentation
     End Function
 End Class
 
-Partial Public Class LineGraphics
-    Public Property [BurnThrough](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.BurnThrough")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.BurnThrough")
-        End Set
-    End Property
-    Public Property [ColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.ColorSet")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.ColorSet")
-        End Set
-    End Property
-    Public Property [CoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.CoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.CoordinateSet")
-        End Set
-    End Property
-    Public Property [LineScale](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.LineScale")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.LineScale")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.LineWeight")
-        End Set
-    End Property
-End Class
-
-Partial Public Class LineStripGraphics
-    Public Property [BurnThrough](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.BurnThrough")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.BurnThrough")
-        End Set
-    End Property
-    Public Property [ColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.ColorSet")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.ColorSet")
-        End Set
-    End Property
-    Public Property [CoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.CoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.CoordinateSet")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.LineWeight")
-        End Set
-    End Property
-End Class
-
 Partial Public Class MaterialAsset
 End Class
 
 Partial Public Class PartComponentDefinition
-    Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.ClientGraphicsCollection")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.ClientGraphicsCollection")
-        End Set
-    End Property
     Public Property [Features](ParamArray a() As Object) As Object
         Get
             Return Nope("PartComponentDefinition.Features")
@@ -956,14 +711,6 @@ Partial Public Class PartDocument
         End Get
         Set(v As Object)
             Nope("PartDocument.Assets")
-        End Set
-    End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.GraphicsDataSetsCollection")
         End Set
     End Property
 End Class
@@ -1267,14 +1014,6 @@ Partial Public Class Sheet
             Nope("Sheet.DrawingViews")
         End Set
     End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.GraphicsDataSetsCollection")
-        End Set
-    End Property
     Public Property [PartsLists](ParamArray a() As Object) As Object
         Get
             Return Nope("Sheet.PartsLists")
@@ -1509,76 +1248,6 @@ Partial Public Class SplitFeature
         End Get
         Set(v As Object)
             Nope("SplitFeature.SurfaceBodies")
-        End Set
-    End Property
-End Class
-
-Partial Public Class TextGraphics
-    Public Property [Anchor](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Anchor")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Anchor")
-        End Set
-    End Property
-    Public Property [Bold](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Bold")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Bold")
-        End Set
-    End Property
-    Public Property [Font](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Font")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Font")
-        End Set
-    End Property
-    Public Property [FontSize](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.FontSize")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.FontSize")
-        End Set
-    End Property
-    Public Property [HorizontalAlignment](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.HorizontalAlignment")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.HorizontalAlignment")
-        End Set
-    End Property
-    Public Property [Italic](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Italic")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Italic")
-        End Set
-    End Property
-    Public Function [PutTextColor](ParamArray a() As Object) As Object
-        Return Nope("TextGraphics.PutTextColor")
-    End Function
-    Public Property [Text](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Text")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Text")
-        End Set
-    End Property
-    Public Property [VerticalAlignment](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.VerticalAlignment")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.VerticalAlignment")
         End Set
     End Property
 End Class

@@ -490,6 +490,7 @@ Public Class HighlightSet
     Public Property Color As Color
 
     Public Sub AddItem(Item As Object)
+        If Item Is Nothing Then Throw New ArgumentException("The parameter is incorrect: no item")
         Add(Item)
     End Sub
 
