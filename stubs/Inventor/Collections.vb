@@ -41,7 +41,7 @@ Public Class InvList(Of T)
         End Get
     End Property
 
-    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+    Public Overridable Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
         Return List.ToArray().GetEnumerator()
     End Function
 End Class

@@ -33,14 +33,6 @@ Partial Public Class AssemblyComponentDefinition
             Nope("AssemblyComponentDefinition.Parent")
         End Set
     End Property
-    Public Property [RepresentationsManager](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.RepresentationsManager")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.RepresentationsManager")
-        End Set
-    End Property
 End Class
 
 Partial Public Class AssemblyConstraint
@@ -77,14 +69,6 @@ Partial Public Class AssemblyDocument
         End Get
         Set(v As Object)
             Nope("AssemblyDocument.GraphicsDataSetsCollection")
-        End Set
-    End Property
-    Public Property [LevelOfDetailName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.LevelOfDetailName")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.LevelOfDetailName")
         End Set
     End Property
 End Class
@@ -275,14 +259,6 @@ Partial Public Class ComponentDefinition
 End Class
 
 Partial Public Class ComponentOccurrence
-    Public Property [ReferencedDocumentDescriptor](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
-        End Get
-        Set(v As Object)
-            Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
-        End Set
-    End Property
 End Class
 
 Partial Public Class CurveGraphics
@@ -357,22 +333,6 @@ Partial Public Class DerivedPartEntity
 End Class
 
 Partial Public Class Document
-    Public Property [ReferencedDocumentDescriptors](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.ReferencedDocumentDescriptors")
-        End Get
-        Set(v As Object)
-            Nope("Document.ReferencedDocumentDescriptors")
-        End Set
-    End Property
-    Public Property [ReferencedDocuments](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.ReferencedDocuments")
-        End Get
-        Set(v As Object)
-            Nope("Document.ReferencedDocuments")
-        End Set
-    End Property
     Public Property [activematerial](ParamArray a() As Object) As Object
         Get
             Return Nope("Document.activematerial")
@@ -501,9 +461,6 @@ Partial Public Class DrawingDocument
             Nope("DrawingDocument.ReferencedDocuments")
         End Set
     End Property
-    Public Function [SaveAsInventorDWG](ParamArray a() As Object) As Object
-        Return Nope("DrawingDocument.SaveAsInventorDWG")
-    End Function
     Public Property [SheetFormats](ParamArray a() As Object) As Object
         Get
             Return Nope("DrawingDocument.SheetFormats")
@@ -812,9 +769,6 @@ Partial Public Class InterferenceResults
 End Class
 
 Partial Public Class LevelOfDetailRepresentation
-    Public Function [Activate](ParamArray a() As Object) As Object
-        Return Nope("LevelOfDetailRepresentation.Activate")
-    End Function
 End Class
 
 Partial Public Class LineGraphics
@@ -1216,22 +1170,6 @@ Partial Public Class RectangularPatternFeatureDefinition
 End Class
 
 Partial Public Class RepresentationsManager
-    Public Property [ActiveLevelOfDetailRepresentation](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RepresentationsManager.ActiveLevelOfDetailRepresentation")
-        End Get
-        Set(v As Object)
-            Nope("RepresentationsManager.ActiveLevelOfDetailRepresentation")
-        End Set
-    End Property
-    Public Property [LevelOfDetailRepresentations](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RepresentationsManager.LevelOfDetailRepresentations")
-        End Get
-        Set(v As Object)
-            Nope("RepresentationsManager.LevelOfDetailRepresentations")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Sheet

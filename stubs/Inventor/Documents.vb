@@ -15,7 +15,7 @@
 '        units: mm, cm, m, deg, ul, Text ("expression": "\"A\""), Boolean ("True"/"False");
 '        an expression may name other parameters ("Length - 10 mm")
 '   "attributes": { "<set name>": { "<attribute>": value, ... } }
-'   "levelsOfDetail": ["主要", ...]
+'   "levelsOfDetail": ["主要", ...]         the first listed is the active one (Parametric.vb)
 '   then the model (Model.vb): "workPlanes", "workAxes", "workPoints", "bodies", "occurrences",
 '   "constraints", "sketches", "features"; and for drawings (Drawing.vb) "sheets".
 ' }
@@ -346,7 +346,7 @@ Public Class PropertySet
     Default Public Overrides ReadOnly Property Item(index As Object) As [Property]
         Get
             If TypeOf index Is String AndAlso Not List.Exists(Function(p) p.Name = CStr(index)) AndAlso IsStandardName(CStr(index)) Then
-                Return Add("", CStr(index))
+                Return Add(If(CStr(index) = "Parameterized Template", CObj(False), ""), CStr(index))
             End If
             Return MyBase.Item(index)
         End Get

@@ -92,18 +92,6 @@ Public Class AssemblyDocument
         ComponentDefinition.Constraints.SolveAll()
     End Sub
 
-    ''' <summary>The documents its occurrences reference, each once.</summary>
-    Public ReadOnly Property ReferencedDocuments As DocumentsEnumerator
-        Get
-            Dim l As New List(Of Document)
-            For Each o As ComponentOccurrence In ComponentDefinition.Occurrences
-                Dim d = o.ReferencedDocument
-                If Not l.Contains(d) Then l.Add(d)
-            Next
-            Return New DocumentsEnumerator(l)
-        End Get
-    End Property
-
     Public ReadOnly Property AllReferencedDocuments As DocumentsEnumerator
         Get
             Dim l As New List(Of Document)

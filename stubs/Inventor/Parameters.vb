@@ -78,6 +78,10 @@ Public Class UserParameters
         End Get
     End Property
 
+    Public Overrides Function GetEnumerator() As Collections.IEnumerator
+        Return all.List.FindAll(Function(p) p.IsUser).ToArray().GetEnumerator()
+    End Function
+
     Public Function AddByExpression(Name As String, Expression As String, Units As Object) As Parameter
         Return all.AddNew(Name, Expression, UnitsName(Units), True)
     End Function
