@@ -16,7 +16,7 @@ Public Class PlaceBreakTests
     <Fact>
     Public Sub A_straight_bar_breaks_into_30_cm_a_gap_of_half_a_cm_and_a_new_piece_of_69_5_cm()
         Ui.Run(Sub()
-                   Using host As New TestHost("bars/Break.iam")
+                   Using host As New TestHost("tp/Break.iam")
                        Dim bar As ComponentOccurrence = Occ(host, "Bar100:1")
                        ' Its top face, near its start.
                        Break(host, Face(bar, 0), 5, 2, 1, "300", "5")
@@ -42,7 +42,7 @@ Public Class PlaceBreakTests
     <Fact>
     Public Sub A_face_of_a_part_that_is_not_a_busbar_breaks_nothing()
         Ui.Run(Sub()
-                   Using host As New TestHost("bars/Break.iam")
+                   Using host As New TestHost("tp/Break.iam")
                        Break(host, Face(Occ(host, "Clamp:1"), 5), 15, -1, 0, "300", "5")
 
                        Assert.Equal({"基于您的选择，打断铜排可能存在问题，请检查后确认是否重新打断!"}, host.Dialogs.Messages)

@@ -14,7 +14,7 @@ Public Class PlaceTPTests
     <Fact>
     Public Sub A_straight_bar_between_two_clamps_is_placed_constrained_tagged_and_coloured()
         Ui.Run(Sub()
-                   Using host As New TestHost("bars/Bars.iam")
+                   Using host As New TestHost("tp/Bars.iam")
                        Dim a As ComponentOccurrence = Occ(host, "Clamp:1")
                        Dim b As ComponentOccurrence = Occ(host, "Clamp:2")
                        Dim f As DALVEVIO.PlaceTP = Open(host, "铜排-I")
@@ -46,7 +46,7 @@ Public Class PlaceTPTests
     <Fact>
     Public Sub OK_without_a_start_face_shows_the_message_and_places_nothing()
         Ui.Run(Sub()
-                   Using host As New TestHost("bars/Bars.iam")
+                   Using host As New TestHost("tp/Bars.iam")
                        Dim f As DALVEVIO.PlaceTP = Open(host, "铜排-I")
                        Pick(host, f, "btnEndFace", Face(Occ(host, "Clamp:2"), 2), 5, 80, -5)
                        Press(f, "btnOK")
@@ -66,7 +66,7 @@ Public Class PlaceTPTests
     <Fact>
     Public Sub Type_1_offsets_follow_the_middle_face()
         Ui.Run(Sub()
-                   Using host As New TestHost("bars/Bars.iam")
+                   Using host As New TestHost("tp/Bars.iam")
                        Dim a As ComponentOccurrence = Occ(host, "Clamp:1")
                        Dim b As ComponentOccurrence = Occ(host, "Clamp:2")
                        For Each c In {New With {.Mid = 3, .Y = 0.0, .Length = 77.0}, New With {.Mid = 2, .Y = -2.0, .Length = 81.0}}

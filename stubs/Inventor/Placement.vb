@@ -22,7 +22,7 @@ Partial Public Class Document
                     Next
                 ElseIf TypeOf Me Is AssemblyDocument Then
                     For Each o In CType(Me, AssemblyDocument).ComponentDefinition.Occurrences.List
-                        If o.Appearance IsNot Nothing Then names.Add(o.Appearance.DisplayName)
+                        If o._appearance IsNot Nothing Then names.Add(o._appearance.DisplayName)
                     Next
                 End If
                 For Each n In names.Distinct()
@@ -239,16 +239,6 @@ Partial Public Class ModelEntity
                 Case TypeOf Me Is WorkAxis : Return If(proxy, ObjectTypeEnum.kWorkAxisProxyObject, ObjectTypeEnum.kWorkAxisObject)
             End Select
             Return If(proxy, ObjectTypeEnum.kWorkPointProxyObject, ObjectTypeEnum.kWorkPointObject)
-        End Get
-    End Property
-End Class
-
-Partial Public Class ComponentDefinition
-    ''' <summary>The bodies of a part, or of an assembly's occurrences (read through Occurrence.Definition).</summary>
-    Public ReadOnly Property SurfaceBodies As SurfaceBodies
-        Get
-            If TypeOf Me Is PartComponentDefinition Then Return CType(Me, PartComponentDefinition).SurfaceBodies
-            Return CType(Me, AssemblyComponentDefinition).SurfaceBodies
         End Get
     End Property
 End Class
