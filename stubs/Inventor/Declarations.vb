@@ -600,14 +600,6 @@ Partial Public Class MaterialAsset
 End Class
 
 Partial Public Class PartComponentDefinition
-    Public Property [Features](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.Features")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.Features")
-        End Set
-    End Property
     Public Property [MassProperties](ParamArray a() As Object) As Object
         Get
             Return Nope("PartComponentDefinition.MassProperties")
@@ -640,14 +632,6 @@ Partial Public Class PartComponentDefinition
             Nope("PartComponentDefinition.SketchBlockDefinitions")
         End Set
     End Property
-    Public Property [Sketches](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.Sketches")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.Sketches")
-        End Set
-    End Property
 End Class
 
 Partial Public Class PartDocument
@@ -670,14 +654,6 @@ Partial Public Class PartDocument
 End Class
 
 Partial Public Class PartFeatures
-    Public Property [iFeatures](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartFeatures.iFeatures")
-        End Get
-        Set(v As Object)
-            Nope("PartFeatures.iFeatures")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Path
@@ -693,14 +669,6 @@ End Class
 
 Partial Public Class PlanarSketch
     Inherits Sketch
-    Public Property [AddByProjectingEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.AddByProjectingEntity")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.AddByProjectingEntity")
-        End Set
-    End Property
     Public Property [AddStraightSlotBySlotCenter](ParamArray a() As Object) As Object
         Get
             Return Nope("PlanarSketch.AddStraightSlotBySlotCenter")
@@ -723,14 +691,6 @@ Partial Public Class PlanarSketch
         End Get
         Set(v As Object)
             Nope("PlanarSketch.AxisIsX")
-        End Set
-    End Property
-    Public Property [DimensionConstraints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.DimensionConstraints")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.DimensionConstraints")
         End Set
     End Property
     Public Property [GeometricConstraints](ParamArray a() As Object) As Object
@@ -811,14 +771,6 @@ Partial Public Class PlanarSketch
         End Get
         Set(v As Object)
             Nope("PlanarSketch.SketchLines")
-        End Set
-    End Property
-    Public Property [SketchPoints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.SketchPoints")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.SketchPoints")
         End Set
     End Property
     Public Property [Visible](ParamArray a() As Object) As Object
@@ -971,50 +923,18 @@ Partial Public Class SheetMetalComponentDefinition
             Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
         End Set
     End Property
-    Public Property [Features](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SheetMetalComponentDefinition.Features")
-        End Get
-        Set(v As Object)
-            Nope("SheetMetalComponentDefinition.Features")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Sketch
-    Public Property [AddByProjectingEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sketch.AddByProjectingEntity")
-        End Get
-        Set(v As Object)
-            Nope("Sketch.AddByProjectingEntity")
-        End Set
-    End Property
     Public Function [Delete](ParamArray a() As Object) As Object
         Return Nope("Sketch.Delete")
     End Function
-    Public Property [DimensionConstraints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sketch.DimensionConstraints")
-        End Get
-        Set(v As Object)
-            Nope("Sketch.DimensionConstraints")
-        End Set
-    End Property
     Public Property [Name](ParamArray a() As Object) As Object
         Get
             Return Nope("Sketch.Name")
         End Get
         Set(v As Object)
             Nope("Sketch.Name")
-        End Set
-    End Property
-    Public Property [SketchPoints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sketch.SketchPoints")
-        End Get
-        Set(v As Object)
-            Nope("Sketch.SketchPoints")
         End Set
     End Property
 End Class
@@ -1085,22 +1005,6 @@ End Class
 
 Partial Public Class SketchLine
     Inherits SketchEntity
-    Public Property [EndSketchPoint](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.EndSketchPoint")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.EndSketchPoint")
-        End Set
-    End Property
-    Public Property [Geometry](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.Geometry")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.Geometry")
-        End Set
-    End Property
     Public Property [Geometry3d](ParamArray a() As Object) As Object
         Get
             Return Nope("SketchLine.Geometry3d")
@@ -1133,14 +1037,6 @@ Partial Public Class SketchLine
             Nope("SketchLine.ReferencedEntity")
         End Set
     End Property
-    Public Property [StartSketchPoint](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.StartSketchPoint")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.StartSketchPoint")
-        End Set
-    End Property
 End Class
 
 Partial Public Class SketchPoint
@@ -1151,14 +1047,6 @@ Partial Public Class SketchPoint
         End Get
         Set(v As Object)
             Nope("SketchPoint.Geometry")
-        End Set
-    End Property
-    Public Property [HoleCenter](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchPoint.HoleCenter")
-        End Get
-        Set(v As Object)
-            Nope("SketchPoint.HoleCenter")
         End Set
     End Property
 End Class
@@ -1191,28 +1079,12 @@ Partial Public Class SplitFeature
 End Class
 
 Partial Public Class TwoPointDistanceDimConstraint
-    Public Property [Parameter](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TwoPointDistanceDimConstraint.Parameter")
-        End Get
-        Set(v As Object)
-            Nope("TwoPointDistanceDimConstraint.Parameter")
-        End Set
-    End Property
 End Class
 
 Partial Public Class VirtualComponentDefinition
 End Class
 
 Partial Public Class WorkAxes
-    Public Property [AddByNormalToSurface](ParamArray a() As Object) As Object
-        Get
-            Return Nope("WorkAxes.AddByNormalToSurface")
-        End Get
-        Set(v As Object)
-            Nope("WorkAxes.AddByNormalToSurface")
-        End Set
-    End Property
 End Class
 
 Partial Public Class WorkAxis
@@ -1238,78 +1110,22 @@ Partial Public Class WorkPlanes
 End Class
 
 Partial Public Class iFeature
-    Public Property [Parameters](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeature.Parameters")
-        End Get
-        Set(v As Object)
-            Nope("iFeature.Parameters")
-        End Set
-    End Property
-    Public Property [Sketches](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeature.Sketches")
-        End Get
-        Set(v As Object)
-            Nope("iFeature.Sketches")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureDefinition
-    Public Property [iFeatureInputs](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureDefinition.iFeatureInputs")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureDefinition.iFeatureInputs")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureEntityInput
     Inherits iFeatureInput
-    Public Property [Entity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureEntityInput.Entity")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureEntityInput.Entity")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureInput
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureInput.Name")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureInput.Name")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureParameterInput
     Inherits iFeatureInput
-    Public Property [Expression](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureParameterInput.Expression")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureParameterInput.Expression")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureSketchPlaneInput
     Inherits iFeatureInput
-    Public Property [PlaneInput](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureSketchPlaneInput.PlaneInput")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureSketchPlaneInput.PlaneInput")
-        End Set
-    End Property
 End Class

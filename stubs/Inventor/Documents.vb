@@ -194,8 +194,9 @@ Public Class Document
         End If
     End Sub
 
+    ''' <summary>Closes the document; one that an open assembly references stays loaded, as in Inventor.</summary>
     Public Sub Close(Optional SkipSave As Boolean = False)
-        App.Documents.Remove(Me)
+        If Not App.Documents.List.OfType(Of AssemblyDocument)().Any(Function(a) a.AllReferencedDocuments.List.Contains(Me)) Then App.Documents.Remove(Me)
         If App.ActiveDocument Is Me Then App.SetActive(If(App.Documents.Count > 0, App.Documents.List.Last(), Nothing))
     End Sub
 

@@ -30,12 +30,16 @@ Public Class Parameters
 
     Friend Sub ReadJson(j As JArray)
         If j Is Nothing Then Return
+        ' Every parameter exists before any expression is read, so an expression may name a later one.
         For Each o As JObject In j
-            Dim p = AddNew(CStr(o("name")), If(CStr(o("expression")), "0"), If(CStr(o("units")), "mm"), CBool(If(o("user"), False)))
+            Dim p = AddNew(CStr(o("name")), "0", If(CStr(o("units")), "mm"), CBool(If(o("user"), False)))
             p.IsKey = CBool(If(o("key"), False))
             If o("list") IsNot Nothing Then
                 For Each e In o("list") : p.ExpressionList.List.Add(CStr(e)) : Next
             End If
+        Next
+        For Each o As JObject In j
+            Find(CStr(o("name"))).SetExpression(If(CStr(o("expression")), "0"))
         Next
     End Sub
 
