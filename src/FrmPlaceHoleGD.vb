@@ -233,7 +233,7 @@ Public Class frmPlaceHoleGD
 
 
             ElseIf cbxSupportPart.SelectedIndex = 0 Then
-                If cbxHoleType.SelectedIndex <> 1 Then
+                If cbxHoleType.SelectedIndex <> 1 And cbxHoleType.SelectedIndex <> 3 Then
                     PlaceIfeature(faceTP, edgeTP, holeFilePath, cbxHoleStyle.SelectedItem.ToString(), tbOffset.Text, widthTp, 0, indexT)
 
                 Else
