@@ -1,0 +1,51 @@
+Imports Inventor
+
+''' <summary>
+''' Job 7, 放置搭接孔 (PlaceHole), on holes/Bars.iam: bars 1000 mm long and 10 mm thick along X, 80,
+''' 60 and 90 mm wide; the rules table 搭接孔 (stubs/erp/erp.sql) has rows for 80 and 60, none for 90.
+''' </summary>
+Public Class LapHoleTests
+
+    ''' <summary>Clicks 放置搭接孔, picks the bar's top face near x = 0, types 距离 and presses OK.</summary>
+    Private Shared Sub Place(host As TestHost, occurrence As String, distance As String)
+        host.Click("PlaceHoleCmd")
+        Dim form = TestHost.Forms(Of DALVEVIO.PlaceHole)().Single()
+        Dim bar As ComponentOccurrence = host.App.ActiveDocument.ComponentDefinition.Occurrences.ItemByName(occurrence)
+        host.App.SelectEntity(bar.SurfaceBodies(1).Faces(6), New Point(1, bar.Transformation.Translation.Y + 1, 51))
+        FixHoleTests.Ctl(Of TextBox)(form, "tbOffset").Text = distance
+        FixHoleTests.Ctl(Of Button)(form, "btnOK").PerformClick()
+    End Sub
+
+    <Theory>
+    <InlineData("Bar80:1", "HoleLongX1:1", 0.65, New Double() {2.15, 2.85}, New Double() {4, 4})>
+    <InlineData("Bar60:1", "HoleX2:1", 0.65, New Double() {2.5, 2.5}, New Double() {1.5, 4.5})>
+    Public Sub Holes_from_the_table_row_of_the_bar_width(occurrence As String, feature As String, radius As Double, xs As Double(), ys As Double())
+        Ui.Run(Sub()
+                   Using host As New TestHost("holes/Bars.iam")
+                       Place(host, occurrence, "25")
+
+                       Dim bar As ComponentOccurrence = host.App.ActiveDocument.ComponentDefinition.Occurrences.ItemByName(occurrence)
+                       Dim part As PartComponentDefinition = bar.Definition
+                       Assert.Equal(feature, part.Features.iFeatures.Item(1).Name)
+                       Dim holes = FixHoleTests.Holes(host, occurrence).OrderBy(Function(h) h.BasePoint.X + h.BasePoint.Y).ToArray()
+                       Assert.All(holes, Sub(h) Assert.Equal(radius, h.Radius, 6))
+                       Assert.Equal(xs, holes.Select(Function(h) Math.Round(h.BasePoint.X, 6)))
+                       Assert.Equal(ys, holes.Select(Function(h) Math.Round(h.BasePoint.Y, 6)))
+                       Assert.Empty(host.Dialogs.Messages)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A_width_the_table_lacks_is_reported_and_nothing_is_placed()
+        Ui.Run(Sub()
+                   Using host As New TestHost("holes/Bars.iam")
+                       Place(host, "Bar90:1", "25")
+
+                       Assert.Equal({"未找到参数值"}, host.Dialogs.Messages)
+                       Assert.Empty(FixHoleTests.Holes(host, "Bar90:1"))
+                   End Using
+               End Sub)
+    End Sub
+
+End Class
