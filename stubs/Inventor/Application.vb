@@ -132,6 +132,15 @@ Public Class CommandManager
         Next
     End Sub
 
+    ''' <summary>Selects an entity as a user pick would: the running selection receives it, else the active document's SelectSet.</summary>
+    Public Sub DoSelect(Entity As Object)
+        If Running.Count > 0 Then
+            [Select](Entity, Nothing)
+        ElseIf app.ActiveDocument IsNot Nothing Then
+            app.ActiveDocument.SelectSet.Select(Entity)
+        End If
+    End Sub
+
     Friend Sub [Select](entity As Object, modelPoint As Point)
         If Running.Count = 0 Then Throw New InvalidOperationException("No selection is running.")
         Running(Running.Count - 1).SelectEvents.Fire(entity, modelPoint, app)

@@ -9,22 +9,6 @@ Friend Module Missing
 End Module
 
 Partial Public Class AssemblyComponentDefinition
-    Public Property [BOM](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.BOM")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.BOM")
-        End Set
-    End Property
-    Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
-        End Set
-    End Property
     Public Property [Parent](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyComponentDefinition.Parent")
@@ -71,14 +55,6 @@ Partial Public Class AssemblyDocument
             Nope("AssemblyDocument.CreateHighlightSet")
         End Set
     End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.GraphicsDataSetsCollection")
-        End Set
-    End Property
     Public Property [LevelOfDetailName](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyDocument.LevelOfDetailName")
@@ -100,29 +76,43 @@ Partial Public Class Asset
     End Property
 End Class
 
-Partial Public Class BOMRow
-    Public Property [BOMStructure](ParamArray a() As Object) As Object
+Partial Public Class BOM
+    Public Function [SetPartNumberMergeSettings](ParamArray a() As Object) As Object
+        Return Nope("BOM.SetPartNumberMergeSettings")
+    End Function
+    Public Property [StructuredViewDelimiter](ParamArray a() As Object) As Object
         Get
-            Return Nope("BOMRow.BOMStructure")
+            Return Nope("BOM.StructuredViewDelimiter")
         End Get
         Set(v As Object)
-            Nope("BOMRow.BOMStructure")
+            Nope("BOM.StructuredViewDelimiter")
         End Set
     End Property
+    Public Property [StructuredViewEnabled](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOM.StructuredViewEnabled")
+        End Get
+        Set(v As Object)
+            Nope("BOM.StructuredViewEnabled")
+        End Set
+    End Property
+    Public Property [StructuredViewFirstLevelOnly](ParamArray a() As Object) As Object
+        Get
+            Return Nope("BOM.StructuredViewFirstLevelOnly")
+        End Get
+        Set(v As Object)
+            Nope("BOM.StructuredViewFirstLevelOnly")
+        End Set
+    End Property
+End Class
+
+Partial Public Class BOMRow
     Public Property [ChildRows](ParamArray a() As Object) As Object
         Get
             Return Nope("BOMRow.ChildRows")
         End Get
         Set(v As Object)
             Nope("BOMRow.ChildRows")
-        End Set
-    End Property
-    Public Property [ComponentDefinitions](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMRow.ComponentDefinitions")
-        End Get
-        Set(v As Object)
-            Nope("BOMRow.ComponentDefinitions")
         End Set
     End Property
     Public Property [ItemNumber](ParamArray a() As Object) As Object
@@ -145,105 +135,29 @@ End Class
 
 Partial Public Class BOMRowsEnumerator
     Inherits InvList(Of BOMRow)
-    Public Property [Count](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMRowsEnumerator.Count")
-        End Get
-        Set(v As Object)
-            Nope("BOMRowsEnumerator.Count")
-        End Set
-    End Property
 End Class
 
 Partial Public Class BOMView
-    Public Property [BOMRows](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMView.BOMRows")
-        End Get
-        Set(v As Object)
-            Nope("BOMView.BOMRows")
-        End Set
-    End Property
+    Public Function [Renumber](ParamArray a() As Object) As Object
+        Return Nope("BOMView.Renumber")
+    End Function
 End Class
 
 Partial Public Class Balloon
-    Public Property [Attached](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Balloon.Attached")
-        End Get
-        Set(v As Object)
-            Nope("Balloon.Attached")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("Balloon.Delete")
-    End Function
 End Class
 
 Partial Public Class Centerline
-    Public Property [Attached](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Centerline.Attached")
-        End Get
-        Set(v As Object)
-            Nope("Centerline.Attached")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("Centerline.Delete")
-    End Function
 End Class
 
 Partial Public Class Centermark
-    Public Property [Attached](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Centermark.Attached")
-        End Get
-        Set(v As Object)
-            Nope("Centermark.Attached")
-        End Set
-    End Property
-    Public Property [AttachedEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Centermark.AttachedEntity")
-        End Get
-        Set(v As Object)
-            Nope("Centermark.AttachedEntity")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("Centermark.Delete")
-    End Function
 End Class
 
 Partial Public Class ClientGraphics
     Inherits InvList(Of GraphicsNode)
-    Public Property [AddNode](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ClientGraphics.AddNode")
-        End Get
-        Set(v As Object)
-            Nope("ClientGraphics.AddNode")
-        End Set
-    End Property
-    Public Property [Count](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ClientGraphics.Count")
-        End Get
-        Set(v As Object)
-            Nope("ClientGraphics.Count")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("ClientGraphics.Delete")
-    End Function
 End Class
 
 Partial Public Class ClientGraphicsCollection
     Inherits InvList(Of ClientGraphics)
-    Public Function [Add](ParamArray a() As Object) As Object
-        Return Nope("ClientGraphicsCollection.Add")
-    End Function
 End Class
 
 Partial Public Class ColorAssetValue
@@ -258,9 +172,6 @@ Partial Public Class ColorAssetValue
 End Class
 
 Partial Public Class CommandManager
-    Public Function [DoSelect](ParamArray a() As Object) As Object
-        Return Nope("CommandManager.DoSelect")
-    End Function
 End Class
 
 Partial Public Class ComponentDefinition
@@ -384,54 +295,6 @@ Partial Public Class Document
 End Class
 
 Partial Public Class DrawingCurve
-    Public Property [CenterPoint](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingCurve.CenterPoint")
-        End Get
-        Set(v As Object)
-            Nope("DrawingCurve.CenterPoint")
-        End Set
-    End Property
-    Public Property [CurveType](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingCurve.CurveType")
-        End Get
-        Set(v As Object)
-            Nope("DrawingCurve.CurveType")
-        End Set
-    End Property
-    Public Property [EndPoint](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingCurve.EndPoint")
-        End Get
-        Set(v As Object)
-            Nope("DrawingCurve.EndPoint")
-        End Set
-    End Property
-    Public Property [ModelGeometry](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingCurve.ModelGeometry")
-        End Get
-        Set(v As Object)
-            Nope("DrawingCurve.ModelGeometry")
-        End Set
-    End Property
-    Public Property [Parent](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingCurve.Parent")
-        End Get
-        Set(v As Object)
-            Nope("DrawingCurve.Parent")
-        End Set
-    End Property
-    Public Property [StartPoint](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingCurve.StartPoint")
-        End Get
-        Set(v As Object)
-            Nope("DrawingCurve.StartPoint")
-        End Set
-    End Property
 End Class
 
 Partial Public Class DrawingCurvesEnumerator
@@ -439,60 +302,9 @@ Partial Public Class DrawingCurvesEnumerator
 End Class
 
 Partial Public Class DrawingDimension
-    Public Property [Attached](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDimension.Attached")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDimension.Attached")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("DrawingDimension.Delete")
-    End Function
-    Public Property [DimensionLine](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDimension.DimensionLine")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDimension.DimensionLine")
-        End Set
-    End Property
-    Public Property [Text](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDimension.Text")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDimension.Text")
-        End Set
-    End Property
-    Public Property [Type](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDimension.Type")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDimension.Type")
-        End Set
-    End Property
 End Class
 
 Partial Public Class DrawingDocument
-    Public Property [ActiveSheet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDocument.ActiveSheet")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDocument.ActiveSheet")
-        End Set
-    End Property
-    Public Property [ReferencedDocumentDescriptors](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDocument.ReferencedDocumentDescriptors")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDocument.ReferencedDocumentDescriptors")
-        End Set
-    End Property
     Public Property [ReferencedDocuments](ParamArray a() As Object) As Object
         Get
             Return Nope("DrawingDocument.ReferencedDocuments")
@@ -512,111 +324,21 @@ Partial Public Class DrawingDocument
             Nope("DrawingDocument.SheetFormats")
         End Set
     End Property
-    Public Property [Sheets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDocument.Sheets")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDocument.Sheets")
-        End Set
-    End Property
+End Class
+
+Partial Public Class DrawingViews
+    Public Function [AddBaseView](ParamArray a() As Object) As Object
+        Return Nope("DrawingViews.AddBaseView")
+    End Function
 End Class
 
 Partial Public Class DrawingView
-    Public Property [Center](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.Center")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.Center")
-        End Set
-    End Property
-    Public Property [DrawingCurves](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.DrawingCurves")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.DrawingCurves")
-        End Set
-    End Property
-    Public Property [GeneralDimensionType](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.GeneralDimensionType")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.GeneralDimensionType")
-        End Set
-    End Property
-    Public Property [Height](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.Height")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.Height")
-        End Set
-    End Property
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.Name")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.Name")
-        End Set
-    End Property
-    Public Property [ParentView](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.ParentView")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.ParentView")
-        End Set
-    End Property
-    Public Property [Position](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.Position")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.Position")
-        End Set
-    End Property
-    Public Property [Scale](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.Scale")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.Scale")
-        End Set
-    End Property
-    Public Property [ScaleFromBase](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.ScaleFromBase")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.ScaleFromBase")
-        End Set
-    End Property
-    Public Property [ScaleString](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.ScaleString")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.ScaleString")
-        End Set
-    End Property
     Public Function [SetIncludeStatus](ParamArray a() As Object) As Object
         Return Nope("DrawingView.SetIncludeStatus")
     End Function
     Public Function [SetVisibility](ParamArray a() As Object) As Object
         Return Nope("DrawingView.SetVisibility")
     End Function
-    Public Property [Width](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingView.Width")
-        End Get
-        Set(v As Object)
-            Nope("DrawingView.Width")
-        End Set
-    End Property
 End Class
 
 Partial Public Class ExtrudeDefinition
@@ -712,97 +434,16 @@ Partial Public Class GeometryIntent
 End Class
 
 Partial Public Class GraphicsColorSet
-    Public Function [Add](ParamArray a() As Object) As Object
-        Return Nope("GraphicsColorSet.Add")
-    End Function
 End Class
 
 Partial Public Class GraphicsCoordinateSet
-    Public Function [PutCoordinates](ParamArray a() As Object) As Object
-        Return Nope("GraphicsCoordinateSet.PutCoordinates")
-    End Function
 End Class
 
 Partial Public Class GraphicsDataSets
-    Public Property [CreateColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsDataSets.CreateColorSet")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsDataSets.CreateColorSet")
-        End Set
-    End Property
-    Public Property [CreateCoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsDataSets.CreateCoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsDataSets.CreateCoordinateSet")
-        End Set
-    End Property
 End Class
 
 Partial Public Class GraphicsNode
     Inherits InvList(Of Object)
-    Public Property [AddLineGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddLineGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddLineGraphics")
-        End Set
-    End Property
-    Public Property [AddLineStripGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddLineStripGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddLineStripGraphics")
-        End Set
-    End Property
-    Public Property [AddTextGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddTextGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddTextGraphics")
-        End Set
-    End Property
-    Public Property [Count](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Count")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Count")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("GraphicsNode.Delete")
-    End Function
-    Public Property [DisplayName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.DisplayName")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.DisplayName")
-        End Set
-    End Property
-    Public Property [Item](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Item")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Item")
-        End Set
-    End Property
-    Public Property [Selectable](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Selectable")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Selectable")
-        End Set
-    End Property
 End Class
 
 Partial Public Class HighlightSet
@@ -818,95 +459,15 @@ Partial Public Class LevelOfDetailRepresentation
 End Class
 
 Partial Public Class LineGraphics
-    Public Property [BurnThrough](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.BurnThrough")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.BurnThrough")
-        End Set
-    End Property
-    Public Property [ColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.ColorSet")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.ColorSet")
-        End Set
-    End Property
-    Public Property [CoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.CoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.CoordinateSet")
-        End Set
-    End Property
-    Public Property [LineScale](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.LineScale")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.LineScale")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.LineWeight")
-        End Set
-    End Property
 End Class
 
 Partial Public Class LineStripGraphics
-    Public Property [BurnThrough](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.BurnThrough")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.BurnThrough")
-        End Set
-    End Property
-    Public Property [ColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.ColorSet")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.ColorSet")
-        End Set
-    End Property
-    Public Property [CoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.CoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.CoordinateSet")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.LineWeight")
-        End Set
-    End Property
 End Class
 
 Partial Public Class MaterialAsset
 End Class
 
 Partial Public Class PartComponentDefinition
-    Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.ClientGraphicsCollection")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.ClientGraphicsCollection")
-        End Set
-    End Property
     Public Property [Features](ParamArray a() As Object) As Object
         Get
             Return Nope("PartComponentDefinition.Features")
@@ -972,14 +533,6 @@ Partial Public Class PartDocument
         End Get
         Set(v As Object)
             Nope("PartDocument.Assets")
-        End Set
-    End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.GraphicsDataSetsCollection")
         End Set
     End Property
 End Class
@@ -1235,62 +788,6 @@ Partial Public Class RepresentationsManager
 End Class
 
 Partial Public Class Sheet
-    Public Property [Balloons](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.Balloons")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.Balloons")
-        End Set
-    End Property
-    Public Property [Centerlines](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.Centerlines")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.Centerlines")
-        End Set
-    End Property
-    Public Property [Centermarks](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.Centermarks")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.Centermarks")
-        End Set
-    End Property
-    Public Property [CreateGeometryIntent](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.CreateGeometryIntent")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.CreateGeometryIntent")
-        End Set
-    End Property
-    Public Property [DrawingDimensions](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.DrawingDimensions")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.DrawingDimensions")
-        End Set
-    End Property
-    Public Property [DrawingViews](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.DrawingViews")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.DrawingViews")
-        End Set
-    End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.GraphicsDataSetsCollection")
-        End Set
-    End Property
     Public Property [PartsLists](ParamArray a() As Object) As Object
         Get
             Return Nope("Sheet.PartsLists")
@@ -1318,6 +815,12 @@ Partial Public Class SheetMetalComponentDefinition
             Nope("SheetMetalComponentDefinition.Features")
         End Set
     End Property
+End Class
+
+Partial Public Class Sheets
+    Public Function [AddUsingSheetFormat](ParamArray a() As Object) As Object
+        Return Nope("Sheets.AddUsingSheetFormat")
+    End Function
 End Class
 
 Partial Public Class Sketch
@@ -1530,73 +1033,6 @@ Partial Public Class SplitFeature
 End Class
 
 Partial Public Class TextGraphics
-    Public Property [Anchor](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Anchor")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Anchor")
-        End Set
-    End Property
-    Public Property [Bold](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Bold")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Bold")
-        End Set
-    End Property
-    Public Property [Font](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Font")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Font")
-        End Set
-    End Property
-    Public Property [FontSize](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.FontSize")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.FontSize")
-        End Set
-    End Property
-    Public Property [HorizontalAlignment](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.HorizontalAlignment")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.HorizontalAlignment")
-        End Set
-    End Property
-    Public Property [Italic](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Italic")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Italic")
-        End Set
-    End Property
-    Public Function [PutTextColor](ParamArray a() As Object) As Object
-        Return Nope("TextGraphics.PutTextColor")
-    End Function
-    Public Property [Text](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Text")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Text")
-        End Set
-    End Property
-    Public Property [VerticalAlignment](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.VerticalAlignment")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.VerticalAlignment")
-        End Set
-    End Property
 End Class
 
 Partial Public Class TwoPointDistanceDimConstraint

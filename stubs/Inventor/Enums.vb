@@ -72,6 +72,7 @@ End Enum
 
 Public Enum GeneralDimensionTypeEnum
     kTrueGeneralDimension = 1
+    kProjectedGeneralDimension = 2
 End Enum
 
 Public Enum HealthStatusEnum
@@ -92,17 +93,20 @@ Public Enum ObjectTypeEnum
     kAssemblyComponentDefinitionObject = 1
     kComponentOccurrenceObject = 2
     kComponentOccurrenceProxyObject = 3
+    kDiameterGeneralDimensionObject = 23
     kEdgeObject = 4
     kEdgeProxyObject = 5
     kFaceObject = 6
     kFaceProxyObject = 7
     kLineGraphicsObject = 8
     kLinearGeneralDimensionObject = 9
+    kLineStripGraphicsObject = 24
     kOrdinateDimensionObject = 10
     kPartComponentDefinitionObject = 11
     kSheetMetalComponentDefinitionObject = 12
     kSurfaceBodyObject = 13
     kSurfaceBodyProxyObject = 14
+    kTextGraphicsObject = 25
     kVertexObject = 15
     kVertexProxyObject = 16
     kWorkAxisObject = 17

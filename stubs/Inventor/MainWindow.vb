@@ -81,6 +81,8 @@ Friend Class MainWindow
             For Each body As SurfaceBody In CType(doc, PartDocument).ComponentDefinition.SurfaceBodies
                 AddBody(root, body)
             Next
+        ElseIf TypeOf doc Is DrawingDocument Then
+            CType(doc, DrawingDocument).FillTree(root)
         End If
         root.Expand()
     End Sub
