@@ -17,14 +17,6 @@ Partial Public Class AssemblyComponentDefinition
             Nope("AssemblyComponentDefinition.Parent")
         End Set
     End Property
-    Public Property [RepresentationsManager](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.RepresentationsManager")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.RepresentationsManager")
-        End Set
-    End Property
 End Class
 
 Partial Public Class AssemblyConstraint
@@ -45,22 +37,6 @@ Partial Public Class AssemblyDocument
         End Get
         Set(v As Object)
             Nope("AssemblyDocument.Assets")
-        End Set
-    End Property
-    Public Property [CreateHighlightSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.CreateHighlightSet")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.CreateHighlightSet")
-        End Set
-    End Property
-    Public Property [LevelOfDetailName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.LevelOfDetailName")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.LevelOfDetailName")
         End Set
     End Property
 End Class
@@ -152,14 +128,6 @@ End Class
 Partial Public Class Centermark
 End Class
 
-Partial Public Class ClientGraphics
-    Inherits InvList(Of GraphicsNode)
-End Class
-
-Partial Public Class ClientGraphicsCollection
-    Inherits InvList(Of ClientGraphics)
-End Class
-
 Partial Public Class ColorAssetValue
     Public Property [Value](ParamArray a() As Object) As Object
         Get
@@ -175,44 +143,9 @@ Partial Public Class CommandManager
 End Class
 
 Partial Public Class ComponentDefinition
-    Public Property [SurfaceBodies](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ComponentDefinition.SurfaceBodies")
-        End Get
-        Set(v As Object)
-            Nope("ComponentDefinition.SurfaceBodies")
-        End Set
-    End Property
 End Class
 
 Partial Public Class ComponentOccurrence
-    Public Property [ReferencedDocumentDescriptor](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
-        End Get
-        Set(v As Object)
-            Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
-        End Set
-    End Property
-End Class
-
-Partial Public Class CurveGraphics
-    Public Property [LineScale](ParamArray a() As Object) As Object
-        Get
-            Return Nope("CurveGraphics.LineScale")
-        End Get
-        Set(v As Object)
-            Nope("CurveGraphics.LineScale")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("CurveGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("CurveGraphics.LineWeight")
-        End Set
-    End Property
 End Class
 
 Partial Public Class DerivedPartComponent
@@ -268,22 +201,6 @@ Partial Public Class DerivedPartEntity
 End Class
 
 Partial Public Class Document
-    Public Property [ReferencedDocumentDescriptors](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.ReferencedDocumentDescriptors")
-        End Get
-        Set(v As Object)
-            Nope("Document.ReferencedDocumentDescriptors")
-        End Set
-    End Property
-    Public Property [ReferencedDocuments](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.ReferencedDocuments")
-        End Get
-        Set(v As Object)
-            Nope("Document.ReferencedDocuments")
-        End Set
-    End Property
     Public Property [activematerial](ParamArray a() As Object) As Object
         Get
             Return Nope("Document.activematerial")
@@ -305,17 +222,6 @@ Partial Public Class DrawingDimension
 End Class
 
 Partial Public Class DrawingDocument
-    Public Property [ReferencedDocuments](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDocument.ReferencedDocuments")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDocument.ReferencedDocuments")
-        End Set
-    End Property
-    Public Function [SaveAsInventorDWG](ParamArray a() As Object) As Object
-        Return Nope("DrawingDocument.SaveAsInventorDWG")
-    End Function
     Public Property [SheetFormats](ParamArray a() As Object) As Object
         Get
             Return Nope("DrawingDocument.SheetFormats")
@@ -433,19 +339,6 @@ Partial Public Class GeometryIntent
     End Property
 End Class
 
-Partial Public Class GraphicsColorSet
-End Class
-
-Partial Public Class GraphicsCoordinateSet
-End Class
-
-Partial Public Class GraphicsDataSets
-End Class
-
-Partial Public Class GraphicsNode
-    Inherits InvList(Of Object)
-End Class
-
 Partial Public Class HighlightSet
 End Class
 
@@ -453,15 +346,6 @@ Partial Public Class InterferenceResults
 End Class
 
 Partial Public Class LevelOfDetailRepresentation
-    Public Function [Activate](ParamArray a() As Object) As Object
-        Return Nope("LevelOfDetailRepresentation.Activate")
-    End Function
-End Class
-
-Partial Public Class LineGraphics
-End Class
-
-Partial Public Class LineStripGraphics
 End Class
 
 Partial Public Class MaterialAsset
@@ -769,22 +653,6 @@ Partial Public Class RectangularPatternFeatureDefinition
 End Class
 
 Partial Public Class RepresentationsManager
-    Public Property [ActiveLevelOfDetailRepresentation](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RepresentationsManager.ActiveLevelOfDetailRepresentation")
-        End Get
-        Set(v As Object)
-            Nope("RepresentationsManager.ActiveLevelOfDetailRepresentation")
-        End Set
-    End Property
-    Public Property [LevelOfDetailRepresentations](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RepresentationsManager.LevelOfDetailRepresentations")
-        End Get
-        Set(v As Object)
-            Nope("RepresentationsManager.LevelOfDetailRepresentations")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Sheet
@@ -1030,9 +898,6 @@ Partial Public Class SplitFeature
             Nope("SplitFeature.SurfaceBodies")
         End Set
     End Property
-End Class
-
-Partial Public Class TextGraphics
 End Class
 
 Partial Public Class TwoPointDistanceDimConstraint

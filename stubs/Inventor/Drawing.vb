@@ -34,8 +34,9 @@ Partial Public Class DrawingDocument
     Inherits Document
 
     Public ReadOnly Property Sheets As Sheets
-    Public Shadows ReadOnly Property ReferencedDocumentDescriptors As New ReferencedDocumentDescriptorsEnumerator
     Private _activeSheet As Sheet
+    ''' <summary>Empty documents standing for referenced files that are missing.</summary>
+    Private ReadOnly missing As New Dictionary(Of String, Document)
 
     Friend Sub New(app As Application)
         MyBase.New(app, DocumentTypeEnum.kDrawingDocumentObject)
@@ -61,22 +62,42 @@ Partial Public Class DrawingDocument
         _activeSheet = sheet
     End Sub
 
-    ''' <summary>The descriptor of a referenced file, added the first time a view names it.</summary>
-    Friend Function Descriptor(path As String) As ReferencedDocumentDescriptor
-        Dim d = ReferencedDocumentDescriptors.List.Find(Function(x) x.FullDocumentName = path)
-        If d Is Nothing Then
-            d = New ReferencedDocumentDescriptor(Me, path)
-            ReferencedDocumentDescriptors.List.Add(d)
+    ''' <summary>The document of a file a view shows; a missing file stands as an empty document of that name.</summary>
+    Friend Function Resolve(path As String) As Document
+        If File.Exists(path) Then Return App.Documents.Reference(path)
+        Dim d As Document = Nothing
+        If Not missing.TryGetValue(path, d) Then
+            d = Document.Create(App, If(path.EndsWith(".iam", StringComparison.OrdinalIgnoreCase), DocumentTypeEnum.kAssemblyDocumentObject, DocumentTypeEnum.kPartDocumentObject))
+            d.FullFileName = path
+            missing(path) = d
         End If
         Return d
     End Function
 
+    Private Function Views() As IEnumerable(Of DrawingView)
+        Return Sheets.List.SelectMany(Function(s) s.DrawingViews.List)
+    End Function
+
+    Friend Overrides Function ReferencedDocumentList() As List(Of Document)
+        Return Views().Select(Function(v) v.Model).Distinct().ToList()
+    End Function
+
+    ''' <summary>Points the views that show old at the file newFile and reads their geometry from it.</summary>
+    Friend Overrides Sub ReplaceReference(old As Document, newFile As String)
+        Dim moved = Views().Where(Function(v) v.Model Is old).ToList()
+        If moved.Count = 0 Then MyBase.ReplaceReference(old, newFile)
+        App.Documents.Reference(newFile)
+        For Each v In moved
+            v.File = newFile
+            v.Rebuild()
+        Next
+        Dirty = True
+    End Sub
+
     ''' <summary>Reads the views' geometry again from their models.</summary>
     Public Overrides Sub Update()
-        For Each s In Sheets.List
-            For Each v In s.DrawingViews.List
-                v.Rebuild()
-            Next
+        For Each v In Views()
+            v.Rebuild()
         Next
     End Sub
 
@@ -110,7 +131,7 @@ Partial Public Class DrawingDocument
             Next
             For Each cg As ClientGraphics In s.ClientGraphicsCollection
                 For Each n As GraphicsNode In cg
-                    sn.Nodes.Add(cg.ClientId & ": " & n.DisplayName).Tag = n
+                    sn.Nodes.Add(cg.Name & ": " & n.DisplayName).Tag = n
                 Next
             Next
             sn.Expand()
@@ -131,8 +152,6 @@ Public Class Sheet
     Public Property Name As String
     Public ReadOnly Property Parent As DrawingDocument
     Public ReadOnly Property DrawingViews As New DrawingViews
-    Public ReadOnly Property GraphicsDataSetsCollection As New GraphicsDataSetsCollection
-    Public ReadOnly Property ClientGraphicsCollection As New ClientGraphicsCollection
     ''' <summary>Every annotation of the sheet; the collections below are its kinds.</summary>
     Friend ReadOnly Annotations As New List(Of SheetAnnotation)
 
@@ -213,7 +232,8 @@ End Class
 Partial Public Class DrawingView
     Public Property Name As String
     Public ReadOnly Property Parent As Sheet
-    Public ReadOnly Property ReferencedDocumentDescriptor As ReferencedDocumentDescriptor
+    ''' <summary>The file the view shows.</summary>
+    Friend File As String
     Public Property ParentView As DrawingView
     Public Property ScaleFromBase As Boolean
     Public Property GeneralDimensionType As GeneralDimensionTypeEnum = GeneralDimensionTypeEnum.kTrueGeneralDimension
@@ -224,10 +244,22 @@ Partial Public Class DrawingView
     Private ReadOnly curves As New List(Of DrawingCurve)
     Private built As Boolean
 
-    Friend Sub New(sheet As Sheet, descriptor As ReferencedDocumentDescriptor)
+    Friend Sub New(sheet As Sheet, file As String)
         Parent = sheet
-        ReferencedDocumentDescriptor = descriptor
+        Me.File = file
     End Sub
+
+    Friend ReadOnly Property Model As Document
+        Get
+            Return Parent.Parent.Resolve(File)
+        End Get
+    End Property
+
+    Public ReadOnly Property ReferencedDocumentDescriptor As DocumentDescriptor
+        Get
+            Return New DocumentDescriptor(Parent.Parent, Model)
+        End Get
+    End Property
 
     ''' <summary>The middle of the view on the sheet (a copy, as Inventor returns).</summary>
     Public Property Position As Point2d
@@ -358,9 +390,7 @@ Partial Public Class DrawingView
     End Function
 
     Private Function Bodies() As List(Of SurfaceBody)
-        Dim doc = ReferencedDocumentDescriptor.ReferencedDocument
-        If doc Is Nothing Then Return New List(Of SurfaceBody)
-        Return CType(CallByName(CallByName(doc, "ComponentDefinition", CallType.Get), "SurfaceBodies", CallType.Get), SurfaceBodies).List.ToList()
+        Return CType(CallByName(CallByName(Model, "ComponentDefinition", CallType.Get), "SurfaceBodies", CallType.Get), SurfaceBodies).List.ToList()
     End Function
 
     ''' <summary>The model's extents seen in the view: min and max of sheet x, then of sheet y (Nothing when empty).</summary>
@@ -428,7 +458,7 @@ Partial Public Class DrawingView
     End Function
 
     Friend Shared Function FromJson(sheet As Sheet, o As JObject) As DrawingView
-        Dim v As New DrawingView(sheet, sheet.Parent.Descriptor(CStr(o("file"))))
+        Dim v As New DrawingView(sheet, CStr(o("file")))
         v.Name = CStr(o("name"))
         v.Orientation = If(CStr(o("orientation")), "front")
         If o("position") IsNot Nothing Then v._position = New Point2d(CDbl(o("position")(0)), CDbl(o("position")(1)))
@@ -439,7 +469,7 @@ Partial Public Class DrawingView
     End Function
 
     Friend Function ToJson() As JObject
-        Dim o As New JObject From {{"name", Name}, {"file", ReferencedDocumentDescriptor.FullDocumentName}, {"orientation", Orientation},
+        Dim o As New JObject From {{"name", Name}, {"file", File}, {"orientation", Orientation},
                                    {"position", New JArray(_position.X, _position.Y)}, {"scale", _scaleString}}
         If ParentView IsNot Nothing Then o("parent") = ParentView.Name
         If ScaleFromBase Then o("scaleFromBase") = True
@@ -863,67 +893,4 @@ Public Class LineSegment2d
         Dim t = If(l2 = 0, 0, Max(0, Min(1, ((Point.X - StartPoint.X) * dx + (Point.Y - StartPoint.Y) * dy) / l2)))
         Return Point.DistanceTo(New Point2d(StartPoint.X + t * dx, StartPoint.Y + t * dy))
     End Function
-End Class
-
-' ---------------------------------------------------------------- references
-
-Public Class ReferencedDocumentDescriptorsEnumerator
-    Inherits InvList(Of ReferencedDocumentDescriptor)
-
-    Protected Overrides Function KeyOf(value As ReferencedDocumentDescriptor) As String
-        Return value.FullDocumentName
-    End Function
-End Class
-
-''' <summary>A file a drawing's views show; the document is opened when first needed.</summary>
-Public Class ReferencedDocumentDescriptor
-    Private ReadOnly owner As DrawingDocument
-    Public Property FullDocumentName As String
-    Public ReadOnly Property ReferencedFileDescriptor As ReferencedFileDescriptor
-    Private doc As Document
-
-    Friend Sub New(owner As DrawingDocument, path As String)
-        Me.owner = owner
-        FullDocumentName = path
-        ReferencedFileDescriptor = New ReferencedFileDescriptor(Me)
-    End Sub
-
-    ''' <summary>The document, or Nothing while its file is missing.</summary>
-    Public ReadOnly Property ReferencedDocument As Document
-        Get
-            If doc Is Nothing AndAlso File.Exists(FullDocumentName) Then doc = owner.App.Documents.Reference(FullDocumentName)
-            Return doc
-        End Get
-    End Property
-
-    ''' <summary>Points the views at another file and reads their geometry from it.</summary>
-    Friend Sub Replace(path As String)
-        Dim d = owner.App.Documents.Reference(path)
-        FullDocumentName = path
-        doc = d
-        For Each s In owner.Sheets.List
-            For Each v In s.DrawingViews.List
-                If v.ReferencedDocumentDescriptor Is Me Then v.Rebuild()
-            Next
-        Next
-        owner.Dirty = True
-    End Sub
-End Class
-
-Public Class ReferencedFileDescriptor
-    Private ReadOnly descriptor As ReferencedDocumentDescriptor
-
-    Friend Sub New(descriptor As ReferencedDocumentDescriptor)
-        Me.descriptor = descriptor
-    End Sub
-
-    Public ReadOnly Property FullFileName As String
-        Get
-            Return descriptor.FullDocumentName
-        End Get
-    End Property
-
-    Public Sub ReplaceReference(FullFileName As String)
-        descriptor.Replace(FullFileName)
-    End Sub
 End Class

@@ -100,13 +100,11 @@ Public Enum ObjectTypeEnum
     kFaceProxyObject = 7
     kLineGraphicsObject = 8
     kLinearGeneralDimensionObject = 9
-    kLineStripGraphicsObject = 24
     kOrdinateDimensionObject = 10
     kPartComponentDefinitionObject = 11
     kSheetMetalComponentDefinitionObject = 12
     kSurfaceBodyObject = 13
     kSurfaceBodyProxyObject = 14
-    kTextGraphicsObject = 25
     kVertexObject = 15
     kVertexProxyObject = 16
     kWorkAxisObject = 17

@@ -1,9 +1,8 @@
-' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): client graphics, the
-' temporary lines and texts an add-in shows over a model or a drawing sheet. They are recorded, not
-' drawn: a document (and a drawing sheet) holds named graphics data sets (coordinate and colour
-' sets), a component definition (and a sheet) holds named client graphics, whose nodes hold line,
-' line strip and text graphics. A node can be picked (Application.SelectEntity) like an entity.
-' Data set and node ids are kept as given; nothing checks that they are unique.
+' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): client graphics.
+' Parts' and assemblies' component definitions and drawing sheets hold client graphics (named
+' groups of nodes of line, line strip and text graphics); documents and sheets hold graphics data
+' sets (named groups of coordinate and colour sets). All of it is recorded, not drawn: the objects
+' keep what the add-in put in them until it deletes them.
 
 Partial Public Class Document
     Public ReadOnly Property GraphicsDataSetsCollection As New GraphicsDataSetsCollection
@@ -13,142 +12,98 @@ Partial Public Class ComponentDefinition
     Public ReadOnly Property ClientGraphicsCollection As New ClientGraphicsCollection
 End Class
 
+Partial Public Class Sheet
+    Public ReadOnly Property GraphicsDataSetsCollection As New GraphicsDataSetsCollection
+    Public ReadOnly Property ClientGraphicsCollection As New ClientGraphicsCollection
+End Class
+
+''' <summary>Named graphics data sets; Item of a missing name and Add of an existing one throw.</summary>
 Public Class GraphicsDataSetsCollection
     Inherits InvList(Of GraphicsDataSets)
 
-    Public Function Add(Name As String) As GraphicsDataSets
-        If List.Exists(Function(x) x.Name = Name) Then Throw New ArgumentException("The parameter is incorrect: a data set named " & Name & " exists already")
-        Dim s As New GraphicsDataSets(Me, Name)
-        List.Add(s)
-        Return s
+    Public Function Add(DataSetsId As String) As GraphicsDataSets
+        If List.Exists(Function(x) x.Name = DataSetsId) Then Throw New ArgumentException("The parameter is incorrect: " & DataSetsId & " exists")
+        Dim d As New GraphicsDataSets With {.Name = DataSetsId, .Owner = Me}
+        List.Add(d)
+        Return d
     End Function
 End Class
 
-Partial Public Class GraphicsDataSets
-    Private ReadOnly owner As GraphicsDataSetsCollection
-    Public ReadOnly Property Name As String
-    ''' <summary>The coordinate and colour sets created in it, in order.</summary>
-    Friend ReadOnly Sets As New List(Of Object)
+Public Class GraphicsDataSets
+    Friend Owner As GraphicsDataSetsCollection
+    Public Property Name As String
 
-    Friend Sub New(owner As GraphicsDataSetsCollection, name As String)
-        Me.owner = owner
-        Me.Name = name
-    End Sub
-
-    Public Function CreateCoordinateSet(DataSetId As Integer) As GraphicsCoordinateSet
-        Dim s As New GraphicsCoordinateSet With {.Id = DataSetId}
-        Sets.Add(s)
-        Return s
+    Public Function CreateCoordinateSet(Id As Integer) As GraphicsCoordinateSet
+        Return New GraphicsCoordinateSet With {.Id = Id}
     End Function
 
-    Public Function CreateColorSet(DataSetId As Integer) As GraphicsColorSet
-        Dim s As New GraphicsColorSet With {.Id = DataSetId}
-        Sets.Add(s)
-        Return s
+    Public Function CreateColorSet(Id As Integer) As GraphicsColorSet
+        Return New GraphicsColorSet With {.Id = Id}
     End Function
 
     Public Sub Delete()
-        owner.List.Remove(Me)
+        Owner.List.Remove(Me)
     End Sub
 End Class
 
-''' <summary>Points given as x, y, z triples; Item is 1-based.</summary>
-Partial Public Class GraphicsCoordinateSet
+''' <summary>Points in cm, given as x, y, z triples.</summary>
+Public Class GraphicsCoordinateSet
+    Inherits InvList(Of Point)
     Public Property Id As Integer
-    Private ReadOnly points As New List(Of Point)
 
     Public Sub PutCoordinates(Coordinates As Double())
-        points.Clear()
-        For i = 0 To Coordinates.Length \ 3 - 1
-            points.Add(New Point(Coordinates(3 * i), Coordinates(3 * i + 1), Coordinates(3 * i + 2)))
+        List.Clear()
+        For i = 0 To Coordinates.Length - 3 Step 3
+            List.Add(New Point(Coordinates(i), Coordinates(i + 1), Coordinates(i + 2)))
         Next
     End Sub
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return points.Count
-        End Get
-    End Property
-
-    Default Public ReadOnly Property Item(Index As Integer) As Point
-        Get
-            Return points(Index - 1).Copy()
-        End Get
-    End Property
 End Class
 
-Partial Public Class GraphicsColorSet
+Public Class GraphicsColorSet
+    Inherits InvList(Of Color)
     Public Property Id As Integer
-    Private ReadOnly colors As New SortedDictionary(Of Integer, Color)
 
     Public Sub Add(Index As Integer, Red As Integer, Green As Integer, Blue As Integer)
-        colors(Index) = New Color With {.Red = Red, .Green = Green, .Blue = Blue}
+        List.Insert(Math.Min(Index - 1, List.Count), New Color With {.Red = Red, .Green = Green, .Blue = Blue})
     End Sub
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return colors.Count
-        End Get
-    End Property
-
-    Default Public ReadOnly Property Item(Index As Integer) As Color
-        Get
-            Return colors(Index)
-        End Get
-    End Property
 End Class
 
-Partial Public Class ClientGraphicsCollection
-    Protected Overrides Function KeyOf(value As ClientGraphics) As String
-        Return value.ClientId
-    End Function
+''' <summary>Named client graphics; Item of a missing name and Add of an existing one throw.</summary>
+Public Class ClientGraphicsCollection
+    Inherits InvList(Of ClientGraphics)
 
     Public Function Add(ClientId As String) As ClientGraphics
-        If List.Exists(Function(x) x.ClientId = ClientId) Then Throw New ArgumentException("The parameter is incorrect: client graphics " & ClientId & " exist already")
-        Dim g As New ClientGraphics(Me, ClientId)
+        If List.Exists(Function(x) x.Name = ClientId) Then Throw New ArgumentException("The parameter is incorrect: " & ClientId & " exists")
+        Dim g As New ClientGraphics With {.Name = ClientId, .Owner = Me}
         List.Add(g)
         Return g
     End Function
 End Class
 
-Partial Public Class ClientGraphics
-    Private ReadOnly owner As ClientGraphicsCollection
-    Public ReadOnly Property ClientId As String
-
-    Friend Sub New(owner As ClientGraphicsCollection, clientId As String)
-        Me.owner = owner
-        Me.ClientId = clientId
-    End Sub
+Public Class ClientGraphics
+    Inherits InvList(Of GraphicsNode)
+    Friend Owner As ClientGraphicsCollection
+    Public Property Name As String
 
     Public Function AddNode(Id As Integer) As GraphicsNode
-        Dim n As New GraphicsNode(Me, Id)
+        Dim n As New GraphicsNode With {.Id = Id, .Parent = Me}
         List.Add(n)
         Return n
     End Function
 
-    Friend Sub Remove(n As GraphicsNode)
-        List.Remove(n)
-    End Sub
-
     Public Sub Delete()
-        owner.List.Remove(Me)
+        Owner.List.Remove(Me)
     End Sub
 End Class
 
-Partial Public Class GraphicsNode
-    Private ReadOnly owner As ClientGraphics
-    Public ReadOnly Property Id As Integer
+Public Class GraphicsNode
+    Inherits InvList(Of Object)
+    Public Property Id As Integer
+    Public Property Parent As ClientGraphics
     Public Property DisplayName As String = ""
     Public Property Selectable As Boolean
 
-    Friend Sub New(owner As ClientGraphics, id As Integer)
-        Me.owner = owner
-        Me.Id = id
-    End Sub
-
-    ''' <summary>As Object: the add-in also assigns it to a CurveGraphics variable, which compiles against
-    ''' Inventor's interfaces and would fail only when run.</summary>
-    Public Function AddLineGraphics() As Object
+    Public Function AddLineGraphics() As LineGraphics
         Return Added(New LineGraphics)
     End Function
 
@@ -160,80 +115,59 @@ Partial Public Class GraphicsNode
         Return Added(New TextGraphics)
     End Function
 
-    Private Function Added(Of T As GraphicsPrimitive)(p As T) As T
-        p.Node = Me
-        List.Add(p)
-        Return p
+    Private Function Added(Of T As GraphicsPrimitive)(g As T) As T
+        g.Parent = Me
+        List.Add(g)
+        Return g
     End Function
 
-    Friend Sub Remove(p As GraphicsPrimitive)
-        List.Remove(p)
-    End Sub
-
     Public Sub Delete()
-        owner.Remove(Me)
+        Parent.List.Remove(Me)
     End Sub
 End Class
 
-''' <summary>What line, line strip and text graphics share.</summary>
-Public MustInherit Class GraphicsPrimitive
-    Friend Node As GraphicsNode
+''' <summary>What every graphics in a node has.</summary>
+Public Class GraphicsPrimitive
+    Public Property Parent As GraphicsNode
     Public Property BurnThrough As Boolean
-    Public MustOverride ReadOnly Property Type As ObjectTypeEnum
 
     Public Sub Delete()
-        Node.Remove(Me)
+        Parent.List.Remove(Me)
     End Sub
 End Class
 
-''' <summary>Separate lines, one for each pair of points of its coordinate set.</summary>
-Partial Public Class LineGraphics
+Public Class CurveGraphics
     Inherits GraphicsPrimitive
     Public Property CoordinateSet As GraphicsCoordinateSet
     Public Property ColorSet As GraphicsColorSet
-    Public Property LineWeight As Double
-    Public Property LineScale As Double
+    Public Property LineWeight As Double = 1
+    Public Property LineScale As Double = 1
+End Class
 
-    Public Overrides ReadOnly Property Type As ObjectTypeEnum
-        Get
-            Return ObjectTypeEnum.kLineGraphicsObject
-        End Get
-    End Property
+''' <summary>Lines between the 1st and 2nd points of its coordinate set, the 3rd and 4th, ...</summary>
+Public Class LineGraphics
+    Inherits CurveGraphics
+    Public ReadOnly Property Type As ObjectTypeEnum = ObjectTypeEnum.kLineGraphicsObject
 End Class
 
 ''' <summary>One polyline through the points of its coordinate set.</summary>
-Partial Public Class LineStripGraphics
-    Inherits GraphicsPrimitive
-    Public Property CoordinateSet As GraphicsCoordinateSet
-    Public Property ColorSet As GraphicsColorSet
-    Public Property LineWeight As Double
-
-    Public Overrides ReadOnly Property Type As ObjectTypeEnum
-        Get
-            Return ObjectTypeEnum.kLineStripGraphicsObject
-        End Get
-    End Property
+Public Class LineStripGraphics
+    Inherits CurveGraphics
 End Class
 
-Partial Public Class TextGraphics
+Public Class TextGraphics
     Inherits GraphicsPrimitive
-    Public Property Text As String
+    Public Property Text As String = ""
     Public Property Anchor As Point
-    Public Property Font As String
-    Public Property FontSize As Double
     Public Property Bold As Boolean
     Public Property Italic As Boolean
+    Public Property Font As String = ""
+    Public Property FontSize As Double
     Public Property HorizontalAlignment As HorizontalTextAlignmentEnum
     Public Property VerticalAlignment As VerticalTextAlignmentEnum
-    Public ReadOnly Property TextColor As New Color
+    Public Property Color As Color
 
     Public Sub PutTextColor(Red As Integer, Green As Integer, Blue As Integer)
-        TextColor.SetColor(Red, Green, Blue)
+        Color = New Color With {.Red = Red, .Green = Green, .Blue = Blue}
     End Sub
-
-    Public Overrides ReadOnly Property Type As ObjectTypeEnum
-        Get
-            Return ObjectTypeEnum.kTextGraphicsObject
-        End Get
-    End Property
 End Class

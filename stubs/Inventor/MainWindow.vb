@@ -11,6 +11,8 @@ Friend Class MainWindow
     Private ReadOnly ribbon As New TabControl With {.Dock = DockStyle.Top, .Height = 110}
     Private ReadOnly tree As New TreeView With {.Dock = DockStyle.Fill}
     Private ReadOnly status As New Label With {.Dock = DockStyle.Bottom, .Height = 20}
+    Private ReadOnly watch As New Timer With {.Interval = 1000}
+    Private shown As String
 
     Friend Sub New(app As Application)
         Me.app = app
@@ -22,8 +24,35 @@ Friend Class MainWindow
         Controls.Add(status)
         AddHandler app.ActiveDocumentChanged, AddressOf Refresh
         AddHandler Activated, AddressOf Refresh
+        AddHandler Load, AddressOf Refresh
         AddHandler tree.NodeMouseClick, AddressOf NodeClicked
+        ' A job changes the model without telling the window: the tree follows once a second.
+        AddHandler watch.Tick, Sub()
+                                   Try
+                                       If Outline() <> shown Then FillTree()
+                                   Catch ex As Exception
+                                       status.Text = ex.Message
+                                   End Try
+                               End Sub
+        watch.Start()
     End Sub
+
+    ''' <summary>What the tree shows, in short: occurrences with their places, bodies with their faces.</summary>
+    Private Function Outline() As String
+        Dim doc = TryCast(app.ActiveDocument, Document)
+        If doc Is Nothing Then Return ""
+        Dim s As New Text.StringBuilder(doc.FullFileName)
+        If TypeOf doc Is AssemblyDocument Then
+            For Each occ As ComponentOccurrence In CType(doc, AssemblyDocument).ComponentDefinition.Occurrences
+                s.Append(occ.Name).Append(occ.Suppressed).Append(occ.Transformation.Translation.ToString())
+            Next
+        ElseIf TypeOf doc Is PartDocument Then
+            For Each body As SurfaceBody In CType(doc, PartDocument).ComponentDefinition.SurfaceBodies
+                s.Append(body.Name).Append(body.Faces.Count).Append(body.RangeBox.MaxPoint.ToString())
+            Next
+        End If
+        Return s.ToString()
+    End Function
 
     ''' <summary>The ribbon that Inventor shows for the active document.</summary>
     Friend Function ActiveRibbon() As Ribbon
@@ -45,8 +74,8 @@ Friend Class MainWindow
             Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
             For Each panel As RibbonPanel In tab.RibbonPanels
                 If Not panel.Visible Then Continue For
-                Dim box As New GroupBox With {.Text = panel.DisplayName, .Name = panel.InternalName, .AutoSize = True, .Height = 70}
-                Dim inner As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True, .WrapContents = False}
+                Dim box As New GroupBox With {.Text = panel.DisplayName, .Name = panel.InternalName, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
+                Dim inner As New FlowLayoutPanel With {.Location = New Drawing.Point(3, 16), .AutoSize = True, .WrapContents = False}
                 For Each ctl As CommandControl In panel.CommandControls
                     Dim def = ctl.ControlDefinition
                     Dim b As New Button With {.Text = def.DisplayName, .Name = def.InternalName, .AutoSize = True, .Enabled = def.Enabled}
@@ -69,6 +98,7 @@ Friend Class MainWindow
     End Sub
 
     Private Sub FillTree()
+        shown = Outline()
         tree.Nodes.Clear()
         Dim doc = app.ActiveDocument
         If doc Is Nothing Then Return
