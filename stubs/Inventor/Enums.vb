@@ -72,6 +72,7 @@ End Enum
 
 Public Enum GeneralDimensionTypeEnum
     kTrueGeneralDimension = 1
+    kProjectedGeneralDimension = 2
 End Enum
 
 Public Enum HealthStatusEnum
@@ -92,6 +93,7 @@ Public Enum ObjectTypeEnum
     kAssemblyComponentDefinitionObject = 1
     kComponentOccurrenceObject = 2
     kComponentOccurrenceProxyObject = 3
+    kDiameterGeneralDimensionObject = 23
     kEdgeObject = 4
     kEdgeProxyObject = 5
     kFaceObject = 6

@@ -306,17 +306,7 @@ Partial Public Class SketchLine
     ''' <summary>The line in the sketch's coordinates.</summary>
     Public ReadOnly Property Geometry As LineSegment2d
         Get
-            Return New LineSegment2d With {.StartPoint = StartPoint.Sketch.ToSketch(StartPoint.Position), .EndPoint = EndPoint.Sketch.ToSketch(EndPoint.Position)}
-        End Get
-    End Property
-End Class
-
-Public Class LineSegment2d
-    Public Property StartPoint As Point2d
-    Public Property EndPoint As Point2d
-    Public ReadOnly Property MidPoint As Point2d
-        Get
-            Return New Point2d((StartPoint.X + EndPoint.X) / 2, (StartPoint.Y + EndPoint.Y) / 2)
+            Return New LineSegment2d(StartPoint.Sketch.ToSketch(StartPoint.Position), EndPoint.Sketch.ToSketch(EndPoint.Position))
         End Get
     End Property
 End Class
