@@ -449,7 +449,7 @@ ENDEXPORT:
                     Dim pt1 As Point
                     pt1 = ofeature.RangeBox.MinPoint
                     Dim pt2 As Point
-                    pt2 = g_inventorApplication.TransientGeometry.CreatePoint(pt1.X, pt1.Y + 0.1, pt1.X + 0.1)
+                    pt2 = g_inventorApplication.TransientGeometry.CreatePoint(pt1.X, pt1.Y + 0.1, pt1.Z + 0.1)
                     For Each oSurfaceBody In addbodys
                         If oSurfaceBody.RangeBox.Contains(pt2) Then
                             datum = oDestinationSketch.ModelToSketchSpace(pt1)

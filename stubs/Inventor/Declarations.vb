@@ -29,14 +29,6 @@ Partial Public Class BOM
             Nope("BOM.StructuredViewDelimiter")
         End Set
     End Property
-    Public Property [StructuredViewEnabled](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOM.StructuredViewEnabled")
-        End Get
-        Set(v As Object)
-            Nope("BOM.StructuredViewEnabled")
-        End Set
-    End Property
     Public Property [StructuredViewFirstLevelOnly](ParamArray a() As Object) As Object
         Get
             Return Nope("BOM.StructuredViewFirstLevelOnly")
@@ -109,52 +101,9 @@ Partial Public Class DerivedPartComponent
 End Class
 
 Partial Public Class DerivedPartDefinition
-    Public Property [DeriveStyle](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DerivedPartDefinition.DeriveStyle")
-        End Get
-        Set(v As Object)
-            Nope("DerivedPartDefinition.DeriveStyle")
-        End Set
-    End Property
-    Public Function [ExcludeAll](ParamArray a() As Object) As Object
-        Return Nope("DerivedPartDefinition.ExcludeAll")
-    End Function
-    Public Property [IncludeAllSolids](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DerivedPartDefinition.IncludeAllSolids")
-        End Get
-        Set(v As Object)
-            Nope("DerivedPartDefinition.IncludeAllSolids")
-        End Set
-    End Property
-    Public Property [Solids](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DerivedPartDefinition.Solids")
-        End Get
-        Set(v As Object)
-            Nope("DerivedPartDefinition.Solids")
-        End Set
-    End Property
 End Class
 
 Partial Public Class DerivedPartEntity
-    Public Property [IncludeEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DerivedPartEntity.IncludeEntity")
-        End Get
-        Set(v As Object)
-            Nope("DerivedPartEntity.IncludeEntity")
-        End Set
-    End Property
-    Public Property [ReferencedEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DerivedPartEntity.ReferencedEntity")
-        End Get
-        Set(v As Object)
-            Nope("DerivedPartEntity.ReferencedEntity")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Document
@@ -171,14 +120,6 @@ Partial Public Class DrawingDimension
 End Class
 
 Partial Public Class DrawingDocument
-    Public Property [SheetFormats](ParamArray a() As Object) As Object
-        Get
-            Return Nope("DrawingDocument.SheetFormats")
-        End Get
-        Set(v As Object)
-            Nope("DrawingDocument.SheetFormats")
-        End Set
-    End Property
 End Class
 
 Partial Public Class DrawingViews
@@ -188,12 +129,6 @@ Partial Public Class DrawingViews
 End Class
 
 Partial Public Class DrawingView
-    Public Function [SetIncludeStatus](ParamArray a() As Object) As Object
-        Return Nope("DrawingView.SetIncludeStatus")
-    End Function
-    Public Function [SetVisibility](ParamArray a() As Object) As Object
-        Return Nope("DrawingView.SetVisibility")
-    End Function
 End Class
 
 Partial Public Class ExtrudeDefinition
@@ -277,38 +212,6 @@ Partial Public Class MaterialAsset
 End Class
 
 Partial Public Class PartComponentDefinition
-    Public Property [MassProperties](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.MassProperties")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.MassProperties")
-        End Set
-    End Property
-    Public Property [RangeBox](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.RangeBox")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.RangeBox")
-        End Set
-    End Property
-    Public Property [ReferenceComponents](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.ReferenceComponents")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.ReferenceComponents")
-        End Set
-    End Property
-    Public Property [SketchBlockDefinitions](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.SketchBlockDefinitions")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.SketchBlockDefinitions")
-        End Set
-    End Property
 End Class
 
 Partial Public Class PartDocument
@@ -362,36 +265,12 @@ Partial Public Class PlanarSketch
             Nope("PlanarSketch.GeometricConstraints")
         End Set
     End Property
-    Public Property [ModelToSketchSpace](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.ModelToSketchSpace")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.ModelToSketchSpace")
-        End Set
-    End Property
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.Name")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.Name")
-        End Set
-    End Property
     Public Property [NaturalAxisDirection](ParamArray a() As Object) As Object
         Get
             Return Nope("PlanarSketch.NaturalAxisDirection")
         End Get
         Set(v As Object)
             Nope("PlanarSketch.NaturalAxisDirection")
-        End Set
-    End Property
-    Public Property [PlanarEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.PlanarEntity")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.PlanarEntity")
         End Set
     End Property
     Public Property [Profiles](ParamArray a() As Object) As Object
@@ -408,14 +287,6 @@ Partial Public Class PlanarSketch
         End Get
         Set(v As Object)
             Nope("PlanarSketch.Shared")
-        End Set
-    End Property
-    Public Property [SketchBlocks](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.SketchBlocks")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.SketchBlocks")
         End Set
     End Property
     Public Property [SketchCircles](ParamArray a() As Object) As Object
@@ -517,88 +388,18 @@ Partial Public Class RepresentationsManager
 End Class
 
 Partial Public Class Sheet
-    Public Property [PartsLists](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.PartsLists")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.PartsLists")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Sheets
-    Public Function [AddUsingSheetFormat](ParamArray a() As Object) As Object
-        Return Nope("Sheets.AddUsingSheetFormat")
-    End Function
 End Class
 
 Partial Public Class Sketch
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("Sketch.Delete")
-    End Function
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sketch.Name")
-        End Get
-        Set(v As Object)
-            Nope("Sketch.Name")
-        End Set
-    End Property
 End Class
 
 Partial Public Class SketchBlock
-    Public Property [Definition](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchBlock.Definition")
-        End Get
-        Set(v As Object)
-            Nope("SketchBlock.Definition")
-        End Set
-    End Property
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchBlock.Name")
-        End Get
-        Set(v As Object)
-            Nope("SketchBlock.Name")
-        End Set
-    End Property
-    Public Property [Position](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchBlock.Position")
-        End Get
-        Set(v As Object)
-            Nope("SketchBlock.Position")
-        End Set
-    End Property
 End Class
 
 Partial Public Class SketchBlockDefinition
-    Public Property [CopyTo](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchBlockDefinition.CopyTo")
-        End Get
-        Set(v As Object)
-            Nope("SketchBlockDefinition.CopyTo")
-        End Set
-    End Property
-    Public Property [DimensionConstraints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchBlockDefinition.DimensionConstraints")
-        End Get
-        Set(v As Object)
-            Nope("SketchBlockDefinition.DimensionConstraints")
-        End Set
-    End Property
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchBlockDefinition.Name")
-        End Get
-        Set(v As Object)
-            Nope("SketchBlockDefinition.Name")
-        End Set
-    End Property
 End Class
 
 Partial Public Class SketchCircle
@@ -666,14 +467,6 @@ Partial Public Class SplitFeature
         End Get
         Set(v As Object)
             Nope("SplitFeature.Faces")
-        End Set
-    End Property
-    Public Property [RangeBox](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SplitFeature.RangeBox")
-        End Get
-        Set(v As Object)
-            Nope("SplitFeature.RangeBox")
         End Set
     End Property
     Public Property [SurfaceBodies](ParamArray a() As Object) As Object

@@ -26,6 +26,7 @@
 '   A dimension's "direction" is "horizontal", "vertical" or "aligned"; "line" is where its
 '   dimension line lies (y for horizontal, x for vertical, the offset from the measured points for
 '   aligned), by default through the text. Annotations keep their place relative to their view.
+'   Sheet formats, parts lists and what a view hides or includes: see Derived.vb.
 Imports System.IO
 Imports System.Math
 Imports Newtonsoft.Json.Linq
@@ -114,6 +115,7 @@ Partial Public Class DrawingDocument
     Protected Friend Overrides Function WriteJson() As JObject
         Dim j = MyBase.WriteJson()
         j("sheets") = New JArray(Sheets.List.Select(Function(s) s.ToJson()))
+        WriteSheetFormats(j)
         Return j
     End Function
 
@@ -212,6 +214,7 @@ Public Class Sheet
                 Annotations.Add(SheetAnnotation.FromJson(Me, kind, a))
             Next
         Next
+        ReadPartsLists(o)
     End Sub
 
     Friend Function ToJson() As JObject
@@ -219,6 +222,7 @@ Public Class Sheet
         For Each kind In {"centermarks", "centerlines", "balloons", "dimensions"}
             o(kind) = New JArray(Annotations.Where(Function(a) a.Kind = kind).Select(Function(a) a.ToJson()))
         Next
+        WritePartsLists(o)
         Return o
     End Function
 End Class
@@ -390,7 +394,7 @@ Partial Public Class DrawingView
     End Function
 
     Private Function Bodies() As List(Of SurfaceBody)
-        Return CType(CallByName(CallByName(Model, "ComponentDefinition", CallType.Get), "SurfaceBodies", CallType.Get), SurfaceBodies).List.ToList()
+        Return CType(CallByName(CallByName(Model, "ComponentDefinition", CallType.Get), "SurfaceBodies", CallType.Get), SurfaceBodies).List.Where(AddressOf Shows).ToList()
     End Function
 
     ''' <summary>The model's extents seen in the view: min and max of sheet x, then of sheet y (Nothing when empty).</summary>
@@ -465,6 +469,7 @@ Partial Public Class DrawingView
         If o("scale") IsNot Nothing Then v.ScaleString = CStr(o("scale"))
         v.ScaleFromBase = CBool(If(o("scaleFromBase"), False))
         If CStr(o("dimensionType")) = "projected" Then v.GeneralDimensionType = GeneralDimensionTypeEnum.kProjectedGeneralDimension
+        v.ReadShown(o)
         Return v
     End Function
 
@@ -474,6 +479,7 @@ Partial Public Class DrawingView
         If ParentView IsNot Nothing Then o("parent") = ParentView.Name
         If ScaleFromBase Then o("scaleFromBase") = True
         If GeneralDimensionType = GeneralDimensionTypeEnum.kProjectedGeneralDimension Then o("dimensionType") = "projected"
+        WriteShown(o)
         Return o
     End Function
 End Class

@@ -902,6 +902,8 @@ Friend Module Proxies
                 p = New WorkAxisProxy(CType(e, WorkAxis), occ)
             Case TypeOf e Is WorkPoint
                 p = New WorkPointProxy(CType(e, WorkPoint), occ)
+            Case TypeOf e Is PlanarSketch
+                p = New PlanarSketchProxy With {.Name = CType(e, PlanarSketch).Name}
             Case Else
                 Throw New ArgumentException("No proxy for " & e.GetType().Name)
         End Select

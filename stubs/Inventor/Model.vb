@@ -15,6 +15,7 @@
 '                      "at": [x,y,z], "suppressed": false, "grounded": false, "bom": "normal",
 '                      "appearance": "..." , "attributes": { ... } } ]
 '        "file" is the referenced document's path, used verbatim
+'   "sketches", "sketchBlockDefinitions", "splitFeatures": see Sketches.vb
 Imports System.IO
 Imports System.Math
 Imports Newtonsoft.Json.Linq
@@ -209,11 +210,13 @@ Public Class PartComponentDefinition
                 SurfaceBodies.List.Add(SurfaceBody.FromJson(Me, o))
             Next
         End If
+        ReadSketches(j)
     End Sub
 
     Friend Overrides Sub WriteJson(j As JObject)
         MyBase.WriteJson(j)
         j("bodies") = New JArray(SurfaceBodies.List.Select(Function(b) b.ToJson()))
+        WriteSketches(j)
     End Sub
 End Class
 
