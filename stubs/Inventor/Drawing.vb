@@ -117,6 +117,20 @@ Partial Public Class DrawingDocument
         Return j
     End Function
 
+    ''' <summary>What the window's tree shows, in short: views with their places and scales, graphics nodes.</summary>
+    Friend Function Outline() As String
+        Dim s As New Text.StringBuilder
+        For Each sh In Sheets.List
+            For Each v In sh.DrawingViews.List
+                s.Append(v.Name).Append(v.Position.X).Append(",").Append(v.Position.Y).Append(v.ScaleString).Append(v.DrawingCurves.Count)
+            Next
+            For Each cg As ClientGraphics In sh.ClientGraphicsCollection
+                s.Append(cg.Name).Append(cg.Count)
+            Next
+        Next
+        Return s.ToString()
+    End Function
+
     ''' <summary>The window's tree of a drawing: sheets, their views and curves, and client graphics nodes.</summary>
     Friend Sub FillTree(root As System.Windows.Forms.TreeNode)
         For Each s In Sheets.List

@@ -50,6 +50,8 @@ Friend Class MainWindow
             For Each body As SurfaceBody In CType(doc, PartDocument).ComponentDefinition.SurfaceBodies
                 s.Append(body.Name).Append(body.Faces.Count).Append(body.RangeBox.MaxPoint.ToString())
             Next
+        ElseIf TypeOf doc Is DrawingDocument Then
+            s.Append(CType(doc, DrawingDocument).Outline())
         End If
         Return s.ToString()
     End Function
