@@ -37,7 +37,7 @@ Friend Class MainWindow
         watch.Start()
     End Sub
 
-    ''' <summary>What the tree shows, in short: occurrences with their places, bodies with their faces.</summary>
+    ''' <summary>What the tree shows, in short: occurrences with their places and faces, bodies with their faces.</summary>
     Private Function Outline() As String
         Dim doc = TryCast(app.ActiveDocument, Document)
         If doc Is Nothing Then Return ""
@@ -45,6 +45,7 @@ Friend Class MainWindow
         If TypeOf doc Is AssemblyDocument Then
             For Each occ As ComponentOccurrence In CType(doc, AssemblyDocument).ComponentDefinition.Occurrences
                 s.Append(occ.Name).Append(occ.Suppressed).Append(occ.Transformation.Translation.ToString())
+                If Not occ.Suppressed Then s.Append(occ.SurfaceBodies.List.Sum(Function(b) b.Faces.Count))
             Next
         ElseIf TypeOf doc Is PartDocument Then
             For Each body As SurfaceBody In CType(doc, PartDocument).ComponentDefinition.SurfaceBodies
