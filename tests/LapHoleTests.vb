@@ -6,12 +6,12 @@ Imports Inventor
 ''' </summary>
 Public Class LapHoleTests
 
-    ''' <summary>Clicks 放置搭接孔, picks the bar's top face near x = 0, types 距离 and presses OK.</summary>
-    Private Shared Sub Place(host As TestHost, occurrence As String, distance As String)
+    ''' <summary>Clicks 放置搭接孔, picks the bar's top face at x (cm), types 距离 and presses OK.</summary>
+    Private Shared Sub Place(host As TestHost, occurrence As String, distance As String, Optional x As Double = 1)
         host.Click("PlaceHoleCmd")
         Dim form = TestHost.Forms(Of DALVEVIO.PlaceHole)().Single()
         Dim bar As ComponentOccurrence = host.App.ActiveDocument.ComponentDefinition.Occurrences.ItemByName(occurrence)
-        host.App.SelectEntity(bar.SurfaceBodies(1).Faces(6), New Point(1, bar.Transformation.Translation.Y + 1, 51))
+        host.App.SelectEntity(bar.SurfaceBodies(1).Faces(6), New Point(x, bar.Transformation.Translation.Y + 1, 51))
         FixHoleTests.Ctl(Of TextBox)(form, "tbOffset").Text = distance
         FixHoleTests.Ctl(Of Button)(form, "btnOK").PerformClick()
     End Sub
@@ -31,6 +31,23 @@ Public Class LapHoleTests
                        Assert.All(holes, Sub(h) Assert.Equal(radius, h.Radius, 6))
                        Assert.Equal(xs, holes.Select(Function(h) Math.Round(h.BasePoint.X, 6)))
                        Assert.Equal(ys, holes.Select(Function(h) Math.Round(h.BasePoint.Y, 6)))
+                       Assert.Empty(host.Dialogs.Messages)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Both_ends_of_one_bar_keep_their_holes()
+        Ui.Run(Sub()
+                   Using host As New TestHost("holes/Bars.iam")
+                       Place(host, "Bar80:1", "25", 1)
+                       Place(host, "Bar80:1", "25", 99)
+
+                       Dim bar As ComponentOccurrence = host.App.ActiveDocument.ComponentDefinition.Occurrences.ItemByName("Bar80:1")
+                       Dim part As PartComponentDefinition = bar.Definition
+                       Assert.Equal({"HoleLongX1:1", "HoleLongX1:2"}, CType(part.Features, PartFeatures).iFeatures.Cast(Of iFeature)().Select(Function(f) f.Name))
+                       Dim xs = FixHoleTests.Holes(host, "Bar80:1").Select(Function(h) Math.Round(h.BasePoint.X, 6)).OrderBy(Function(x) x)
+                       Assert.Equal({2.15, 2.85, 97.15, 97.85}, xs)
                        Assert.Empty(host.Dialogs.Messages)
                    End Using
                End Sub)
