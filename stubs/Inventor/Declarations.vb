@@ -17,47 +17,15 @@ Partial Public Class AssemblyComponentDefinition
             Nope("AssemblyComponentDefinition.BOM")
         End Set
     End Property
-    Public Property [Parent](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.Parent")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.Parent")
-        End Set
-    End Property
 End Class
 
 Partial Public Class AssemblyConstraint
 End Class
 
 Partial Public Class AssemblyDocument
-    Public Property [AppearanceAssets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.AppearanceAssets")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.AppearanceAssets")
-        End Set
-    End Property
-    Public Property [Assets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.Assets")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.Assets")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Asset
-    Public Property [Item](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Asset.Item")
-        End Get
-        Set(v As Object)
-            Nope("Asset.Item")
-        End Set
-    End Property
 End Class
 
 Partial Public Class BOMRow
@@ -177,14 +145,6 @@ Partial Public Class Centermark
 End Class
 
 Partial Public Class ColorAssetValue
-    Public Property [Value](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ColorAssetValue.Value")
-        End Get
-        Set(v As Object)
-            Nope("ColorAssetValue.Value")
-        End Set
-    End Property
 End Class
 
 Partial Public Class CommandManager
@@ -252,14 +212,6 @@ Partial Public Class DerivedPartEntity
 End Class
 
 Partial Public Class Document
-    Public Property [activematerial](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.activematerial")
-        End Get
-        Set(v As Object)
-            Nope("Document.activematerial")
-        End Set
-    End Property
 End Class
 
 Partial Public Class DrawingCurve
@@ -521,22 +473,6 @@ Partial Public Class ExtrudeFeature
 End Class
 
 Partial Public Class Face
-    Public Property [InternalName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Face.InternalName")
-        End Get
-        Set(v As Object)
-            Nope("Face.InternalName")
-        End Set
-    End Property
-    Public Property [IsParamReversed](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Face.IsParamReversed")
-        End Get
-        Set(v As Object)
-            Nope("Face.IsParamReversed")
-        End Set
-    End Property
     Public Property [ThreadInfos](ParamArray a() As Object) As Object
         Get
             Return Nope("Face.ThreadInfos")
@@ -566,14 +502,6 @@ End Class
 
 Partial Public Class FlushConstraint
     Inherits AssemblyConstraint
-    Public Property [AttributeSets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("FlushConstraint.AttributeSets")
-        End Get
-        Set(v As Object)
-            Nope("FlushConstraint.AttributeSets")
-        End Set
-    End Property
 End Class
 
 Partial Public Class GeometryIntent
@@ -635,22 +563,6 @@ Partial Public Class PartComponentDefinition
 End Class
 
 Partial Public Class PartDocument
-    Public Property [ActiveMaterial](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.ActiveMaterial")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.ActiveMaterial")
-        End Set
-    End Property
-    Public Property [Assets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.Assets")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.Assets")
-        End Set
-    End Property
 End Class
 
 Partial Public Class PartFeatures
@@ -915,14 +827,6 @@ Partial Public Class Sheet
 End Class
 
 Partial Public Class SheetMetalComponentDefinition
-    Public Property [ActiveSheetMetalStyle](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
-        End Get
-        Set(v As Object)
-            Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Sketch
@@ -1099,14 +1003,6 @@ Partial Public Class WorkAxis
 End Class
 
 Partial Public Class WorkPlanes
-    Public Property [AddByPlaneAndOffset](ParamArray a() As Object) As Object
-        Get
-            Return Nope("WorkPlanes.AddByPlaneAndOffset")
-        End Get
-        Set(v As Object)
-            Nope("WorkPlanes.AddByPlaneAndOffset")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeature
