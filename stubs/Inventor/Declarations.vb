@@ -9,47 +9,15 @@ Friend Module Missing
 End Module
 
 Partial Public Class AssemblyComponentDefinition
-    Public Property [Parent](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.Parent")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.Parent")
-        End Set
-    End Property
 End Class
 
 Partial Public Class AssemblyConstraint
 End Class
 
 Partial Public Class AssemblyDocument
-    Public Property [AppearanceAssets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.AppearanceAssets")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.AppearanceAssets")
-        End Set
-    End Property
-    Public Property [Assets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.Assets")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.Assets")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Asset
-    Public Property [Item](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Asset.Item")
-        End Get
-        Set(v As Object)
-            Nope("Asset.Item")
-        End Set
-    End Property
 End Class
 
 Partial Public Class BOM
@@ -129,14 +97,6 @@ Partial Public Class Centermark
 End Class
 
 Partial Public Class ColorAssetValue
-    Public Property [Value](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ColorAssetValue.Value")
-        End Get
-        Set(v As Object)
-            Nope("ColorAssetValue.Value")
-        End Set
-    End Property
 End Class
 
 Partial Public Class CommandManager
@@ -201,14 +161,6 @@ Partial Public Class DerivedPartEntity
 End Class
 
 Partial Public Class Document
-    Public Property [activematerial](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.activematerial")
-        End Get
-        Set(v As Object)
-            Nope("Document.activematerial")
-        End Set
-    End Property
 End Class
 
 Partial Public Class DrawingCurve
@@ -273,22 +225,6 @@ Partial Public Class ExtrudeFeature
 End Class
 
 Partial Public Class Face
-    Public Property [InternalName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Face.InternalName")
-        End Get
-        Set(v As Object)
-            Nope("Face.InternalName")
-        End Set
-    End Property
-    Public Property [IsParamReversed](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Face.IsParamReversed")
-        End Get
-        Set(v As Object)
-            Nope("Face.IsParamReversed")
-        End Set
-    End Property
     Public Property [ThreadInfos](ParamArray a() As Object) As Object
         Get
             Return Nope("Face.ThreadInfos")
@@ -318,14 +254,6 @@ End Class
 
 Partial Public Class FlushConstraint
     Inherits AssemblyConstraint
-    Public Property [AttributeSets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("FlushConstraint.AttributeSets")
-        End Get
-        Set(v As Object)
-            Nope("FlushConstraint.AttributeSets")
-        End Set
-    End Property
 End Class
 
 Partial Public Class GeometryIntent
@@ -352,14 +280,6 @@ Partial Public Class MaterialAsset
 End Class
 
 Partial Public Class PartComponentDefinition
-    Public Property [Features](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.Features")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.Features")
-        End Set
-    End Property
     Public Property [MassProperties](ParamArray a() As Object) As Object
         Get
             Return Nope("PartComponentDefinition.MassProperties")
@@ -392,44 +312,12 @@ Partial Public Class PartComponentDefinition
             Nope("PartComponentDefinition.SketchBlockDefinitions")
         End Set
     End Property
-    Public Property [Sketches](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.Sketches")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.Sketches")
-        End Set
-    End Property
 End Class
 
 Partial Public Class PartDocument
-    Public Property [ActiveMaterial](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.ActiveMaterial")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.ActiveMaterial")
-        End Set
-    End Property
-    Public Property [Assets](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.Assets")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.Assets")
-        End Set
-    End Property
 End Class
 
 Partial Public Class PartFeatures
-    Public Property [iFeatures](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartFeatures.iFeatures")
-        End Get
-        Set(v As Object)
-            Nope("PartFeatures.iFeatures")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Path
@@ -445,14 +333,6 @@ End Class
 
 Partial Public Class PlanarSketch
     Inherits Sketch
-    Public Property [AddByProjectingEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.AddByProjectingEntity")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.AddByProjectingEntity")
-        End Set
-    End Property
     Public Property [AddStraightSlotBySlotCenter](ParamArray a() As Object) As Object
         Get
             Return Nope("PlanarSketch.AddStraightSlotBySlotCenter")
@@ -475,14 +355,6 @@ Partial Public Class PlanarSketch
         End Get
         Set(v As Object)
             Nope("PlanarSketch.AxisIsX")
-        End Set
-    End Property
-    Public Property [DimensionConstraints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.DimensionConstraints")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.DimensionConstraints")
         End Set
     End Property
     Public Property [GeometricConstraints](ParamArray a() As Object) As Object
@@ -563,14 +435,6 @@ Partial Public Class PlanarSketch
         End Get
         Set(v As Object)
             Nope("PlanarSketch.SketchLines")
-        End Set
-    End Property
-    Public Property [SketchPoints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.SketchPoints")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.SketchPoints")
         End Set
     End Property
     Public Property [Visible](ParamArray a() As Object) As Object
@@ -667,22 +531,6 @@ Partial Public Class Sheet
 End Class
 
 Partial Public Class SheetMetalComponentDefinition
-    Public Property [ActiveSheetMetalStyle](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
-        End Get
-        Set(v As Object)
-            Nope("SheetMetalComponentDefinition.ActiveSheetMetalStyle")
-        End Set
-    End Property
-    Public Property [Features](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SheetMetalComponentDefinition.Features")
-        End Get
-        Set(v As Object)
-            Nope("SheetMetalComponentDefinition.Features")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Sheets
@@ -692,39 +540,15 @@ Partial Public Class Sheets
 End Class
 
 Partial Public Class Sketch
-    Public Property [AddByProjectingEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sketch.AddByProjectingEntity")
-        End Get
-        Set(v As Object)
-            Nope("Sketch.AddByProjectingEntity")
-        End Set
-    End Property
     Public Function [Delete](ParamArray a() As Object) As Object
         Return Nope("Sketch.Delete")
     End Function
-    Public Property [DimensionConstraints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sketch.DimensionConstraints")
-        End Get
-        Set(v As Object)
-            Nope("Sketch.DimensionConstraints")
-        End Set
-    End Property
     Public Property [Name](ParamArray a() As Object) As Object
         Get
             Return Nope("Sketch.Name")
         End Get
         Set(v As Object)
             Nope("Sketch.Name")
-        End Set
-    End Property
-    Public Property [SketchPoints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sketch.SketchPoints")
-        End Get
-        Set(v As Object)
-            Nope("Sketch.SketchPoints")
         End Set
     End Property
 End Class
@@ -795,22 +619,6 @@ End Class
 
 Partial Public Class SketchLine
     Inherits SketchEntity
-    Public Property [EndSketchPoint](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.EndSketchPoint")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.EndSketchPoint")
-        End Set
-    End Property
-    Public Property [Geometry](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.Geometry")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.Geometry")
-        End Set
-    End Property
     Public Property [Geometry3d](ParamArray a() As Object) As Object
         Get
             Return Nope("SketchLine.Geometry3d")
@@ -843,14 +651,6 @@ Partial Public Class SketchLine
             Nope("SketchLine.ReferencedEntity")
         End Set
     End Property
-    Public Property [StartSketchPoint](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.StartSketchPoint")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.StartSketchPoint")
-        End Set
-    End Property
 End Class
 
 Partial Public Class SketchPoint
@@ -861,14 +661,6 @@ Partial Public Class SketchPoint
         End Get
         Set(v As Object)
             Nope("SketchPoint.Geometry")
-        End Set
-    End Property
-    Public Property [HoleCenter](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchPoint.HoleCenter")
-        End Get
-        Set(v As Object)
-            Nope("SketchPoint.HoleCenter")
         End Set
     End Property
 End Class
@@ -901,28 +693,12 @@ Partial Public Class SplitFeature
 End Class
 
 Partial Public Class TwoPointDistanceDimConstraint
-    Public Property [Parameter](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TwoPointDistanceDimConstraint.Parameter")
-        End Get
-        Set(v As Object)
-            Nope("TwoPointDistanceDimConstraint.Parameter")
-        End Set
-    End Property
 End Class
 
 Partial Public Class VirtualComponentDefinition
 End Class
 
 Partial Public Class WorkAxes
-    Public Property [AddByNormalToSurface](ParamArray a() As Object) As Object
-        Get
-            Return Nope("WorkAxes.AddByNormalToSurface")
-        End Get
-        Set(v As Object)
-            Nope("WorkAxes.AddByNormalToSurface")
-        End Set
-    End Property
 End Class
 
 Partial Public Class WorkAxis
@@ -937,89 +713,25 @@ Partial Public Class WorkAxis
 End Class
 
 Partial Public Class WorkPlanes
-    Public Property [AddByPlaneAndOffset](ParamArray a() As Object) As Object
-        Get
-            Return Nope("WorkPlanes.AddByPlaneAndOffset")
-        End Get
-        Set(v As Object)
-            Nope("WorkPlanes.AddByPlaneAndOffset")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeature
-    Public Property [Parameters](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeature.Parameters")
-        End Get
-        Set(v As Object)
-            Nope("iFeature.Parameters")
-        End Set
-    End Property
-    Public Property [Sketches](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeature.Sketches")
-        End Get
-        Set(v As Object)
-            Nope("iFeature.Sketches")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureDefinition
-    Public Property [iFeatureInputs](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureDefinition.iFeatureInputs")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureDefinition.iFeatureInputs")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureEntityInput
     Inherits iFeatureInput
-    Public Property [Entity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureEntityInput.Entity")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureEntityInput.Entity")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureInput
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureInput.Name")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureInput.Name")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureParameterInput
     Inherits iFeatureInput
-    Public Property [Expression](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureParameterInput.Expression")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureParameterInput.Expression")
-        End Set
-    End Property
 End Class
 
 Partial Public Class iFeatureSketchPlaneInput
     Inherits iFeatureInput
-    Public Property [PlaneInput](ParamArray a() As Object) As Object
-        Get
-            Return Nope("iFeatureSketchPlaneInput.PlaneInput")
-        End Get
-        Set(v As Object)
-            Nope("iFeatureSketchPlaneInput.PlaneInput")
-        End Set
-    End Property
 End Class

@@ -391,7 +391,7 @@ Public Class ComponentOccurrence
             _appearance = v
         End Set
     End Property
-    Private _appearance As Asset
+    Friend _appearance As Asset
 
     Public ReadOnly Property DefinitionDocumentType As DocumentTypeEnum
         Get
