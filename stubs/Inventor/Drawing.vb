@@ -119,6 +119,20 @@ Partial Public Class DrawingDocument
         Return j
     End Function
 
+    ''' <summary>What the window's tree shows, in short: views with their places and scales, graphics nodes.</summary>
+    Friend Function Outline() As String
+        Dim s As New Text.StringBuilder
+        For Each sh In Sheets.List
+            For Each v In sh.DrawingViews.List
+                s.Append(v.Name).Append(v.Position.X).Append(",").Append(v.Position.Y).Append(v.ScaleString).Append(v.DrawingCurves.Count)
+            Next
+            For Each cg As ClientGraphics In sh.ClientGraphicsCollection
+                s.Append(cg.Name).Append(cg.Count)
+            Next
+        Next
+        Return s.ToString()
+    End Function
+
     ''' <summary>The window's tree of a drawing: sheets, their views and curves, and client graphics nodes.</summary>
     Friend Sub FillTree(root As System.Windows.Forms.TreeNode)
         For Each s In Sheets.List
@@ -788,12 +802,12 @@ Partial Public Class DrawingDimension
             Dim c = View.Position
             Select Case Direction
                 Case DimensionTypeEnum.kHorizontalDimensionType
-                    Return New LineSegment2d(New Point2d(a.X, c.Y + LineOffset), New Point2d(b.X, c.Y + LineOffset))
+                    Return New LineSegment2d With {.StartPoint = New Point2d(a.X, c.Y + LineOffset), .EndPoint = New Point2d(b.X, c.Y + LineOffset)}
                 Case DimensionTypeEnum.kVerticalDimensionType
-                    Return New LineSegment2d(New Point2d(c.X + LineOffset, a.Y), New Point2d(c.X + LineOffset, b.Y))
+                    Return New LineSegment2d With {.StartPoint = New Point2d(c.X + LineOffset, a.Y), .EndPoint = New Point2d(c.X + LineOffset, b.Y)}
                 Case Else
                     Dim n = Normal(a, b)
-                    Return New LineSegment2d(New Point2d(a.X + n.X * LineOffset, a.Y + n.Y * LineOffset), New Point2d(b.X + n.X * LineOffset, b.Y + n.Y * LineOffset))
+                    Return New LineSegment2d With {.StartPoint = New Point2d(a.X + n.X * LineOffset, a.Y + n.Y * LineOffset), .EndPoint = New Point2d(b.X + n.X * LineOffset, b.Y + n.Y * LineOffset)}
             End Select
         End Get
     End Property
@@ -877,21 +891,7 @@ Public Class DimensionText
     End Property
 End Class
 
-Public Class LineSegment2d
-    Public Property StartPoint As Point2d
-    Public Property EndPoint As Point2d
-
-    Public Sub New(startPoint As Point2d, endPoint As Point2d)
-        Me.StartPoint = startPoint
-        Me.EndPoint = endPoint
-    End Sub
-
-    Public ReadOnly Property MidPoint As Point2d
-        Get
-            Return New Point2d((StartPoint.X + EndPoint.X) / 2, (StartPoint.Y + EndPoint.Y) / 2)
-        End Get
-    End Property
-
+Partial Public Class LineSegment2d
     ''' <summary>The distance from a point to the nearest point of the segment.</summary>
     Public Function DistanceTo(Point As Point2d) As Double
         Dim dx = EndPoint.X - StartPoint.X, dy = EndPoint.Y - StartPoint.Y
