@@ -232,7 +232,7 @@ Public Class DsnChkAss
 
                 If InStr(Me.DataGridView2.Rows(0).Cells(Me.DesC.Index).Value, "+") <> 0 Then
                     Me.DataGridView2.Rows(0).Cells(Me.DesC.Index).Style.BackColor = Color.Orange
-                    Me.DataGridView2.Rows(0).Cells(Me.DesC.Index).ToolTipText = "描述中不得包含"
+                    Me.DataGridView2.Rows(0).Cells(Me.DesC.Index).ToolTipText = "描述中不得包含+"
                     g_inventorApplication.ActiveDocument.PropertySets("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
                     oerrorcount += 1
 

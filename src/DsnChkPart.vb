@@ -372,4 +372,16 @@ Public Class DsnChkPart
             MsgBox("请检查自定义特性 外形尺寸 ")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The picture cells hold the image file's bytes. Mono's grid does not turn bytes into an
+    ''' image itself (it throws when it paints the cell), so they are converted here the way the
+    ''' grid does it on Windows, with ImageConverter.
+    ''' </summary>
+    Private Sub DataGridView2_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DataGridView2.CellFormatting
+        If TypeOf e.Value Is Byte() Then
+            e.Value = New System.Drawing.ImageConverter().ConvertFrom(e.Value)
+            e.FormattingApplied = True
+        End If
+    End Sub
 End Class

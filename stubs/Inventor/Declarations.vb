@@ -9,14 +9,6 @@ Friend Module Missing
 End Module
 
 Partial Public Class AssemblyComponentDefinition
-    Public Property [BOM](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.BOM")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.BOM")
-        End Set
-    End Property
     Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
@@ -31,14 +23,6 @@ Partial Public Class AssemblyComponentDefinition
         End Get
         Set(v As Object)
             Nope("AssemblyComponentDefinition.Parent")
-        End Set
-    End Property
-    Public Property [RepresentationsManager](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.RepresentationsManager")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.RepresentationsManager")
         End Set
     End Property
 End Class
@@ -79,14 +63,6 @@ Partial Public Class AssemblyDocument
             Nope("AssemblyDocument.GraphicsDataSetsCollection")
         End Set
     End Property
-    Public Property [LevelOfDetailName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.LevelOfDetailName")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.LevelOfDetailName")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Asset
@@ -101,69 +77,13 @@ Partial Public Class Asset
 End Class
 
 Partial Public Class BOMRow
-    Public Property [BOMStructure](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMRow.BOMStructure")
-        End Get
-        Set(v As Object)
-            Nope("BOMRow.BOMStructure")
-        End Set
-    End Property
-    Public Property [ChildRows](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMRow.ChildRows")
-        End Get
-        Set(v As Object)
-            Nope("BOMRow.ChildRows")
-        End Set
-    End Property
-    Public Property [ComponentDefinitions](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMRow.ComponentDefinitions")
-        End Get
-        Set(v As Object)
-            Nope("BOMRow.ComponentDefinitions")
-        End Set
-    End Property
-    Public Property [ItemNumber](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMRow.ItemNumber")
-        End Get
-        Set(v As Object)
-            Nope("BOMRow.ItemNumber")
-        End Set
-    End Property
-    Public Property [TotalQuantity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMRow.TotalQuantity")
-        End Get
-        Set(v As Object)
-            Nope("BOMRow.TotalQuantity")
-        End Set
-    End Property
 End Class
 
 Partial Public Class BOMRowsEnumerator
     Inherits InvList(Of BOMRow)
-    Public Property [Count](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMRowsEnumerator.Count")
-        End Get
-        Set(v As Object)
-            Nope("BOMRowsEnumerator.Count")
-        End Set
-    End Property
 End Class
 
 Partial Public Class BOMView
-    Public Property [BOMRows](ParamArray a() As Object) As Object
-        Get
-            Return Nope("BOMView.BOMRows")
-        End Get
-        Set(v As Object)
-            Nope("BOMView.BOMRows")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Balloon
@@ -812,9 +732,6 @@ Partial Public Class InterferenceResults
 End Class
 
 Partial Public Class LevelOfDetailRepresentation
-    Public Function [Activate](ParamArray a() As Object) As Object
-        Return Nope("LevelOfDetailRepresentation.Activate")
-    End Function
 End Class
 
 Partial Public Class LineGraphics
@@ -1216,22 +1133,6 @@ Partial Public Class RectangularPatternFeatureDefinition
 End Class
 
 Partial Public Class RepresentationsManager
-    Public Property [ActiveLevelOfDetailRepresentation](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RepresentationsManager.ActiveLevelOfDetailRepresentation")
-        End Get
-        Set(v As Object)
-            Nope("RepresentationsManager.ActiveLevelOfDetailRepresentation")
-        End Set
-    End Property
-    Public Property [LevelOfDetailRepresentations](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RepresentationsManager.LevelOfDetailRepresentations")
-        End Get
-        Set(v As Object)
-            Nope("RepresentationsManager.LevelOfDetailRepresentations")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Sheet
