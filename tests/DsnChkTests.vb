@@ -10,8 +10,8 @@ Imports System.Reflection
 Public Class DsnChkTests
 
     Private Shared Function Check(Of T As Form)(host As TestHost, button As String) As DataGridView
-        DirectCast(host.App.CommandManager.ControlDefinitions.Item(button), Inventor.ButtonDefinition).Execute()
-        Return DirectCast(Application.OpenForms.OfType(Of T)().Single().Controls.Find("DataGridView2", True).Single(), DataGridView)
+        host.Click(button)
+        Return DirectCast(TestHost.Forms(Of T)().Single().Controls.Find("DataGridView2", True).Single(), DataGridView)
     End Function
 
     Private Shared Function CheckAssembly(host As TestHost) As DataGridView
