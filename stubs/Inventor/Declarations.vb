@@ -9,14 +9,6 @@ Friend Module Missing
 End Module
 
 Partial Public Class AssemblyComponentDefinition
-    Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyComponentDefinition.ClientGraphicsCollection")
-        End Set
-    End Property
     Public Property [Parent](ParamArray a() As Object) As Object
         Get
             Return Nope("AssemblyComponentDefinition.Parent")
@@ -45,14 +37,6 @@ Partial Public Class AssemblyDocument
         End Get
         Set(v As Object)
             Nope("AssemblyDocument.Assets")
-        End Set
-    End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("AssemblyDocument.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("AssemblyDocument.GraphicsDataSetsCollection")
         End Set
     End Property
 End Class
@@ -128,36 +112,6 @@ Partial Public Class Centermark
     End Function
 End Class
 
-Partial Public Class ClientGraphics
-    Inherits InvList(Of GraphicsNode)
-    Public Property [AddNode](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ClientGraphics.AddNode")
-        End Get
-        Set(v As Object)
-            Nope("ClientGraphics.AddNode")
-        End Set
-    End Property
-    Public Property [Count](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ClientGraphics.Count")
-        End Get
-        Set(v As Object)
-            Nope("ClientGraphics.Count")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("ClientGraphics.Delete")
-    End Function
-End Class
-
-Partial Public Class ClientGraphicsCollection
-    Inherits InvList(Of ClientGraphics)
-    Public Function [Add](ParamArray a() As Object) As Object
-        Return Nope("ClientGraphicsCollection.Add")
-    End Function
-End Class
-
 Partial Public Class ColorAssetValue
     Public Property [Value](ParamArray a() As Object) As Object
         Get
@@ -176,44 +130,9 @@ Partial Public Class CommandManager
 End Class
 
 Partial Public Class ComponentDefinition
-    Public Property [SurfaceBodies](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ComponentDefinition.SurfaceBodies")
-        End Get
-        Set(v As Object)
-            Nope("ComponentDefinition.SurfaceBodies")
-        End Set
-    End Property
 End Class
 
 Partial Public Class ComponentOccurrence
-    Public Property [ReferencedDocumentDescriptor](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
-        End Get
-        Set(v As Object)
-            Nope("ComponentOccurrence.ReferencedDocumentDescriptor")
-        End Set
-    End Property
-End Class
-
-Partial Public Class CurveGraphics
-    Public Property [LineScale](ParamArray a() As Object) As Object
-        Get
-            Return Nope("CurveGraphics.LineScale")
-        End Get
-        Set(v As Object)
-            Nope("CurveGraphics.LineScale")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("CurveGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("CurveGraphics.LineWeight")
-        End Set
-    End Property
 End Class
 
 Partial Public Class DerivedPartComponent
@@ -269,22 +188,6 @@ Partial Public Class DerivedPartEntity
 End Class
 
 Partial Public Class Document
-    Public Property [ReferencedDocumentDescriptors](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.ReferencedDocumentDescriptors")
-        End Get
-        Set(v As Object)
-            Nope("Document.ReferencedDocumentDescriptors")
-        End Set
-    End Property
-    Public Property [ReferencedDocuments](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Document.ReferencedDocuments")
-        End Get
-        Set(v As Object)
-            Nope("Document.ReferencedDocuments")
-        End Set
-    End Property
     Public Property [activematerial](ParamArray a() As Object) As Object
         Get
             Return Nope("Document.activematerial")
@@ -413,9 +316,6 @@ Partial Public Class DrawingDocument
             Nope("DrawingDocument.ReferencedDocuments")
         End Set
     End Property
-    Public Function [SaveAsInventorDWG](ParamArray a() As Object) As Object
-        Return Nope("DrawingDocument.SaveAsInventorDWG")
-    End Function
     Public Property [SheetFormats](ParamArray a() As Object) As Object
         Get
             Return Nope("DrawingDocument.SheetFormats")
@@ -623,100 +523,6 @@ Partial Public Class GeometryIntent
     End Property
 End Class
 
-Partial Public Class GraphicsColorSet
-    Public Function [Add](ParamArray a() As Object) As Object
-        Return Nope("GraphicsColorSet.Add")
-    End Function
-End Class
-
-Partial Public Class GraphicsCoordinateSet
-    Public Function [PutCoordinates](ParamArray a() As Object) As Object
-        Return Nope("GraphicsCoordinateSet.PutCoordinates")
-    End Function
-End Class
-
-Partial Public Class GraphicsDataSets
-    Public Property [CreateColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsDataSets.CreateColorSet")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsDataSets.CreateColorSet")
-        End Set
-    End Property
-    Public Property [CreateCoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsDataSets.CreateCoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsDataSets.CreateCoordinateSet")
-        End Set
-    End Property
-End Class
-
-Partial Public Class GraphicsNode
-    Inherits InvList(Of Object)
-    Public Property [AddLineGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddLineGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddLineGraphics")
-        End Set
-    End Property
-    Public Property [AddLineStripGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddLineStripGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddLineStripGraphics")
-        End Set
-    End Property
-    Public Property [AddTextGraphics](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.AddTextGraphics")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.AddTextGraphics")
-        End Set
-    End Property
-    Public Property [Count](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Count")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Count")
-        End Set
-    End Property
-    Public Function [Delete](ParamArray a() As Object) As Object
-        Return Nope("GraphicsNode.Delete")
-    End Function
-    Public Property [DisplayName](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.DisplayName")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.DisplayName")
-        End Set
-    End Property
-    Public Property [Item](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Item")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Item")
-        End Set
-    End Property
-    Public Property [Selectable](ParamArray a() As Object) As Object
-        Get
-            Return Nope("GraphicsNode.Selectable")
-        End Get
-        Set(v As Object)
-            Nope("GraphicsNode.Selectable")
-        End Set
-    End Property
-End Class
-
 Partial Public Class HighlightSet
 End Class
 
@@ -726,96 +532,10 @@ End Class
 Partial Public Class LevelOfDetailRepresentation
 End Class
 
-Partial Public Class LineGraphics
-    Public Property [BurnThrough](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.BurnThrough")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.BurnThrough")
-        End Set
-    End Property
-    Public Property [ColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.ColorSet")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.ColorSet")
-        End Set
-    End Property
-    Public Property [CoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.CoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.CoordinateSet")
-        End Set
-    End Property
-    Public Property [LineScale](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.LineScale")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.LineScale")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("LineGraphics.LineWeight")
-        End Set
-    End Property
-End Class
-
-Partial Public Class LineStripGraphics
-    Public Property [BurnThrough](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.BurnThrough")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.BurnThrough")
-        End Set
-    End Property
-    Public Property [ColorSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.ColorSet")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.ColorSet")
-        End Set
-    End Property
-    Public Property [CoordinateSet](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.CoordinateSet")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.CoordinateSet")
-        End Set
-    End Property
-    Public Property [LineWeight](ParamArray a() As Object) As Object
-        Get
-            Return Nope("LineStripGraphics.LineWeight")
-        End Get
-        Set(v As Object)
-            Nope("LineStripGraphics.LineWeight")
-        End Set
-    End Property
-End Class
-
 Partial Public Class MaterialAsset
 End Class
 
 Partial Public Class PartComponentDefinition
-    Public Property [ClientGraphicsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartComponentDefinition.ClientGraphicsCollection")
-        End Get
-        Set(v As Object)
-            Nope("PartComponentDefinition.ClientGraphicsCollection")
-        End Set
-    End Property
     Public Property [Features](ParamArray a() As Object) As Object
         Get
             Return Nope("PartComponentDefinition.Features")
@@ -881,14 +601,6 @@ Partial Public Class PartDocument
         End Get
         Set(v As Object)
             Nope("PartDocument.Assets")
-        End Set
-    End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PartDocument.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("PartDocument.GraphicsDataSetsCollection")
         End Set
     End Property
 End Class
@@ -1176,14 +888,6 @@ Partial Public Class Sheet
             Nope("Sheet.DrawingViews")
         End Set
     End Property
-    Public Property [GraphicsDataSetsCollection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sheet.GraphicsDataSetsCollection")
-        End Get
-        Set(v As Object)
-            Nope("Sheet.GraphicsDataSetsCollection")
-        End Set
-    End Property
     Public Property [PartsLists](ParamArray a() As Object) As Object
         Get
             Return Nope("Sheet.PartsLists")
@@ -1418,76 +1122,6 @@ Partial Public Class SplitFeature
         End Get
         Set(v As Object)
             Nope("SplitFeature.SurfaceBodies")
-        End Set
-    End Property
-End Class
-
-Partial Public Class TextGraphics
-    Public Property [Anchor](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Anchor")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Anchor")
-        End Set
-    End Property
-    Public Property [Bold](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Bold")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Bold")
-        End Set
-    End Property
-    Public Property [Font](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Font")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Font")
-        End Set
-    End Property
-    Public Property [FontSize](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.FontSize")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.FontSize")
-        End Set
-    End Property
-    Public Property [HorizontalAlignment](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.HorizontalAlignment")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.HorizontalAlignment")
-        End Set
-    End Property
-    Public Property [Italic](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Italic")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Italic")
-        End Set
-    End Property
-    Public Function [PutTextColor](ParamArray a() As Object) As Object
-        Return Nope("TextGraphics.PutTextColor")
-    End Function
-    Public Property [Text](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.Text")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.Text")
-        End Set
-    End Property
-    Public Property [VerticalAlignment](ParamArray a() As Object) As Object
-        Get
-            Return Nope("TextGraphics.VerticalAlignment")
-        End Get
-        Set(v As Object)
-            Nope("TextGraphics.VerticalAlignment")
         End Set
     End Property
 End Class
