@@ -318,9 +318,7 @@ Public Class SplitBars
                         nB_I = 1
                         Dim nBy = oSBDS.Count
                         While nB_I <= nBy
-                            ' The blue RGB prefix has a space after each comma, unlike the other
-                            ' three.
-                            If oSBDS.Item(nB_I).faces.item(1).Appearance.DisplayName.ToString.StartsWith(48 & ", " & 135 & ", " & 227) Or oSBDS.Item(nB_I).faces.item(1).Appearance.DisplayName.ToString.StartsWith("蓝色" & " - " & "墙漆" & " - " & "有光泽") Then
+                            If oSBDS.Item(nB_I).faces.item(1).Appearance.DisplayName.ToString.StartsWith(48 & "," & 135 & "," & 227) Or oSBDS.Item(nB_I).faces.item(1).Appearance.DisplayName.ToString.StartsWith("蓝色" & " - " & "墙漆" & " - " & "有光泽") Then
                                 oSBD = oSBDS.Item(nB_I)
                                 Try
                                     SplitBar(oSkl, oSBD)

@@ -75,6 +75,13 @@ Public Class Application
         End Get
     End Property
 
+    ''' <summary>Whether the window is up for a user (the host), not only made for its handle.</summary>
+    Friend ReadOnly Property WindowShown As Boolean
+        Get
+            Return window IsNot Nothing AndAlso Not window.IsDisposed AndAlso window.Visible
+        End Get
+    End Property
+
     Public ReadOnly Property MainFrameHWND As Integer
         Get
             Return MainWindow.Handle.ToInt32()
@@ -114,6 +121,8 @@ Public Class CommandManager
     Friend ReadOnly Running As New List(Of InteractionEvents)
     ''' <summary>The answer the next Pick returns (Nothing: the user pressed Esc).</summary>
     Public Property PickAnswer As Object
+    ''' <summary>While set, Pick waits for the window: a click on an entity of this kind in its tree, or Esc.</summary>
+    Friend PickFilter As SelectionFilterEnum?
 
     Public Sub New(app As Application)
         Me.app = app
@@ -126,6 +135,13 @@ Public Class CommandManager
 
     Public Function Pick(filter As SelectionFilterEnum, prompt As String) As Object
         app.StatusBarText = prompt
+        If PickAnswer Is Nothing AndAlso app.WindowShown Then
+            PickFilter = filter
+            While PickFilter.HasValue
+                Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            End While
+        End If
         Dim answer = PickAnswer
         PickAnswer = Nothing
         Return answer

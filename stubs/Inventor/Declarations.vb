@@ -448,28 +448,9 @@ Partial Public Class DrawingView
 End Class
 
 Partial Public Class ExtrudeDefinition
-    Public Property [AffectedBodies](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ExtrudeDefinition.AffectedBodies")
-        End Get
-        Set(v As Object)
-            Nope("ExtrudeDefinition.AffectedBodies")
-        End Set
-    End Property
-    Public Function [SetDistanceExtent](ParamArray a() As Object) As Object
-        Return Nope("ExtrudeDefinition.SetDistanceExtent")
-    End Function
 End Class
 
 Partial Public Class ExtrudeFeature
-    Public Property [Faces](ParamArray a() As Object) As Object
-        Get
-            Return Nope("ExtrudeFeature.Faces")
-        End Get
-        Set(v As Object)
-            Nope("ExtrudeFeature.Faces")
-        End Set
-    End Property
 End Class
 
 Partial Public Class Face
@@ -581,116 +562,12 @@ End Class
 
 Partial Public Class PlanarSketch
     Inherits Sketch
-    Public Property [AddStraightSlotBySlotCenter](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.AddStraightSlotBySlotCenter")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.AddStraightSlotBySlotCenter")
-        End Set
-    End Property
-    Public Property [AxisEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.AxisEntity")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.AxisEntity")
-        End Set
-    End Property
-    Public Property [AxisIsX](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.AxisIsX")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.AxisIsX")
-        End Set
-    End Property
-    Public Property [GeometricConstraints](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.GeometricConstraints")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.GeometricConstraints")
-        End Set
-    End Property
-    Public Property [ModelToSketchSpace](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.ModelToSketchSpace")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.ModelToSketchSpace")
-        End Set
-    End Property
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.Name")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.Name")
-        End Set
-    End Property
-    Public Property [NaturalAxisDirection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.NaturalAxisDirection")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.NaturalAxisDirection")
-        End Set
-    End Property
-    Public Property [PlanarEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.PlanarEntity")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.PlanarEntity")
-        End Set
-    End Property
-    Public Property [Profiles](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.Profiles")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.Profiles")
-        End Set
-    End Property
-    Public Property [Shared](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.Shared")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.Shared")
-        End Set
-    End Property
     Public Property [SketchBlocks](ParamArray a() As Object) As Object
         Get
             Return Nope("PlanarSketch.SketchBlocks")
         End Get
         Set(v As Object)
             Nope("PlanarSketch.SketchBlocks")
-        End Set
-    End Property
-    Public Property [SketchCircles](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.SketchCircles")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.SketchCircles")
-        End Set
-    End Property
-    Public Property [SketchLines](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.SketchLines")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.SketchLines")
-        End Set
-    End Property
-    Public Property [Visible](ParamArray a() As Object) As Object
-        Get
-            Return Nope("PlanarSketch.Visible")
-        End Get
-        Set(v As Object)
-            Nope("PlanarSketch.Visible")
         End Set
     End Property
 End Class
@@ -703,65 +580,9 @@ Partial Public Class Profile
 End Class
 
 Partial Public Class RectangularPatternFeature
-    Public Property [Faces](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RectangularPatternFeature.Faces")
-        End Get
-        Set(v As Object)
-            Nope("RectangularPatternFeature.Faces")
-        End Set
-    End Property
-    Public Property [PatternElements](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RectangularPatternFeature.PatternElements")
-        End Get
-        Set(v As Object)
-            Nope("RectangularPatternFeature.PatternElements")
-        End Set
-    End Property
 End Class
 
 Partial Public Class RectangularPatternFeatureDefinition
-    Public Property [AffectedBodies](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RectangularPatternFeatureDefinition.AffectedBodies")
-        End Get
-        Set(v As Object)
-            Nope("RectangularPatternFeatureDefinition.AffectedBodies")
-        End Set
-    End Property
-    Public Property [NaturalYDirection](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RectangularPatternFeatureDefinition.NaturalYDirection")
-        End Get
-        Set(v As Object)
-            Nope("RectangularPatternFeatureDefinition.NaturalYDirection")
-        End Set
-    End Property
-    Public Property [YCount](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RectangularPatternFeatureDefinition.YCount")
-        End Get
-        Set(v As Object)
-            Nope("RectangularPatternFeatureDefinition.YCount")
-        End Set
-    End Property
-    Public Property [YDirectionEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RectangularPatternFeatureDefinition.YDirectionEntity")
-        End Get
-        Set(v As Object)
-            Nope("RectangularPatternFeatureDefinition.YDirectionEntity")
-        End Set
-    End Property
-    Public Property [YSpacing](ParamArray a() As Object) As Object
-        Get
-            Return Nope("RectangularPatternFeatureDefinition.YSpacing")
-        End Get
-        Set(v As Object)
-            Nope("RectangularPatternFeatureDefinition.YSpacing")
-        End Set
-    End Property
 End Class
 
 Partial Public Class RepresentationsManager
@@ -830,14 +651,6 @@ Partial Public Class Sketch
     Public Function [Delete](ParamArray a() As Object) As Object
         Return Nope("Sketch.Delete")
     End Function
-    Public Property [Name](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Sketch.Name")
-        End Get
-        Set(v As Object)
-            Nope("Sketch.Name")
-        End Set
-    End Property
 End Class
 
 Partial Public Class SketchBlock
@@ -906,75 +719,19 @@ End Class
 
 Partial Public Class SketchLine
     Inherits SketchEntity
-    Public Property [Geometry3d](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.Geometry3d")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.Geometry3d")
-        End Set
-    End Property
-    Public Property [OverrideColor](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.OverrideColor")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.OverrideColor")
-        End Set
-    End Property
-    Public Property [Parent](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.Parent")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.Parent")
-        End Set
-    End Property
-    Public Property [ReferencedEntity](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchLine.ReferencedEntity")
-        End Get
-        Set(v As Object)
-            Nope("SketchLine.ReferencedEntity")
-        End Set
-    End Property
 End Class
 
 Partial Public Class SketchPoint
     Inherits SketchEntity
-    Public Property [Geometry](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SketchPoint.Geometry")
-        End Get
-        Set(v As Object)
-            Nope("SketchPoint.Geometry")
-        End Set
-    End Property
 End Class
 
 Partial Public Class SplitFeature
-    Public Property [Faces](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SplitFeature.Faces")
-        End Get
-        Set(v As Object)
-            Nope("SplitFeature.Faces")
-        End Set
-    End Property
     Public Property [RangeBox](ParamArray a() As Object) As Object
         Get
             Return Nope("SplitFeature.RangeBox")
         End Get
         Set(v As Object)
             Nope("SplitFeature.RangeBox")
-        End Set
-    End Property
-    Public Property [SurfaceBodies](ParamArray a() As Object) As Object
-        Get
-            Return Nope("SplitFeature.SurfaceBodies")
-        End Get
-        Set(v As Object)
-            Nope("SplitFeature.SurfaceBodies")
         End Set
     End Property
 End Class

@@ -240,7 +240,7 @@ Partial Public Class Sketch
     Friend Def As PartComponentDefinition
     Friend Origin As Point
     Friend XAxis, YAxis, Normal As UnitVector
-    Friend ReadOnly PointList As New SketchPoints
+    Friend ReadOnly PointList As New SketchPoints With {.Sketch = Me}
     Private ReadOnly _dimensions As New DimensionConstraints With {.Sketch = Me}
 
     ''' <summary>The sketch's points (SketchPoints).</summary>
@@ -256,12 +256,19 @@ Partial Public Class Sketch
         End Get
     End Property
 
-    ''' <summary>A straight edge projected onto the sketch plane: a sketch line between two new sketch points.</summary>
+    ''' <summary>A straight edge (or another sketch's line) projected onto the sketch plane: a sketch line between two new sketch points.</summary>
     Public Function AddByProjectingEntity(Entity As Object) As SketchLine
-        Dim e = CType(CType(Entity, Edge).Native(), Edge)
-        Dim l As New SketchLine With {.StartPoint = Project(e.StartVertex.Point), .EndPoint = Project(e.StopVertex.Point)}
+        Dim a As Point, b As Point
+        If TypeOf Entity Is SketchLine Then
+            a = CType(Entity, SketchLine).StartPoint.Position : b = CType(Entity, SketchLine).EndPoint.Position
+        Else
+            Dim e = CType(CType(Entity, Edge).Native(), Edge)
+            a = e.StartVertex.Point : b = e.StopVertex.Point
+        End If
+        Dim l As New SketchLine With {.StartPoint = Project(a), .EndPoint = Project(b), .Referenced = Entity}
         PointList.List.Add(l.StartPoint)
         PointList.List.Add(l.EndPoint)
+        LineList.List.Add(l)
         Return l
     End Function
 
@@ -327,13 +334,17 @@ Public Class DimensionConstraints
 
     ''' <summary>
     ''' A dimension between two sketch points. Its parameter (a new model parameter d0, d1, ... of
-    ''' the part) holds the distance between them when it is added.
+    ''' the part) holds the distance between them when it is added (a horizontal or vertical one
+    ''' along the sketch's X or Y axis).
     ''' </summary>
     Public Function AddTwoPointDistance(PointOne As SketchPoint, PointTwo As SketchPoint, Orientation As DimensionOrientationEnum, TextPoint As Point2d, Optional Driven As Boolean = False) As TwoPointDistanceDimConstraint
         Dim params = Sketch.Def.Parameters
         Dim k = 0
         While params.Find("d" & k) IsNot Nothing : k += 1 : End While
         Dim mm = PointOne.Position.DistanceTo(PointTwo.Position) * 10
+        Dim p1 = Sketch.ToSketch(PointOne.Position), p2 = Sketch.ToSketch(PointTwo.Position)
+        If Orientation = DimensionOrientationEnum.kHorizontalDim Then mm = Math.Abs(p2.X - p1.X) * 10
+        If Orientation = DimensionOrientationEnum.kVerticalDim Then mm = Math.Abs(p2.Y - p1.Y) * 10
         Dim c As New TwoPointDistanceDimConstraint With {.Parameter = params.AddNew("d" & k, mm.ToString("0.######", CultureInfo.InvariantCulture) & " mm", "mm", False)}
         List.Add(c)
         Return c

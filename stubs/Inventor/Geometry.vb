@@ -673,8 +673,9 @@ Public Class Edge
             Dim e = N
             If e.HoleOf IsNot Nothing Then Return New Faces({Wrap(e.HoleOf.Face)})
             Dim o = Others()
+            ' Oldest first: a face a feature makes (an end cut back, a split) comes after the faces it meets.
             Return New Faces(e.Box.Faces.Where(Function(f) (f.Side \ 2 = o(0) AndAlso f.Side Mod 2 = (e.Sides And 1)) OrElse
-                                                          (f.Side \ 2 = o(1) AndAlso f.Side Mod 2 = ((e.Sides >> 1) And 1))).Select(Function(f) Wrap(f)))
+                                                          (f.Side \ 2 = o(1) AndAlso f.Side Mod 2 = ((e.Sides >> 1) And 1))).OrderBy(Function(f) f.Key).Select(Function(f) Wrap(f)))
         End Get
     End Property
 

@@ -1,7 +1,8 @@
 ' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): its main window. It shows
 ' the ribbon of the active document's kind (tabs, panels, buttons: a click runs the button) and a
 ' tree of the active document (occurrences, bodies, faces, edges): a click on an entity picks it for
-' the running selection, a right-click on an occurrence opens the marking menu.
+' the running selection (or answers a waiting Pick; Esc gives it no answer), a right-click on an
+' occurrence opens the marking menu. A part's tree also lists its sketches' lines.
 Imports System.Windows.Forms
 
 Friend Class MainWindow
@@ -26,10 +27,19 @@ Friend Class MainWindow
         AddHandler Activated, AddressOf Refresh
         AddHandler Load, AddressOf Refresh
         AddHandler tree.NodeMouseClick, AddressOf NodeClicked
+        KeyPreview = True
+        AddHandler KeyDown, Sub(sender, e)
+                                If e.KeyCode = Keys.Escape AndAlso app.CommandManager.PickFilter.HasValue Then
+                                    app.CommandManager.PickFilter = Nothing
+                                    status.Text = ""
+                                End If
+                            End Sub
+        AddHandler FormClosing, Sub() app.CommandManager.PickFilter = Nothing
         ' A job changes the model without telling the window: the tree follows once a second.
         AddHandler watch.Tick, Sub()
                                    Try
                                        If Outline() <> shown Then FillTree()
+                                       If app.CommandManager.PickFilter.HasValue Then status.Text = app.StatusBarText & " (Esc: 取消)"
                                    Catch ex As Exception
                                        status.Text = ex.Message
                                    End Try
@@ -49,6 +59,9 @@ Friend Class MainWindow
         ElseIf TypeOf doc Is PartDocument Then
             For Each body As SurfaceBody In CType(doc, PartDocument).ComponentDefinition.SurfaceBodies
                 s.Append(body.Name).Append(body.Faces.Count).Append(body.RangeBox.MaxPoint.ToString())
+            Next
+            For Each sk As PlanarSketch In CType(doc, PartDocument).ComponentDefinition.Sketches
+                s.Append(sk.Name).Append(sk.SketchLines.Count)
             Next
         End If
         Return s.ToString()
@@ -111,6 +124,15 @@ Friend Class MainWindow
             For Each body As SurfaceBody In CType(doc, PartDocument).ComponentDefinition.SurfaceBodies
                 AddBody(root, body)
             Next
+            For Each sk As PlanarSketch In CType(doc, PartDocument).ComponentDefinition.Sketches
+                Dim n = root.Nodes.Add(sk.Name)
+                Dim i = 0
+                For Each l As SketchLine In sk.SketchLines
+                    i += 1
+                    Dim g = l.Geometry3d
+                    n.Nodes.Add("直线" & i & " " & Describe(g.StartPoint) & "-" & Describe(g.EndPoint)).Tag = l
+                Next
+            Next
         End If
         root.Expand()
     End Sub
@@ -161,6 +183,14 @@ Friend Class MainWindow
                 strip.Items.Add(def.DisplayName, Nothing, Sub() Run(def))
             Next
             strip.Show(tree, e.Location)
+            Return
+        End If
+        Dim pick = app.CommandManager.PickFilter
+        If pick.HasValue Then
+            If pick.Value = SelectionFilterEnum.kSketchCurveLinearFilter AndAlso Not TypeOf entity Is SketchLine Then Return
+            app.CommandManager.PickAnswer = entity
+            app.CommandManager.PickFilter = Nothing
+            status.Text = ""
             Return
         End If
         Dim p As Point = Nothing

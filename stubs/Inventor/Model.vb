@@ -209,11 +209,13 @@ Public Class PartComponentDefinition
                 SurfaceBodies.List.Add(SurfaceBody.FromJson(Me, o))
             Next
         End If
+        ReadSketches(j)
     End Sub
 
     Friend Overrides Sub WriteJson(j As JObject)
         MyBase.WriteJson(j)
         j("bodies") = New JArray(SurfaceBodies.List.Select(Function(b) b.ToJson()))
+        WriteSketches(j)
     End Sub
 End Class
 
