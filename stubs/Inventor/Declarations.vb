@@ -647,6 +647,9 @@ Partial Public Class Sheet
     End Property
 End Class
 
+Partial Public Class SheetMetalComponentDefinition
+End Class
+
 Partial Public Class Sketch
     Public Function [Delete](ParamArray a() As Object) As Object
         Return Nope("Sketch.Delete")
