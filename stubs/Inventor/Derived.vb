@@ -177,10 +177,6 @@ Public Class MassProperties
     End Function
 End Class
 
-Partial Public Class BOM
-    Public Property StructuredViewEnabled As Boolean
-End Class
-
 ' ---------------------------------------------------------------- sheet formats
 
 Partial Public Class DrawingDocument

@@ -15,7 +15,7 @@
 '                      "at": [x,y,z], "suppressed": false, "grounded": false, "bom": "normal",
 '                      "appearance": "..." , "attributes": { ... } } ]
 '        "file" is the referenced document's path, used verbatim
-'   "sketches", "sketchBlockDefinitions", "splitFeatures": see Sketches.vb
+'   "sketches": see Split.vb; their "blocks", "sketchBlockDefinitions", "splitFeatures": Sketches.vb
 Imports System.IO
 Imports System.Math
 Imports Newtonsoft.Json.Linq
@@ -211,12 +211,16 @@ Public Class PartComponentDefinition
             Next
         End If
         ReadSketches(j)
+        ReadSketchBlocks(j)
+        ReadSplitFeatures(j)
     End Sub
 
     Friend Overrides Sub WriteJson(j As JObject)
         MyBase.WriteJson(j)
         j("bodies") = New JArray(SurfaceBodies.List.Select(Function(b) b.ToJson()))
         WriteSketches(j)
+        WriteSketchBlocks(j)
+        WriteSplitFeatures(j)
     End Sub
 End Class
 

@@ -1,22 +1,17 @@
-' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): a part's sketches on
-' work planes with their sketch blocks, its sketch block definitions, its split features' extents
-' and its range box. A block is its definition placed at a point of the sketch; the definition's
-' geometry is not modelled, only its name and the parameters its dimensions drive.
+' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): sketch blocks and
+' their definitions, deleting a sketch, a sketch seen through an occurrence, the extent of split
+' features and the part's range box. A block is its definition placed at a point of a sketch (see
+' Split.vb for sketches); the definition's geometry is not modelled, only its name and the
+' parameters its dimensions drive.
 '
-' The part's part of the document format (see Documents.vb and Model.vb), lengths in cm:
+' The part's part of the document format (see Documents.vb and Split.vb), lengths in cm:
 '   "sketches": [ { "name": "水平排", "plane": "XY 平面",
 '                   "blocks": [ { "definition": "AH1", "position": [0, 0] } ] } ]
-'        "plane" names a work plane of the part; the sketch's origin is the plane's origin, its
-'        x axis model X laid on the plane (model Y for a plane square to X), its y axis the
-'        normal crossed with x (Inventor's axes on the origin planes). Blocks are named
-'        "<definition>:<n>".
+'        blocks of a sketch, at points of the sketch's coordinates, named "<definition>:<n>"
 '   "sketchBlockDefinitions": [ { "name": "AH1", "dimensions": ["AH1_柜宽"] } ]
 '        "dimensions" names the part parameters the definition's dimensions drive
 '   "splitFeatures": [ { "min": [318, 100, 0], "max": [318, 101, 10] } ]
-'        a split feature by the extent of the faces it made
-' A part written by Save keeps the sketches that lie on work planes, the definitions and the split
-' features.
-Imports System.Math
+'        a split feature by the extent of the faces it made (all that a saved part keeps of it)
 Imports Newtonsoft.Json.Linq
 
 Partial Public Class PartComponentDefinition
@@ -36,75 +31,52 @@ Partial Public Class PartComponentDefinition
         End Get
     End Property
 
-    Friend Sub ReadSketches(j As JObject)
-        If j("sketchBlockDefinitions") IsNot Nothing Then
-            For Each o As JObject In j("sketchBlockDefinitions")
-                Dim d As New SketchBlockDefinition With {.Name = CStr(o("name"))}
-                For Each p In If(o("dimensions"), New JArray())
-                    d.DimensionConstraints.List.Add(New TwoPointDistanceDimConstraint With {.Parameter = Parameters.Item(CStr(p))})
-                Next
-                _blockDefinitions.List.Add(d)
+    ''' <summary>Reads the block definitions, then the blocks of the sketches ReadSketches read.</summary>
+    Friend Sub ReadSketchBlocks(j As JObject)
+        For Each o As JObject In If(j("sketchBlockDefinitions"), New JArray())
+            Dim d As New SketchBlockDefinition With {.Name = CStr(o("name"))}
+            For Each p In If(o("dimensions"), New JArray())
+                d.DimensionConstraints.List.Add(New TwoPointDistanceDimConstraint With {.Parameter = Parameters.Item(CStr(p))})
             Next
-        End If
-        If j("sketches") IsNot Nothing Then
-            For Each o As JObject In j("sketches")
-                Dim s = PlanarSketch.OnPlane(Me, WorkPlanes.Item(CStr(o("plane"))), CStr(o("name")))
-                For Each b As JObject In If(o("blocks"), New JArray())
-                    s.SketchBlocks.AddByDefinition(_blockDefinitions.Item(CStr(b("definition"))), New Point2d(CDbl(b("position")(0)), CDbl(b("position")(1))))
-                Next
-                CType(Sketches, PlanarSketches).List.Add(s)
+            _blockDefinitions.List.Add(d)
+        Next
+        For Each o As JObject In If(j("sketches"), New JArray())
+            If o("blocks") Is Nothing Then Continue For
+            Dim s As PlanarSketch = Sketches.Item(CStr(o("name")))
+            For Each b As JObject In o("blocks")
+                s.SketchBlocks.AddByDefinition(_blockDefinitions.Item(CStr(b("definition"))), New Point2d(CDbl(b("position")(0)), CDbl(b("position")(1))))
             Next
-        End If
-        If j("splitFeatures") IsNot Nothing Then
-            For Each o As JObject In j("splitFeatures")
-                Dim a = Vec(o("min")), b = Vec(o("max"))
-                CType(Features, PartFeatures).SplitFeatures.List.Add(New SplitFeature With {.Range = New Box(New Point(a(0), a(1), a(2)), New Point(b(0), b(1), b(2)))})
-            Next
-        End If
+        Next
     End Sub
 
-    Friend Sub WriteSketches(j As JObject)
+    ''' <summary>Writes the block definitions and, into the sketches WriteSketches wrote, their blocks.</summary>
+    Friend Sub WriteSketchBlocks(j As JObject)
         j("sketchBlockDefinitions") = New JArray(_blockDefinitions.List.Select(Function(d) New JObject From {
             {"name", d.Name}, {"dimensions", New JArray(d.DimensionConstraints.List.Select(Function(c) c.Parameter.Name))}}))
-        j("sketches") = New JArray(CType(Sketches, PlanarSketches).List.Where(Function(s) TypeOf s.PlanarEntity Is WorkPlane).Select(Function(s) New JObject From {
-            {"name", s.Name}, {"plane", CType(s.PlanarEntity, WorkPlane).Name},
-            {"blocks", New JArray(s.SketchBlocks.List.Select(Function(b) New JObject From {{"definition", b.Definition.Name}, {"position", New JArray(b.Position.X, b.Position.Y)}}))}}))
-        j("splitFeatures") = New JArray(CType(Features, PartFeatures).SplitFeatures.List.Select(Function(f) New JObject From {
-            {"min", New JArray(f.Range.MinPoint.X, f.Range.MinPoint.Y, f.Range.MinPoint.Z)}, {"max", New JArray(f.Range.MaxPoint.X, f.Range.MaxPoint.Y, f.Range.MaxPoint.Z)}}))
+        For Each o As JObject In j("sketches")
+            Dim s As PlanarSketch = Sketches.Item(CStr(o("name")))
+            o("blocks") = New JArray(s.SketchBlocks.List.Select(Function(b) New JObject From {{"definition", b.Definition.Name}, {"position", New JArray(b.Position.X, b.Position.Y)}}))
+        Next
+    End Sub
+
+    Friend Sub ReadSplitFeatures(j As JObject)
+        For Each o As JObject In If(j("splitFeatures"), New JArray())
+            Dim a = Vec(o("min")), b = Vec(o("max"))
+            CType(Features, PartFeatures).SplitFeatures.List.Add(New SplitFeature With {.Range = New Box(New Point(a(0), a(1), a(2)), New Point(b(0), b(1), b(2)))})
+        Next
+    End Sub
+
+    Friend Sub WriteSplitFeatures(j As JObject)
+        j("splitFeatures") = New JArray(CType(Features, PartFeatures).SplitFeatures.List.Select(Function(f) f.RangeBox).Select(Function(r) New JObject From {
+            {"min", New JArray(r.MinPoint.X, r.MinPoint.Y, r.MinPoint.Z)}, {"max", New JArray(r.MaxPoint.X, r.MaxPoint.Y, r.MaxPoint.Z)}}))
     End Sub
 End Class
 
 ' ---------------------------------------------------------------- sketches
 
-Partial Public Class PlanarSketches
-    ''' <summary>A new sketch on a work plane, named 草图n.</summary>
-    Public Function Add(PlanarEntity As Object, Optional UseFaceEdges As Boolean = False) As PlanarSketch
-        Dim plane = CType(PlanarEntity, WorkPlane)
-        Dim n = 1
-        While List.Exists(Function(s) s.Name = "草图" & n) : n += 1 : End While
-        Dim sketch = PlanarSketch.OnPlane(plane.Def, plane, "草图" & n)
-        List.Add(sketch)
-        sketch.Def.Document.Dirty = True
-        Return sketch
-    End Function
-End Class
-
+''' <summary>A sketch is a model entity, so that an occurrence gives its proxy.</summary>
 Partial Public Class Sketch
     Inherits ModelEntity
-    Private _name As String = ""
-
-    ''' <summary>Renaming to a name another sketch of the part has throws, as in Inventor.</summary>
-    Public Property Name As String
-        Get
-            Return _name
-        End Get
-        Set(v As String)
-            If Def IsNot Nothing AndAlso CType(Def.Sketches, PlanarSketches).List.Exists(Function(s) s IsNot Me AndAlso s.Name = v) Then
-                Throw New ArgumentException("The parameter is incorrect: a sketch named " & v & " exists already.")
-            End If
-            _name = v
-        End Set
-    End Property
 
     Public Sub Delete()
         CType(Def.Sketches, PlanarSketches).List.Remove(Me)
@@ -114,23 +86,6 @@ End Class
 
 Partial Public Class PlanarSketch
     Public ReadOnly Property SketchBlocks As New SketchBlocks
-    ''' <summary>The work plane the sketch lies on (Nothing for one on a face).</summary>
-    Public Property PlanarEntity As Object
-
-    Friend Shared Function OnPlane(def As PartComponentDefinition, plane As WorkPlane, name As String) As PlanarSketch
-        Dim n As New UnitVector(plane.Normal(0), plane.Normal(1), plane.Normal(2))
-        Dim x = If(Abs(n.X) > 0.999, New Vector(0, 1, 0), New Vector(1, 0, 0))
-        Dim k = x.DotProduct(n)
-        Dim xAxis = New Vector(x.X - n.X * k, x.Y - n.Y * k, x.Z - n.Z * k).AsUnitVector()
-        Dim s As New PlanarSketch With {.Def = def, .PlanarEntity = plane, .Origin = New Point(plane.Origin(0), plane.Origin(1), plane.Origin(2)),
-                                        .XAxis = xAxis, .YAxis = n.CrossProduct(xAxis), .Normal = n}
-        s.Name = name
-        Return s
-    End Function
-
-    Public Function ModelToSketchSpace(ModelCoordinates As Point) As Point2d
-        Return ToSketch(ModelCoordinates)
-    End Function
 End Class
 
 ' ---------------------------------------------------------------- blocks
@@ -184,26 +139,15 @@ End Class
 
 ' ---------------------------------------------------------------- split features
 
-Partial Public Class PartFeatures
-    Private ReadOnly _splitFeatures As New SplitFeatures
-
-    Public ReadOnly Property SplitFeatures As SplitFeatures
-        Get
-            Return _splitFeatures
-        End Get
-    End Property
-End Class
-
-Public Class SplitFeatures
-    Inherits InvList(Of SplitFeature)
-End Class
-
 Partial Public Class SplitFeature
+    ''' <summary>The extent read from the file, for a feature the part was saved with.</summary>
     Friend Range As Box
 
+    ''' <summary>The box around the faces the split made.</summary>
     Public ReadOnly Property RangeBox As Box
         Get
-            Return Range.Copy()
+            If FaceList.Count = 0 Then Return Range.Copy()
+            Return Box.Around(FaceList.Select(Function(f) f.LocalBox()))
         End Get
     End Property
 End Class
