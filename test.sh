@@ -6,7 +6,7 @@ dotnet build tests -nologo -v q || exit 1
 
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 runner=$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
-xvfb-run -a mono "$runner" tests/bin/Debug/net48/DALVEVIO.Tests.dll -noshadow | tee tests/bin/run.log
+xvfb-run -a mono "$runner" tests/bin/Debug/net48/DALVEVIO.Tests.dll -noshadow -appdomains denied | tee tests/bin/run.log
 status=${PIPESTATUS[0]}
 
 # The runner's summary as one plain line: "tests: N passed, N failed".

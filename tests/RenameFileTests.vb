@@ -26,62 +26,41 @@ Public Class RenameFileTests
         Return doc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value
     End Function
 
-    ''' <summary>Runs the test with the working folder's neighbours that a rename leaves removed before and after.</summary>
-    Private Shared Sub WithRenamedFilesRemoved(body As Action)
-        Dim remove = Sub()
-                         For Each f In IO.Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
-                             If IO.Path.GetFileName(f).StartsWith("work\") Then IO.File.Delete(f)
-                         Next
-                     End Sub
-        remove()
-        Try
-            body()
-        Finally
-            remove()
-        End Try
-    End Sub
-
     <Fact>
     Public Sub RenameFile_renames_the_busbar_parts_and_repoints_every_occurrence()
         Ui.Run(Sub()
-                   WithRenamedFilesRemoved(
-                       Sub()
-                           Using host As New TestHost("rename/Panel.iam")
-                               Rename(host, "X5")
-                               Dim dir As String = Environment.CurrentDirectory
+                   Using host As New TestHost("rename/Panel.iam")
+                       Rename(host, "X5")
+                       Dim dir As String = Environment.CurrentDirectory
 
-                               ' What was saved, read back by another host.
-                               Dim saved As AssemblyDocument = New Inventor.Application().Documents.Open("D:\Work\Panel.iam")
-                               Dim docs As Document() = Documents(saved)
-                               Assert.Equal({dir & "\A12.345.6005.ipt", dir & "\A12.345.6006.ipt", dir & "\A12.345.6006.ipt", "D:\Work\C001.ipt"},
-                                            docs.Select(Function(d) d.FullFileName))
-                               Assert.Equal({"A12.345.6005", "A12.345.6006", "A12.345.6006", ""}, docs.Select(AddressOf PartNumber))
-                               Assert.Equal({"铜排", "铜排", "铜排", ""}, docs.Select(Function(d) d.PropertySets.Item("Inventor Document Summary Information").Item("Category").Value))
-                               Assert.False(IO.File.Exists("D:\Work\B001.ipt"))
-                               Assert.False(IO.File.Exists("D:\Work\B002.ipt"))
-                               Assert.Empty(host.Dialogs.Messages)
-                           End Using
-                       End Sub)
+                       ' What was saved, read back by another host.
+                       Dim saved As AssemblyDocument = New Inventor.Application().Documents.Open("D:\Work\Panel.iam")
+                       Dim docs As Document() = Documents(saved)
+                       Assert.Equal({dir & "\A12.345.6005.ipt", dir & "\A12.345.6006.ipt", dir & "\A12.345.6006.ipt", "D:\Work\C001.ipt"},
+                                    docs.Select(Function(d) d.FullFileName))
+                       Assert.Equal({"A12.345.6005", "A12.345.6006", "A12.345.6006", ""}, docs.Select(AddressOf PartNumber))
+                       Assert.Equal({"铜排", "铜排", "铜排", ""}, docs.Select(Function(d) d.PropertySets.Item("Inventor Document Summary Information").Item("Category").Value))
+                       Assert.False(IO.File.Exists("D:\Work\B001.ipt"))
+                       Assert.False(IO.File.Exists("D:\Work\B002.ipt"))
+                       Assert.Empty(host.Dialogs.Messages)
+                   End Using
                End Sub)
     End Sub
 
     <Fact>
     Public Sub RenameFile_skips_a_number_the_ERP_has_taken_and_gives_a_known_part_its_ERP_number()
         Ui.Run(Sub()
-                   WithRenamedFilesRemoved(
-                       Sub()
-                           Using host As New TestHost("rename/Panel.iam")
-                               Dim assembly As AssemblyDocument = host.App.ActiveDocument
-                               ' stubs/erp/erp.sql: A12.345.6007 is taken, A12.345.6001 is this material's number.
-                               Documents(assembly)(1).PropertySets.Item("Design Tracking Properties").Item("Description").Value = "铜排 TMY-10x60 L=300"
-                               Rename(host, "X7")
+                   Using host As New TestHost("rename/Panel.iam")
+                       Dim assembly As AssemblyDocument = host.App.ActiveDocument
+                       ' stubs/erp/erp.sql: A12.345.6007 is taken, A12.345.6001 is this material's number.
+                       Documents(assembly)(1).PropertySets.Item("Design Tracking Properties").Item("Description").Value = "铜排 TMY-10x60 L=300"
+                       Rename(host, "X7")
 
-                               Dim dir As String = Environment.CurrentDirectory
-                               Assert.Equal({dir & "\A12.345.6008.ipt", dir & "\A12.345.6001.ipt", dir & "\A12.345.6001.ipt", "D:\Work\C001.ipt"},
-                                            Documents(assembly).Select(Function(d) d.FullFileName))
-                               Assert.Equal({"A12.345.6008", "A12.345.6001", "A12.345.6001", ""}, Documents(assembly).Select(AddressOf PartNumber))
-                           End Using
-                       End Sub)
+                       Dim dir As String = Environment.CurrentDirectory
+                       Assert.Equal({dir & "\A12.345.6008.ipt", dir & "\A12.345.6001.ipt", dir & "\A12.345.6001.ipt", "D:\Work\C001.ipt"},
+                                    Documents(assembly).Select(Function(d) d.FullFileName))
+                       Assert.Equal({"A12.345.6008", "A12.345.6001", "A12.345.6001", ""}, Documents(assembly).Select(AddressOf PartNumber))
+                   End Using
                End Sub)
     End Sub
 

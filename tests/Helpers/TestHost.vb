@@ -16,13 +16,14 @@ Public Class TestHost
 
     ''' <summary>document: a path under tests/models/, e.g. "cabinet/Cabinet.iam".</summary>
     Public Sub New(document As String)
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim bin As String = Path.GetDirectoryName(GetType(TestHost).Assembly.Location)
+        Dim root As String = bin
         Do Until File.Exists(Path.Combine(root, "tests", "DALVEVIO.Tests.vbproj"))
             root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
         Loop
         ' The documents sit in work/run: a folder the code takes from DirectoryInfo(...).Parent is
         ' the full path of work/run, so the files it writes there land in work/, removed here too.
-        Dim top As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
+        Dim top As String = Path.Combine(bin, "work")
         If Directory.Exists(top) Then Directory.Delete(top, True)
         Dim work As String = Path.Combine(top, "run")
         Directory.CreateDirectory(work)
