@@ -162,6 +162,13 @@ Public Class CommandManager
         End If
     End Sub
 
+    ''' <summary>True when the running selection takes faces and nothing else.</summary>
+    Friend Function PicksOnlyFaces() As Boolean
+        If Running.Count = 0 Then Return False
+        Dim f = Running(Running.Count - 1).SelectEvents.Filters
+        Return f.Count > 0 AndAlso f.TrueForAll(Function(x) x.ToString().StartsWith("kPartFace"))
+    End Function
+
     Friend Sub [Select](entity As Object, modelPoint As Point)
         If Running.Count = 0 Then Throw New InvalidOperationException("No selection is running.")
         Running(Running.Count - 1).SelectEvents.Fire(entity, modelPoint, app)

@@ -201,6 +201,13 @@ Friend Class MainWindow
         Dim p As Point = Nothing
         If TypeOf entity Is Face Then p = CType(entity, Face).PointOnFace
         If TypeOf entity Is Edge Then p = CType(entity, Edge).PointOnEdge
+        ' An edge under a face, while only faces may be picked, picks that face near the edge: the
+        ' commands that take the nearest edge of the picked point then take this one.
+        If TypeOf entity Is Edge AndAlso e.Node.Parent IsNot Nothing AndAlso TypeOf e.Node.Parent.Tag Is Face AndAlso app.CommandManager.PicksOnlyFaces() Then
+            Dim centre = CType(e.Node.Parent.Tag, Face).PointOnFace
+            entity = e.Node.Parent.Tag
+            p = New Point(p.X + (centre.X - p.X) * 0.1, p.Y + (centre.Y - p.Y) * 0.1, p.Z + (centre.Z - p.Z) * 0.1)
+        End If
         Try
             app.SelectEntity(entity, p)
         Catch ex As InvalidOperationException
