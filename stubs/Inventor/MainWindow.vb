@@ -10,7 +10,9 @@ Friend Class MainWindow
 
     Private ReadOnly app As Application
     Private ReadOnly ribbon As New TabControl With {.Dock = DockStyle.Top, .Height = 110}
-    Private ReadOnly tree As New TreeView With {.Dock = DockStyle.Fill}
+    Private ReadOnly tree As New TreeView With {.Dock = DockStyle.Right, .Width = 480}
+    ' The graphics area (nothing is drawn); the add-in's forms open over it, clear of the tree.
+    Private ReadOnly graphics As New Panel With {.Dock = DockStyle.Fill, .BackColor = System.Drawing.Color.White}
     Private ReadOnly status As New Label With {.Dock = DockStyle.Bottom, .Height = 20}
     Private ReadOnly watch As New Timer With {.Interval = 1000}
     Private shown As String
@@ -18,8 +20,9 @@ Friend Class MainWindow
     Friend Sub New(app As Application)
         Me.app = app
         Text = "Inventor (stand-in)"
-        Width = 1000
+        Width = 1240
         Height = 700
+        Controls.Add(graphics)
         Controls.Add(tree)
         Controls.Add(ribbon)
         Controls.Add(status)
