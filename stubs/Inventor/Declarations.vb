@@ -153,14 +153,6 @@ Partial Public Class PartFeatures
 End Class
 
 Partial Public Class Path
-    Public Property [GetFileNameWithoutExtension](ParamArray a() As Object) As Object
-        Get
-            Return Nope("Path.GetFileNameWithoutExtension")
-        End Get
-        Set(v As Object)
-            Nope("Path.GetFileNameWithoutExtension")
-        End Set
-    End Property
 End Class
 
 Partial Public Class PlanarSketch
