@@ -54,7 +54,7 @@ Public Class LapHoleTests
     End Sub
 
     <Fact>
-    Public Sub A_width_the_table_lacks_is_reported_and_nothing_is_placed()
+    Public Sub A_width_the_table_lacks_or_a_database_out_of_reach_is_reported_and_nothing_is_placed()
         Ui.Run(Sub()
                    Using host As New TestHost("holes/Bars.iam")
                        Place(host, "Bar90:1", "25")
@@ -62,6 +62,19 @@ Public Class LapHoleTests
                        Assert.Equal({"未找到参数值"}, host.Dialogs.Messages)
                        Assert.Empty(FixHoleTests.Holes(host, "Bar90:1"))
                    End Using
+
+                   ' A loopback port where no server listens.
+                   Environment.SetEnvironmentVariable("DALVEVIO_ERP", "Server=127.0.0.1;Port=1;Database=erp;User ID=dalvevio;Password=dalvevio")
+                   Try
+                       Using host As New TestHost("holes/Bars.iam")
+                           Place(host, "Bar80:1", "25")
+
+                           Assert.Equal({"查询错误"}, host.Dialogs.Messages)
+                           Assert.Empty(FixHoleTests.Holes(host, "Bar80:1"))
+                       End Using
+                   Finally
+                       Environment.SetEnvironmentVariable("DALVEVIO_ERP", Nothing)
+                   End Try
                End Sub)
     End Sub
 
