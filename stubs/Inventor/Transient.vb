@@ -152,10 +152,44 @@ Public Class Vector2d
     End Property
 End Class
 
-Public Class Vector
+''' <summary>What vectors and unit vectors share: their components and the comparisons.</summary>
+Public MustInherit Class VectorBase
     Public Property X As Double
     Public Property Y As Double
     Public Property Z As Double
+
+    Public Function DotProduct(v As Object) As Double
+        Return X * v.X + Y * v.Y + Z * v.Z
+    End Function
+
+    Public Function AngleTo(v As Object) As Double
+        Return Vectors.Angle(X, Y, Z, v.X, v.Y, v.Z)
+    End Function
+
+    Public Function IsParallelTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
+        Return Vectors.Parallel(X, Y, Z, v.X, v.Y, v.Z, Tolerance)
+    End Function
+
+    Public Function IsPerpendicularTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
+        Return Vectors.Perpendicular(X, Y, Z, v.X, v.Y, v.Z, Tolerance)
+    End Function
+
+    Public Function IsEqualTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
+        Return Abs(X - v.X) <= Tolerance AndAlso Abs(Y - v.Y) <= Tolerance AndAlso Abs(Z - v.Z) <= Tolerance
+    End Function
+
+    Public Sub TransformBy(m As Matrix)
+        Dim r = m.Apply(X, Y, Z, 0)
+        X = r(0) : Y = r(1) : Z = r(2)
+    End Sub
+
+    Public Overrides Function ToString() As String
+        Return String.Format("<{0}, {1}, {2}>", X, Y, Z)
+    End Function
+End Class
+
+Public Class Vector
+    Inherits VectorBase
 
     Public Sub New(x As Double, y As Double, z As Double)
         Me.X = x : Me.Y = y : Me.Z = z
@@ -192,44 +226,14 @@ Public Class Vector
         Return New Vector(X, Y, Z)
     End Function
 
-    Public Function DotProduct(v As Object) As Double
-        Return X * v.X + Y * v.Y + Z * v.Z
-    End Function
-
     Public Function CrossProduct(v As Object) As Vector
         Return New Vector(Y * v.Z - Z * v.Y, Z * v.X - X * v.Z, X * v.Y - Y * v.X)
     End Function
 
-    Public Function AngleTo(v As Object) As Double
-        Return Vectors.Angle(X, Y, Z, v.X, v.Y, v.Z)
-    End Function
-
-    Public Function IsParallelTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
-        Return Vectors.Parallel(X, Y, Z, v.X, v.Y, v.Z, Tolerance)
-    End Function
-
-    Public Function IsPerpendicularTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
-        Return Vectors.Perpendicular(X, Y, Z, v.X, v.Y, v.Z, Tolerance)
-    End Function
-
-    Public Function IsEqualTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
-        Return Abs(X - v.X) <= Tolerance AndAlso Abs(Y - v.Y) <= Tolerance AndAlso Abs(Z - v.Z) <= Tolerance
-    End Function
-
-    Public Sub TransformBy(m As Matrix)
-        Dim r = m.Apply(X, Y, Z, 0)
-        X = r(0) : Y = r(1) : Z = r(2)
-    End Sub
-
-    Public Overrides Function ToString() As String
-        Return String.Format("<{0}, {1}, {2}>", X, Y, Z)
-    End Function
 End Class
 
 Public Class UnitVector
-    Public Property X As Double
-    Public Property Y As Double
-    Public Property Z As Double
+    Inherits VectorBase
 
     Public Sub New(x As Double, y As Double, z As Double)
         Dim l = Sqrt(x * x + y * y + z * z)
@@ -245,38 +249,10 @@ Public Class UnitVector
         Return New UnitVector(X, Y, Z)
     End Function
 
-    Public Function DotProduct(v As Object) As Double
-        Return X * v.X + Y * v.Y + Z * v.Z
-    End Function
-
     Public Function CrossProduct(v As Object) As UnitVector
         Return New UnitVector(Y * v.Z - Z * v.Y, Z * v.X - X * v.Z, X * v.Y - Y * v.X)
     End Function
 
-    Public Function AngleTo(v As Object) As Double
-        Return Vectors.Angle(X, Y, Z, v.X, v.Y, v.Z)
-    End Function
-
-    Public Function IsParallelTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
-        Return Vectors.Parallel(X, Y, Z, v.X, v.Y, v.Z, Tolerance)
-    End Function
-
-    Public Function IsPerpendicularTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
-        Return Vectors.Perpendicular(X, Y, Z, v.X, v.Y, v.Z, Tolerance)
-    End Function
-
-    Public Function IsEqualTo(v As Object, Optional Tolerance As Double = 0.000001) As Boolean
-        Return Abs(X - v.X) <= Tolerance AndAlso Abs(Y - v.Y) <= Tolerance AndAlso Abs(Z - v.Z) <= Tolerance
-    End Function
-
-    Public Sub TransformBy(m As Matrix)
-        Dim r = m.Apply(X, Y, Z, 0)
-        X = r(0) : Y = r(1) : Z = r(2)
-    End Sub
-
-    Public Overrides Function ToString() As String
-        Return String.Format("<{0}, {1}, {2}>", X, Y, Z)
-    End Function
 End Class
 
 Friend Module Vectors
