@@ -227,11 +227,11 @@ Public Class AutoDrawing
                                             oRatioT = oRatioH
                                         End If
 
-                                        ' Ratios above 1 are rounded down to a half step, so 2.7
+                                        ' Ratios of 1 and above are rounded down to a half step, so 2.7
                                         ' becomes 2.5. Ratios below 1 become 1:n with n rounded
                                         ' up, so 0.3 becomes 1:4. Either way the view stays inside
                                         ' its target box.
-                                        If oRatioT > 1 Then
+                                        If oRatioT >= 1 Then
                                             oRatioT = Floor(oRatioT * 2) / 2
                                             dStr = Floor(oRatioT * 2) / 2
                                         ElseIf oRatioT < 1 Then

@@ -172,7 +172,7 @@ ENDEXPORT:
                                     minx = 0
                                     Dim maxx As Double
                                     maxx = 60
-                                    Dim lefttop As DrawingCurve, rightbottom As DrawingCurve
+                                    Dim lefttop As DrawingCurve = Nothing, rightbottom As DrawingCurve = Nothing
                                     Try
                                         For Each oDrawingCurve In oDrawingCurves
                                             If oDrawingCurve.CurveType = CurveTypeEnum.kLineSegmentCurve Then
@@ -471,6 +471,7 @@ ENDEXPORT:
                                 Next
                                 oADoc.ComponentDefinition.Parameters.Item("ABC厚度").Value = ofeature.RangeBox.MaxPoint.Y - ofeature.RangeBox.MinPoint.Y
                                 oADoc.ComponentDefinition.Parameters.Item("ABC宽度").Value = ofeature.RangeBox.MaxPoint.Z - ofeature.RangeBox.MinPoint.Z
+                                oDestinationSketch.SketchBlocks.AddByDefinition(newBlockDef, datum)
                             End Try
                         End If
                     Next

@@ -39,9 +39,9 @@ Public Class Draw4BarsTests
                        ' with AH2, where its bars start.
                        Assert.Equal({"Out_AH1_AH2 BD+A1+B1+C1", "Out_AH2_AH3 BD+A2+B2+C2"}, Rows(f))
                        ' Each joint in a segment gets a lap mark 搭接 sized from the split; the first
-                       ' one found makes its definition ABC搭接.
+                       ' one found makes its definition ABC搭接 and is marked too.
                        Dim sketches As PlanarSketches = row.ComponentDefinition.Sketches
-                       Assert.Equal({"AH1:1", "AH2:1", "ABC搭接:1", "ABC搭接:2"}, sketches("Out_AH1_AH2").SketchBlocks.Cast(Of SketchBlock)().Select(Function(b) b.Name))
+                       Assert.Equal({"AH1:1", "AH2:1", "ABC搭接:1", "ABC搭接:2", "ABC搭接:3"}, sketches("Out_AH1_AH2").SketchBlocks.Cast(Of SketchBlock)().Select(Function(b) b.Name))
                        Assert.Equal(3, sketches("Out_AH2_AH3").SketchBlocks.Cast(Of SketchBlock)().Count(Function(b) b.Definition.Name = "ABC搭接"))
                        Assert.Equal(1.0, CDbl(row.ComponentDefinition.Parameters("ABC厚度").Value), 6)
                        Assert.Equal(10.0, CDbl(row.ComponentDefinition.Parameters("ABC宽度").Value), 6)
@@ -56,12 +56,13 @@ Public Class Draw4BarsTests
                        Assert.Equal({"D:\Work\Out_AH1_AH2.iam", "D:\Work\Out_AH2_AH3.iam"},
                                     drw.Sheets.Cast(Of Sheet)().Select(Function(s) s.DrawingViews(1).ReferencedDocumentDescriptor.FullDocumentName))
                        Assert.All(drw.Sheets.Cast(Of Sheet)(), Sub(s) Assert.Equal(1, s.PartsLists.Count))
-                       ' The view hides the source part and dimensions each bar's length.
                        Dim segment As AssemblyDocument = host.App.Documents.ItemByName("D:\Work\Out_AH1_AH2.iam")
                        Dim source = segment.ComponentDefinition.Occurrences(1)
                        Assert.Same(row, source.Definition.Document)
                        Assert.Equal(0, drw.Sheets(1).DrawingViews(1).DrawingCurves(source).Count)
-                       Assert.Equal(3, drw.Sheets(1).DrawingDimensions.Count)
+                       ' The view hides the source part and dimensions each bar's length, no bar of
+                       ' the sheet before.
+                       Assert.All(drw.Sheets.Cast(Of Sheet)(), Sub(s) Assert.Equal(3, s.DrawingDimensions.Count))
 
                        ' A derived part per bar, equal bars of a segment under one number.
                        Assert.Equal({"RowA1.ipt", "RowB1.ipt", "RowC1.ipt"},

@@ -74,10 +74,11 @@ Public Class DrawingTests
                End Sub)
     End Sub
 
-    ''' <summary>Above 1 the scale is rounded down to a half step, below 1 to 1:n; a view scaled from
-    ''' its base lowers the base's scale.</summary>
+    ''' <summary>From 1 up the scale is rounded down to a half step (a view that fits exactly takes
+    ''' 1), below 1 to 1:n; a view scaled from its base lowers the base's scale.</summary>
     <Theory>
     <InlineData("Short.idw", "2.5")>
+    <InlineData("Exact.idw", "1")>
     <InlineData("Long.idw", "1:4")>
     <InlineData("Base.idw", "1:5")>
     Public Sub RepairDrawing_scales_each_view_to_fit_its_box(drawing As String, scale As String)
