@@ -35,6 +35,7 @@ Partial Module Util
                     tpLen = oDef.Parameters("Length").Value - dis / 10
                     _newBreakDis = oDef.Parameters("Length").Value - dis / 10 - offset / 10
                     _NewOcc = AddComponentConstraints(addPartPath, oFace, tpEdge, _newBreakDis)
+                    MoveTpOnBreak(oFace, dis, "Length")
 
                     '原铜排-调整头部长度
                     oDef.Parameters("Length").Value = dis / 10

@@ -66,4 +66,21 @@ Friend Module BarForms
         Return Occ(host, "TP_Z-90:1")
     End Function
 
+    ''' <summary>
+    ''' 放置铜排 on PlateL.iam: an L bar of style 10*100 along the plate from its near edge to the
+    ''' wall at right angles, then up the wall to its top.
+    ''' </summary>
+    Function PlaceL(host As TestHost) As ComponentOccurrence
+        host.Click("PlaceTPCmd")
+        Dim f As Form = TestHost.Forms(Of DALVEVIO.PlaceTP)().Single()
+        Ctl(Of ComboBox)(f, "cbxType").SelectedItem = "铜排-L"
+        Ctl(Of ComboBox)(f, "cbxStyle").SelectedItem = "TMY 铜 10*100"
+        Dim wall As ComponentOccurrence = Occ(host, "Wall:1")
+        Pick(host, f, "btnStartFace", Face(Occ(host, "Plate:1"), 5), 5, -1.5, 0)
+        Pick(host, f, "btnEndFace", Face(wall, 2), 5, 78, 10)
+        Pick(host, f, "btnEndRef", Face(wall, 5), 5, 79, 30)
+        Press(f, "btnOK")
+        Return Occ(host, "TP_L:1")
+    End Function
+
 End Module

@@ -83,4 +83,24 @@ Public Class PlaceBreakTests
                End Sub)
     End Sub
 
+    ''' <summary>An L bar placed by 放置铜排: a break in its first segment keeps the bend at the wall.</summary>
+    <Fact>
+    Public Sub An_L_bar_broken_in_its_first_segment_keeps_its_bend_where_it_was()
+        Ui.Run(Sub()
+                   Using host As New TestHost("plate/PlateL.iam")
+                       Dim bar As ComponentOccurrence = PlaceL(host)
+                       ' Its top face on the plate, near the start: 300 mm stay at the wall.
+                       Break(host, Face(bar, 0, 1), -5, 0, 1, "300", "5")
+
+                       Assert.Empty(host.Dialogs.Messages)
+                       Assert.Equal(30.0, Param(bar, "Length"), 6)
+                       Assert.Equal(30.0, Param(bar, "Height"), 6)
+                       AssertRange(bar, {-10, 48, 0}, {0, 78, 30})
+                       Dim piece As ComponentOccurrence = Occ(host, "TP_I:1")
+                       Assert.Equal(49.5, Param(piece, "Length"), 6)
+                       AssertRange(piece, {-10, -2, 0}, {0, 47.5, 1})
+                   End Using
+               End Sub)
+    End Sub
+
 End Class
