@@ -203,6 +203,13 @@ Public Class PlaceSupport
             End If
             Call PlaceMXJ(oAsmDoc.ComponentDefinition, mxjPathLoc, npPathLoc, constraintValue)
         Else '铜排线夹
+            ' Without a bar face and its reference edge nothing is placed.
+            If faceTP Is Nothing Or edgeTP Is Nothing Then
+                MessageBox.Show("基于您的选择，放置辅助支架可能存在问题，请检查后确认是否重新放置!", "放置辅助支架")
+                oTrans.Abort()
+                Me.Close()
+                Return
+            End If
             Dim oAsmDoc As AssemblyDocument = g_inventorApplication.ActiveDocument
             Dim AsmDir As DirectoryInfo = New DirectoryInfo(oAsmDoc.FullFileName)
             Dim mxjPath As String = WholePath & cbxMxjType.SelectedItem.ToString & ".ipt"
@@ -219,6 +226,11 @@ Public Class PlaceSupport
                 If Not oFace.Equals(faceTP) Then sideFace = oFace
             Next
             AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Left_Right", "工作面"), "Flush", -tbOffset.Text / 10)
+            ' Across the bar its top plane mates the bar's long side, so it lies over the bar.
+            For Each oFace As Face In GetOtherMinEdge(faceTP, edgeTP, False).Faces
+                If Not oFace.Equals(faceTP) Then sideFace = oFace
+            Next
+            AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Top", "工作面"), "Mate", 0)
         End If
 
         ' Everything placed since StartTransaction undoes as one step.

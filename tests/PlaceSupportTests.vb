@@ -53,8 +53,9 @@ Public Class PlaceSupportTests
                End Sub)
     End Sub
 
+    ''' <summary>Bar:1 lies along X from (20, 30, 150), 4 cm wide and 0.5 thick.</summary>
     <Fact>
-    Public Sub A_bar_clamp_sits_on_the_picked_face_at_the_distance_from_the_nearest_end()
+    Public Sub A_bar_clamp_sits_on_the_picked_face_across_the_bar_at_the_distance_from_the_nearest_end()
         Ui.Run(Sub()
                    Using host As New TestHost("support/Cabinet.iam")
                        Dim f = Open(host)
@@ -63,12 +64,31 @@ Public Class PlaceSupportTests
                        Dim asm As AssemblyDocument = host.App.ActiveDocument
                        Dim bar As ComponentOccurrence = asm.ComponentDefinition.Occurrences.Item("Bar:1")
                        Dim top As Face = bar.SurfaceBodies.Item(1).Faces.Cast(Of Face)().Single(Function(x) x.Geometry.Normal.Z > 0.5)
-                       ' Picked near the end at x = 0: that end's edge becomes the reference.
-                       host.App.SelectEntity(top, host.App.TransientGeometry.CreatePoint(1, 2, 150.5))
+                       ' Picked near the end at x = 20: that end's edge becomes the reference.
+                       host.App.SelectEntity(top, host.App.TransientGeometry.CreatePoint(21, 32, 150.5))
                        Assert.Equal("200", Find(Of TextBox)(f, "tbOffset").Text)
                        Find(Of Button)(f, "btnOK").PerformClick()
 
-                       Assert.Equal({"MXJ-A:1 20 0 150.5"}, Placed(host))
+                       ' On the bar's top, 20 cm in from its end, across it from its long side.
+                       Assert.Equal({"MXJ-A:1 40 30 150.5"}, Placed(host))
+                       Dim clamp As Box = asm.ComponentDefinition.Occurrences.Item("MXJ-A:1").RangeBox
+                       Assert.True(clamp.MinPoint.Y <= 30 AndAlso clamp.MaxPoint.Y >= 34)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A_bar_clamp_without_a_picked_face_shows_the_message_and_places_nothing()
+        Ui.Run(Sub()
+                   Using host As New TestHost("support/Cabinet.iam")
+                       Dim f = Open(host)
+                       Find(Of ComboBox)(f, "cbxSupportPart").SelectedIndex = 1
+                       Find(Of Button)(f, "btnOK").PerformClick()
+
+                       Assert.Equal({"基于您的选择，放置辅助支架可能存在问题，请检查后确认是否重新放置!"}, host.Dialogs.Messages)
+                       Assert.Empty(Placed(host))
+                       Assert.Equal("aborted", host.App.TransactionManager.Transactions.Last().State)
+                       Assert.Empty(TestHost.Forms(Of DALVEVIO.PlaceSupport)())
                    End Using
                End Sub)
     End Sub
