@@ -3,8 +3,9 @@ Imports Inventor
 ''' <summary>
 ''' 放置搭接孔: lap-joint holes on a busbar, picked like frmPlaceHoleGD (face, reference edge,
 ''' 距离). The sizes come from the rules table 搭接孔 for the bar's Width: a row whose 孔径 and 孔长
-''' differ is a slot (HoleLongX1), else 孔数 1 is one round hole (HoleX1) and more are a row of two
-''' round holes 孔距 apart (HoleX2).
+''' differ is a slot (HoleLongX1), or for 孔数 4 two slots 孔距 apart across the bar (HoleLongX2);
+''' else 孔数 1 is one round hole (HoleX1) and more are a row of two round holes 孔距 apart (HoleX2).
+''' 孔数 4 places its row twice, 孔距 apart along the bar.
 ''' </summary>
 Public Class PlaceHole
 
@@ -161,13 +162,17 @@ Public Class PlaceHole
 
             Dim strHoleType As String
             If oPaRers("孔径") <> oPaRers("孔长") Then
-                strHoleType = "HoleLongX1"
+                strHoleType = If(oPaRers("孔数") = "4", "HoleLongX2", "HoleLongX1")
             ElseIf oPaRers("孔数") = "1" Then
                 strHoleType = "HoleX1"
             Else
                 strHoleType = "HoleX2"
             End If
             PlaceIfeature(faceTP, edgeTP, holePath & strHoleType & ".ide", oPaRers("孔径"), tbOffset.Text, widthTp, oPaRers("孔长"), oPaRers("孔距"))
+            ' Four holes are two pairs, the second 孔距 further along the bar.
+            If oPaRers("孔数") = "4" Then
+                PlaceIfeature(faceTP, edgeTP, holePath & strHoleType & ".ide", oPaRers("孔径"), CDbl(tbOffset.Text) + CDbl(oPaRers("孔距")), widthTp, oPaRers("孔长"), oPaRers("孔距"))
+            End If
         Catch ex As Exception
             MessageBox.Show("基于您的选择，放置搭接孔可能存在问题，请检查后确认是否重新放置!", "放置搭接孔")
         Finally

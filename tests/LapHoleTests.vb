@@ -1,8 +1,9 @@
 Imports Inventor
 
 ''' <summary>
-''' Job 7, 放置搭接孔 (PlaceHole), on holes/Bars.iam: bars 1000 mm long and 10 mm thick along X, 80,
-''' 60 and 90 mm wide; the rules table 搭接孔 (stubs/erp/erp.sql) has rows for 80 and 60, none for 90.
+''' Job 7, 放置搭接孔 (PlaceHole), on holes/Bars.iam: bars 1000 mm long and 10 mm thick along X, 100,
+''' 80, 60 and 90 mm wide; the rules table 搭接孔 (stubs/erp/erp.sql) has rows for 100 (four Ø17 holes
+''' 50 apart), 80 (four 13×20 slots 40 apart) and 60 (two Ø13 holes 30 apart), none for 90.
 ''' </summary>
 Public Class LapHoleTests
 
@@ -16,8 +17,10 @@ Public Class LapHoleTests
         FixHoleTests.Ctl(Of Button)(form, "btnOK").PerformClick()
     End Sub
 
+    ''' <summary>A slot is listed as the two circles of its ends, 孔长 - 孔径 apart along the bar.</summary>
     <Theory>
-    <InlineData("Bar80:1", "HoleLongX1:1", 0.65, New Double() {2.15, 2.85}, New Double() {4, 4})>
+    <InlineData("Bar100:1", "HoleX2:1", 0.85, New Double() {2.5, 2.5, 7.5, 7.5}, New Double() {2.5, 7.5, 2.5, 7.5})>
+    <InlineData("Bar80:1", "HoleLongX2:1", 0.65, New Double() {2.15, 2.15, 2.85, 2.85, 6.15, 6.15, 6.85, 6.85}, New Double() {2, 6, 2, 6, 2, 6, 2, 6})>
     <InlineData("Bar60:1", "HoleX2:1", 0.65, New Double() {2.5, 2.5}, New Double() {1.5, 4.5})>
     Public Sub Holes_from_the_table_row_of_the_bar_width(occurrence As String, feature As String, radius As Double, xs As Double(), ys As Double())
         Ui.Run(Sub()
@@ -27,7 +30,7 @@ Public Class LapHoleTests
                        Dim bar As ComponentOccurrence = host.App.ActiveDocument.ComponentDefinition.Occurrences.ItemByName(occurrence)
                        Dim part As PartComponentDefinition = bar.Definition
                        Assert.Equal(feature, part.Features.iFeatures.Item(1).Name)
-                       Dim holes = FixHoleTests.Holes(host, occurrence).OrderBy(Function(h) h.BasePoint.X + h.BasePoint.Y).ToArray()
+                       Dim holes = FixHoleTests.Holes(host, occurrence).OrderBy(Function(h) Math.Round(h.BasePoint.X, 6)).ThenBy(Function(h) h.BasePoint.Y).ToArray()
                        Assert.All(holes, Sub(h) Assert.Equal(radius, h.Radius, 6))
                        Assert.Equal(xs, holes.Select(Function(h) Math.Round(h.BasePoint.X, 6)))
                        Assert.Equal(ys, holes.Select(Function(h) Math.Round(h.BasePoint.Y, 6)))
@@ -40,14 +43,14 @@ Public Class LapHoleTests
     Public Sub Both_ends_of_one_bar_keep_their_holes()
         Ui.Run(Sub()
                    Using host As New TestHost("holes/Bars.iam")
-                       Place(host, "Bar80:1", "25", 1)
-                       Place(host, "Bar80:1", "25", 99)
+                       Place(host, "Bar60:1", "25", 1)
+                       Place(host, "Bar60:1", "25", 99)
 
-                       Dim bar As ComponentOccurrence = host.App.ActiveDocument.ComponentDefinition.Occurrences.ItemByName("Bar80:1")
+                       Dim bar As ComponentOccurrence = host.App.ActiveDocument.ComponentDefinition.Occurrences.ItemByName("Bar60:1")
                        Dim part As PartComponentDefinition = bar.Definition
-                       Assert.Equal({"HoleLongX1:1", "HoleLongX1:2"}, CType(part.Features, PartFeatures).iFeatures.Cast(Of iFeature)().Select(Function(f) f.Name))
-                       Dim xs = FixHoleTests.Holes(host, "Bar80:1").Select(Function(h) Math.Round(h.BasePoint.X, 6)).OrderBy(Function(x) x)
-                       Assert.Equal({2.15, 2.85, 97.15, 97.85}, xs)
+                       Assert.Equal({"HoleX2:1", "HoleX2:2"}, CType(part.Features, PartFeatures).iFeatures.Cast(Of iFeature)().Select(Function(f) f.Name))
+                       Dim xs = FixHoleTests.Holes(host, "Bar60:1").Select(Function(h) Math.Round(h.BasePoint.X, 6)).OrderBy(Function(x) x)
+                       Assert.Equal({2.5, 2.5, 97.5, 97.5}, xs)
                        Assert.Empty(host.Dialogs.Messages)
                    End Using
                End Sub)
