@@ -16,6 +16,10 @@ Friend Class MainWindow
     Private ReadOnly status As New Label With {.Dock = DockStyle.Bottom, .Height = 20}
     Private ReadOnly watch As New Timer With {.Interval = 1000}
     Private shown As String
+    ' The tab last selected on each ribbon: a ribbon shown again (after a job opened or closed a
+    ' document of another kind) comes back on it.
+    Private ReadOnly selectedTabs As New Dictionary(Of Ribbon, String)
+    Private shownRibbon As Ribbon
 
     Friend Sub New(app As Application)
         Me.app = app
@@ -87,8 +91,10 @@ Friend Class MainWindow
     End Function
 
     Public Overloads Sub Refresh()
+        If shownRibbon IsNot Nothing AndAlso ribbon.SelectedTab IsNot Nothing Then selectedTabs(shownRibbon) = ribbon.SelectedTab.Name
+        shownRibbon = ActiveRibbon()
         ribbon.TabPages.Clear()
-        For Each tab As RibbonTab In ActiveRibbon().RibbonTabs
+        For Each tab As RibbonTab In shownRibbon.RibbonTabs
             Dim page As New TabPage(tab.DisplayName) With {.Name = tab.InternalName}
             Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
             For Each panel As RibbonPanel In tab.RibbonPanels
@@ -107,6 +113,8 @@ Friend Class MainWindow
             page.Controls.Add(flow)
             ribbon.TabPages.Add(page)
         Next
+        Dim selected As String = Nothing
+        If selectedTabs.TryGetValue(shownRibbon, selected) AndAlso ribbon.TabPages.ContainsKey(selected) Then ribbon.SelectedTab = ribbon.TabPages(selected)
         FillTree()
         status.Text = app.StatusBarText
     End Sub
@@ -182,7 +190,8 @@ Friend Class MainWindow
 
     Private Sub NodeClicked(sender As Object, e As TreeNodeMouseClickEventArgs)
         Dim entity = e.Node.Tag
-        If entity Is Nothing Then Return
+        ' A click on the +/- box only expands or collapses the node.
+        If entity Is Nothing OrElse tree.HitTest(e.Location).Location = TreeViewHitTestLocations.PlusMinus Then Return
         If e.Button = MouseButtons.Right Then
             Dim menu = app.RaiseLinearMarkingMenu(entity)
             Dim strip As New ContextMenuStrip
