@@ -126,16 +126,32 @@ Public Class PlaceMX
 
             ' A start face that looks towards the end face takes a mate, one looking away a flush.
             Dim cosType As String = If(GetTwoFacePos(startFace, endFace), "Flush", "Mate")
+            ' Each bar is placed turned as it lies in the clamps, so that the constraints only move
+            ' it: TP_I's length (Y) along the start face's normal towards the end face, its width (Z)
+            ' up from the clamp's WP_Bottom, its thickness (X) across WP_Top, along whose normal the
+            ' phases lie.
+            Dim wpTop As WorkPlaneProxy = GetWPForConstraint(startFace, "WP_Top")
+            Dim wpBottom As WorkPlaneProxy = GetWPForConstraint(startFace, "WP_Bottom")
+            Dim along As Vector = startFace.Geometry.Normal.AsVector
+            If cosType = "Flush" Then along.ScaleBy(-1)
+            Dim up As Vector = wpBottom.Plane.Normal.AsVector
+            Dim across As Vector = along.CrossProduct(up)
+            Dim oMatrix As Matrix = g_inventorApplication.TransientGeometry.CreateMatrix
+            oMatrix.SetCoordinateSystem(g_inventorApplication.TransientGeometry.CreatePoint(0, 0, 0), across, along, up)
+            ' WP_Mate, on the bar's face at X = 0, looks against its thickness: it is the bar's side
+            ' nearer WP_Top (a mate) when the thickness runs along WP_Top's normal, else the far
+            ' side (a flush one thickness further).
+            Dim facing As Boolean = across.DotProduct(wpTop.Plane.Normal.AsVector) > 0
             For i As Integer = 0 To lisClamp.Item(0) - 1
                 Dim oCol As ObjectCollection = g_inventorApplication.TransientObjects.CreateObjectCollection
                 For j As Integer = 0 To lisClamp.Item(2) - 1
-                    Dim oOcc As ComponentOccurrence = AddComponentPos(newPath, Math.PI / 2, g_inventorApplication.TransientGeometry.CreatePoint(0, 0, 0))
+                    Dim oOcc As ComponentOccurrence = g_inventorApplication.ActiveDocument.ComponentDefinition.Occurrences.Add(newPath, oMatrix)
                     ' The bar starts the start offset before the start face.
                     AddConstraint(GetObjForConstraint(oOcc, "WA_Mate", "工作面"), startFace, cosType, -CDbl(tbOffsetStart.Text) / 10)
-                    ' Its lower face at phase × 铜排相距 + piece × (thickness + 叠排间距) from the
-                    ' clamp's bottom plane; WP_Mate is on its upper face.
-                    AddConstraint(GetWPForConstraint(startFace, "WP_Bottom"), GetObjForConstraint(oOcc, "WP_Mate", "工作面"), "Flush", i * lisClamp.Item(1) + j * (tpT + lisClamp.Item(3)) + tpT)
-                    AddConstraint(GetWPForConstraint(startFace, "WP_Left_Right"), GetObjForConstraint(oOcc, "XY 平面", "工作面"), "Flush", 0)
+                    ' Its side nearer WP_Top at phase × 铜排相距 + piece × (thickness + 叠排间距)
+                    ' from it.
+                    AddConstraint(wpTop, GetObjForConstraint(oOcc, "WP_Mate", "工作面"), If(facing, "Mate", "Flush"), i * lisClamp.Item(1) + j * (tpT + lisClamp.Item(3)) + If(facing, 0, tpT))
+                    AddConstraint(wpBottom, GetObjForConstraint(oOcc, "XY 平面", "工作面"), "Flush", 0)
                     AssignColor(oOcc, phaseColor(i))
                     oCol.Add(oOcc)
                 Next
