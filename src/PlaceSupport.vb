@@ -221,15 +221,13 @@ Public Class PlaceSupport
             ' the reference edge; that face's normal points out of the bar, hence the negative offset.
             Dim oOcc As ComponentOccurrence = AddComponentPos(mxjPathLoc, 0, g_inventorApplication.TransientGeometry.CreatePoint(0, 0, 0))
             AddConstraint(faceTP, GetObjForConstraint(oOcc, "WP_Bottom", "工作面"), "Flush", 0)
-            Dim sideFace As Face = Nothing
-            For Each oFace As Face In edgeTP.Faces
-                If Not oFace.Equals(faceTP) Then sideFace = oFace
-            Next
+            ' The faces beside the picked one come from GetTopFace, as in 放置铜排.
+            Dim oBar As ComponentOccurrence = faceTP.ContainingOccurrence
+            Dim sideFace As FaceProxy = Nothing
+            oBar.CreateGeometryProxy(GetTopFace(oBar.Definition, faceTP, edgeTP), sideFace)
             AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Left_Right", "工作面"), "Flush", -tbOffset.Text / 10)
             ' Across the bar its top plane mates the bar's long side, so it lies over the bar.
-            For Each oFace As Face In GetOtherMinEdge(faceTP, edgeTP, False).Faces
-                If Not oFace.Equals(faceTP) Then sideFace = oFace
-            Next
+            oBar.CreateGeometryProxy(GetTopFace(oBar.Definition, faceTP, GetOtherMinEdge(faceTP, edgeTP, False)), sideFace)
             AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Top", "工作面"), "Mate", 0)
         End If
 
