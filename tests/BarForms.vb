@@ -46,15 +46,21 @@ Friend Module BarForms
         Assert.Equal(max, {r.MaxPoint.X, r.MaxPoint.Y, r.MaxPoint.Z}.Select(Function(v) Math.Round(v, 6)).ToArray())
     End Sub
 
+    ''' <summary>Clicks 放置铜排 and chooses the bar type and the style 10*100.</summary>
+    Function OpenPlaceTP(host As TestHost, type As String) As DALVEVIO.PlaceTP
+        host.Click("PlaceTPCmd")
+        Dim f As DALVEVIO.PlaceTP = TestHost.Forms(Of DALVEVIO.PlaceTP)().Single()
+        Ctl(Of ComboBox)(f, "cbxType").SelectedItem = type
+        Ctl(Of ComboBox)(f, "cbxStyle").SelectedItem = "TMY 铜 10*100"
+        Return f
+    End Function
+
     ''' <summary>
     ''' 放置铜排 on PlateZ.iam: a Z-90 bar of style 10*100 that lies on the plate from its near
     ''' edge, rises at the step's face to lie on the step, and ends at the plate's far top edge.
     ''' </summary>
     Function PlaceZ90(host As TestHost) As ComponentOccurrence
-        host.Click("PlaceTPCmd")
-        Dim f As Form = TestHost.Forms(Of DALVEVIO.PlaceTP)().Single()
-        Ctl(Of ComboBox)(f, "cbxType").SelectedItem = "铜排-Z-90"
-        Ctl(Of ComboBox)(f, "cbxStyle").SelectedItem = "TMY 铜 10*100"
+        Dim f As Form = OpenPlaceTP(host, "铜排-Z-90")
         Dim plate As ComponentOccurrence = Occ(host, "Plate:1")
         Dim stepOcc As ComponentOccurrence = Occ(host, "Step:1")
         Dim farEdge As Edge = Face(plate, 5).Edges.Cast(Of Edge)().Single(Function(e) e.Geometry.MidPoint.Y > 97 AndAlso e.Geometry.Direction.X <> 0)
@@ -71,10 +77,7 @@ Friend Module BarForms
     ''' wall at right angles, then up the wall to its top.
     ''' </summary>
     Function PlaceL(host As TestHost) As ComponentOccurrence
-        host.Click("PlaceTPCmd")
-        Dim f As Form = TestHost.Forms(Of DALVEVIO.PlaceTP)().Single()
-        Ctl(Of ComboBox)(f, "cbxType").SelectedItem = "铜排-L"
-        Ctl(Of ComboBox)(f, "cbxStyle").SelectedItem = "TMY 铜 10*100"
+        Dim f As Form = OpenPlaceTP(host, "铜排-L")
         Dim wall As ComponentOccurrence = Occ(host, "Wall:1")
         Pick(host, f, "btnStartFace", Face(Occ(host, "Plate:1"), 5), 5, -1.5, 0)
         Pick(host, f, "btnEndFace", Face(wall, 2), 5, 78, 10)

@@ -3,21 +3,13 @@ Imports Inventor
 ''' <summary>Job 2, 放置铜排: the form places a bar between picked faces (GetTPControlPos, UpdatePart, constraints).</summary>
 Public Class PlaceTPTests
 
-    Private Shared Function Open(host As TestHost, type As String) As DALVEVIO.PlaceTP
-        host.Click("PlaceTPCmd")
-        Dim f As DALVEVIO.PlaceTP = TestHost.Forms(Of DALVEVIO.PlaceTP)().Single()
-        Ctl(Of ComboBox)(f, "cbxType").SelectedItem = type
-        Ctl(Of ComboBox)(f, "cbxStyle").SelectedItem = "TMY 铜 10*100"
-        Return f
-    End Function
-
     <Fact>
     Public Sub A_straight_bar_between_two_clamps_is_placed_constrained_tagged_and_coloured()
         Ui.Run(Sub()
                    Using host As New TestHost("tp/Bars.iam")
                        Dim a As ComponentOccurrence = Occ(host, "Clamp:1")
                        Dim b As ComponentOccurrence = Occ(host, "Clamp:2")
-                       Dim f As DALVEVIO.PlaceTP = Open(host, "铜排-I")
+                       Dim f As DALVEVIO.PlaceTP = OpenPlaceTP(host, "铜排-I")
                        Pick(host, f, "btnStartFace", Face(a, 5), 5, -0.5, 0)
                        Pick(host, f, "btnEndFace", Face(b, 2), 5, 80, -5)
                        Pick(host, f, "btnMidFace", Face(a, 3), 5, 0, -5)
@@ -47,7 +39,7 @@ Public Class PlaceTPTests
     Public Sub OK_without_a_start_face_shows_the_message_and_places_nothing()
         Ui.Run(Sub()
                    Using host As New TestHost("tp/Bars.iam")
-                       Dim f As DALVEVIO.PlaceTP = Open(host, "铜排-I")
+                       Dim f As DALVEVIO.PlaceTP = OpenPlaceTP(host, "铜排-I")
                        Pick(host, f, "btnEndFace", Face(Occ(host, "Clamp:2"), 2), 5, 80, -5)
                        Press(f, "btnOK")
 
@@ -70,7 +62,7 @@ Public Class PlaceTPTests
                        Dim a As ComponentOccurrence = Occ(host, "Clamp:1")
                        Dim b As ComponentOccurrence = Occ(host, "Clamp:2")
                        For Each c In {New With {.Mid = 3, .Y = 0.0, .Length = 77.0}, New With {.Mid = 2, .Y = -2.0, .Length = 81.0}}
-                           Dim f As DALVEVIO.PlaceTP = Open(host, "铜排-I")
+                           Dim f As DALVEVIO.PlaceTP = OpenPlaceTP(host, "铜排-I")
                            Ctl(Of TextBox)(f, "tbOffsetStart").Text = "10"
                            Ctl(Of TextBox)(f, "tbOffsetEndV").Text = "20"
                            Pick(host, f, "btnStartFace", Face(a, 5), 5, -0.5, 0)
