@@ -166,70 +166,76 @@ Public Class PlaceSupport
         '' Start the transaction. 
         oTrans = oTransMana.StartTransaction(g_inventorApplication.ActiveDocument, "放置母线夹")
 
-        If cbxSupportPart.SelectedIndex = 0 Then '母线夹
-            Dim oAsmDoc As AssemblyDocument = g_inventorApplication.ActiveDocument
-            ' DirectoryInfo is built on the assembly file path, so Parent is the folder holding
-            ' the assembly.
-            Dim AsmDir As DirectoryInfo = New DirectoryInfo(oAsmDoc.FullFileName)
-            Dim mxjPath As String = WholePath & cbxMxjType.SelectedItem.ToString & ".ipt"    '原装母线夹路径
-            Dim mxjPathLoc As String = AsmDir.Parent.FullName & "\" & cbxMxjType.SelectedItem.ToString & ".ipt" '程序运行时母线夹本地路径
-            ' The part is copied only when absent; an existing local file is used as it is.
-            If System.IO.File.Exists(mxjPathLoc) = False Then
-                System.IO.File.Copy(mxjPath, mxjPathLoc)
-            End If
-            Dim npPath As String = ""
-            Dim npPathLoc As String = ""
-            ' Any index before the last "无" entry selects an N-row part.
-            If cbxNpType.SelectedIndex < cbxNpType.Items.Count - 1 Then       '单排线夹 
-                npPath = WholePath & cbxNpType.SelectedItem.ToString & ".ipt"    '原装N排线夹路径
-                npPathLoc = AsmDir.Parent.FullName & "\" & cbxNpType.SelectedItem.ToString & ".ipt" '程序运行时N排线夹本地路径
-                If System.IO.File.Exists(npPathLoc) = False Then
-                    System.IO.File.Copy(npPath, npPathLoc)
+        ' On a failure, what was placed so far is undone and the error is passed on to be shown.
+        Try
+            If cbxSupportPart.SelectedIndex = 0 Then '母线夹
+                Dim oAsmDoc As AssemblyDocument = g_inventorApplication.ActiveDocument
+                ' DirectoryInfo is built on the assembly file path, so Parent is the folder holding
+                ' the assembly.
+                Dim AsmDir As DirectoryInfo = New DirectoryInfo(oAsmDoc.FullFileName)
+                Dim mxjPath As String = WholePath & cbxMxjType.SelectedItem.ToString & ".ipt"    '原装母线夹路径
+                Dim mxjPathLoc As String = AsmDir.Parent.FullName & "\" & cbxMxjType.SelectedItem.ToString & ".ipt" '程序运行时母线夹本地路径
+                ' The part is copied only when absent; an existing local file is used as it is.
+                If System.IO.File.Exists(mxjPathLoc) = False Then
+                    System.IO.File.Copy(mxjPath, mxjPathLoc)
                 End If
-            End If
+                Dim npPath As String = ""
+                Dim npPathLoc As String = ""
+                ' Any index before the last "无" entry selects an N-row part.
+                If cbxNpType.SelectedIndex < cbxNpType.Items.Count - 1 Then       '单排线夹 
+                    npPath = WholePath & cbxNpType.SelectedItem.ToString & ".ipt"    '原装N排线夹路径
+                    npPathLoc = AsmDir.Parent.FullName & "\" & cbxNpType.SelectedItem.ToString & ".ipt" '程序运行时N排线夹本地路径
+                    If System.IO.File.Exists(npPathLoc) = False Then
+                        System.IO.File.Copy(npPath, npPathLoc)
+                    End If
+                End If
 
-            ' The rule key is the text after the last "-", e.g. "AB-12" gives "12"; a name without
-            ' "-" is used whole.
-            Dim mxjArray() As String = cbxMxjType.SelectedItem.ToString.Split("-"c)
-            Dim mxjType As String = mxjArray(mxjArray.Length - 1)
-            Dim constraintValue As ArrayList
-            ' npPath is set only when an N-row part was chosen, and that choice sets the last
-            ' argument.
-            If npPath <> "" Then
-                constraintValue = ReadExcelValue(WholePath & "BELRIZO-Rule.xlsx", "母线夹", mxjType, True)
+                ' The rule key is the text after the last "-", e.g. "AB-12" gives "12"; a name without
+                ' "-" is used whole.
+                Dim mxjArray() As String = cbxMxjType.SelectedItem.ToString.Split("-"c)
+                Dim mxjType As String = mxjArray(mxjArray.Length - 1)
+                Dim constraintValue As ArrayList
+                ' npPath is set only when an N-row part was chosen, and that choice sets the last
+                ' argument.
+                If npPath <> "" Then
+                    constraintValue = ReadExcelValue(WholePath & "BELRIZO-Rule.xlsx", "母线夹", mxjType, True)
 
-            Else
-                constraintValue = ReadExcelValue(WholePath & "BELRIZO-Rule.xlsx", "母线夹", mxjType, False)
+                Else
+                    constraintValue = ReadExcelValue(WholePath & "BELRIZO-Rule.xlsx", "母线夹", mxjType, False)
+                End If
+                Call PlaceMXJ(oAsmDoc.ComponentDefinition, mxjPathLoc, npPathLoc, constraintValue)
+            Else '铜排线夹
+                ' Without a bar face and its reference edge nothing is placed.
+                If faceTP Is Nothing Or edgeTP Is Nothing Then
+                    MessageBox.Show("基于您的选择，放置辅助支架可能存在问题，请检查后确认是否重新放置!", "放置辅助支架")
+                    oTrans.Abort()
+                    Me.Close()
+                    Return
+                End If
+                Dim oAsmDoc As AssemblyDocument = g_inventorApplication.ActiveDocument
+                Dim AsmDir As DirectoryInfo = New DirectoryInfo(oAsmDoc.FullFileName)
+                Dim mxjPath As String = WholePath & cbxMxjType.SelectedItem.ToString & ".ipt"
+                Dim mxjPathLoc As String = AsmDir.Parent.FullName & "\" & cbxMxjType.SelectedItem.ToString & ".ipt"
+                If System.IO.File.Exists(mxjPathLoc) = False Then
+                    System.IO.File.Copy(mxjPath, mxjPathLoc)
+                End If
+                ' The clamp sits on the picked bar face, 距离 (mm) in from the face on the other side of
+                ' the reference edge; that face's normal points out of the bar, hence the negative offset.
+                Dim oOcc As ComponentOccurrence = AddComponentPos(mxjPathLoc, 0, g_inventorApplication.TransientGeometry.CreatePoint(0, 0, 0))
+                AddConstraint(faceTP, GetObjForConstraint(oOcc, "WP_Bottom", "工作面"), "Flush", 0)
+                ' The faces beside the picked one come from GetTopFace, as in 放置铜排.
+                Dim oBar As ComponentOccurrence = faceTP.ContainingOccurrence
+                Dim sideFace As FaceProxy = Nothing
+                oBar.CreateGeometryProxy(GetTopFace(oBar.Definition, faceTP, edgeTP), sideFace)
+                AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Left_Right", "工作面"), "Flush", -tbOffset.Text / 10)
+                ' Across the bar its top plane mates the bar's long side, so it lies over the bar.
+                oBar.CreateGeometryProxy(GetTopFace(oBar.Definition, faceTP, GetOtherMinEdge(faceTP, edgeTP, False)), sideFace)
+                AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Top", "工作面"), "Mate", 0)
             End If
-            Call PlaceMXJ(oAsmDoc.ComponentDefinition, mxjPathLoc, npPathLoc, constraintValue)
-        Else '铜排线夹
-            ' Without a bar face and its reference edge nothing is placed.
-            If faceTP Is Nothing Or edgeTP Is Nothing Then
-                MessageBox.Show("基于您的选择，放置辅助支架可能存在问题，请检查后确认是否重新放置!", "放置辅助支架")
-                oTrans.Abort()
-                Me.Close()
-                Return
-            End If
-            Dim oAsmDoc As AssemblyDocument = g_inventorApplication.ActiveDocument
-            Dim AsmDir As DirectoryInfo = New DirectoryInfo(oAsmDoc.FullFileName)
-            Dim mxjPath As String = WholePath & cbxMxjType.SelectedItem.ToString & ".ipt"
-            Dim mxjPathLoc As String = AsmDir.Parent.FullName & "\" & cbxMxjType.SelectedItem.ToString & ".ipt"
-            If System.IO.File.Exists(mxjPathLoc) = False Then
-                System.IO.File.Copy(mxjPath, mxjPathLoc)
-            End If
-            ' The clamp sits on the picked bar face, 距离 (mm) in from the face on the other side of
-            ' the reference edge; that face's normal points out of the bar, hence the negative offset.
-            Dim oOcc As ComponentOccurrence = AddComponentPos(mxjPathLoc, 0, g_inventorApplication.TransientGeometry.CreatePoint(0, 0, 0))
-            AddConstraint(faceTP, GetObjForConstraint(oOcc, "WP_Bottom", "工作面"), "Flush", 0)
-            ' The faces beside the picked one come from GetTopFace, as in 放置铜排.
-            Dim oBar As ComponentOccurrence = faceTP.ContainingOccurrence
-            Dim sideFace As FaceProxy = Nothing
-            oBar.CreateGeometryProxy(GetTopFace(oBar.Definition, faceTP, edgeTP), sideFace)
-            AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Left_Right", "工作面"), "Flush", -tbOffset.Text / 10)
-            ' Across the bar its top plane mates the bar's long side, so it lies over the bar.
-            oBar.CreateGeometryProxy(GetTopFace(oBar.Definition, faceTP, GetOtherMinEdge(faceTP, edgeTP, False)), sideFace)
-            AddConstraint(sideFace, GetObjForConstraint(oOcc, "WP_Top", "工作面"), "Mate", 0)
-        End If
+        Catch ex As Exception
+            oTrans.Abort()
+            Throw
+        End Try
 
         ' Everything placed since StartTransaction undoes as one step.
         oTrans.End()
