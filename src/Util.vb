@@ -82,7 +82,7 @@ Partial Module Util
                 ' follows alignment, and the distance sign follows position.
                 If TypeOf endEdgeV Is Face Then
                     Dim midNormalAlinged As Integer = GetFaceNormalAligned(midFace, endEdgeV)
-                    Dim midPos As Boolean = GetTwoFacePos(midFace, endFace)
+                    Dim midPos As Boolean = GetTwoFacePos(midFace, endEdgeV)
                     If midNormalAlinged = 1 Then
                         If midPos = False Then
                             offset3 = g_inventorApplication.MeasureTools.GetMinimumDistance(startEdgeV, endEdgeV) - offsetStartV / 10 + offsetEndV / 10
