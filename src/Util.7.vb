@@ -7,8 +7,8 @@ Partial Module Util
     ''' <summary>
     ''' Returns [opposite face proxy, edge proxy parallel to startEdgeV, edge proxy parallel to
     ''' startEdgeH, thickness rounded to 5 places], or an empty list when no opposite face is found
-    ''' in a part without the Dp info. tpT defaults to 0, so the stacked span is used unless the
-    ''' computed thickness equals tpT.
+    ''' in a part without the Dp info, or in a stacked part at the stack span. tpT defaults to 0,
+    ''' so the stacked span is used unless the computed thickness equals tpT.
     ''' </summary>
     Public Function GetOpositeFaceEdges(oFace As FaceProxy, startEdgeV As EdgeProxy, startEdgeH As EdgeProxy, Optional tpT As Double = Nothing) As ArrayList
         Dim oOcc As ComponentOccurrence = oFace.ContainingOccurrence
@@ -76,6 +76,9 @@ Partial Module Util
                         End If
                     End If
                 Next
+                ' No face of the far part at the stack span: an empty list, as for a part without
+                ' the Dp info.
+                If tempFace Is Nothing Then Return result
                 Dim newfaceProxy As FaceProxy = Nothing
                 Dim newEdge1Proxy As EdgeProxy = Nothing
                 Dim newEdge2Proxy As EdgeProxy = Nothing
