@@ -281,7 +281,7 @@ Public Class AutoDesign
                 NameTable(oDoc.ReferencedDocuments, "│" & LvlStr, Lvl & "." & itemNum)
             End If
         Next
-        DataGridView2.Rows(i1).Cells(FileName.Index).Value = Replace(DataGridView2.Rows(i1).Cells(FileName.Index).Value, "├", "└")
+        DataGridView2.Rows(i1).Cells(LvlNum.Index).Value = Replace(DataGridView2.Rows(i1).Cells(LvlNum.Index).Value, "├", "└")
     End Sub
     '***************推导名称规则***************
     Private Function GetNewname(oRule As String) As String
@@ -483,6 +483,7 @@ Public Class AutoDesign
                         AsDoc.Save()
                     Catch ex As Exception
                         MsgBox("替换文件错误：" & ex.Message)
+                        Continue For
                     End Try
 
 
@@ -717,6 +718,7 @@ Public Class AutoDesign
                             End If
                         Else
                             .Cells(TypeTemplate.Index).Value = ""
+                            .Cells(TypeTemplate.Index).Style.BackColor = .DefaultCellStyle.BackColor
                             .Cells(TemplateRule.Index).Style.BackColor = .DefaultCellStyle.BackColor
                         End If
                     End If
@@ -741,175 +743,181 @@ Public Class AutoDesign
         MyPF.Text = DataGridView2.Rows(0).Cells(FilePath.Index).Value & DataGridView2.Rows(0).Cells(FileName.Index).Value
         MyPF.Show(New Globals.WindowWrapper(Globals.g_inventorApplication.MainFrameHWND))
 
-        ' Suppresses Inventor dialogs for the batch run. It is switched back off only at the end
-        ' of this method, so an unhandled exception between here and there leaves it on.
+        ' Suppresses Inventor dialogs for the batch run. The Finally block below switches it back
+        ' off and closes the progress form, also when an error or a failed save ends the run.
         Globals.g_inventorApplication.SilentOperation = True
+        Dim asmDoc As Inventor.AssemblyDocument = Nothing
+        Try
+            '********重命名文件*******
+            For i As Integer = 1 To DataGridView2.Rows.Count - 1
+                If PFV = PFN - 1 Then
+                    PFN = PFN + 1
+                    MyPF.ProgressBar1.Maximum = PFN
+                End If
+                PFV = PFV + 1
+                MyPF.ProgressBar1.Value = PFV
+                MyPF.Label1.Text = DataGridView2.Rows(i).Cells(FileName.Index).Value & "  " & PFV & "/" & PFN
+                MyPF.Refresh()
+                Try
+                    ' Read-only rows are skipped, so their rule and template flag are not written
+                    ' back.
+                    If DataGridView2.Rows(i).Cells(RO.Index).Value = False Then
 
-        '********重命名文件*******
-        For i As Integer = 1 To DataGridView2.Rows.Count - 1
-            If PFV = PFN - 1 Then
-                PFN = PFN + 1
-                MyPF.ProgressBar1.Maximum = PFN
-            End If
-            PFV = PFV + 1
-            MyPF.ProgressBar1.Value = PFV
-            MyPF.Label1.Text = DataGridView2.Rows(i).Cells(FileName.Index).Value & "  " & PFV & "/" & PFN
-            MyPF.Refresh()
-            Try
-                ' Read-only rows are skipped, so their rule and template flag are not written
-                ' back.
-                If DataGridView2.Rows(i).Cells(RO.Index).Value = False Then
-
-                    ' Documents are looked up by their original path, so they must already be open
-                    ' through the assembly.
-                    Dim oDoc As Inventor.Document = Globals.g_inventorApplication.Documents.ItemByName(DataGridView2.Rows(i).Cells(FilePath.Index).Value & DataGridView2.Rows(i).Cells(FileName.Index).Value)
-                    ' A DBNull rule cell is written as an empty rule.
-                    If IsDBNull(DataGridView2.Rows(i).Cells(NameRule.Index).Value) Then
-                        oDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value = ""
-                    Else
-                        If oDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> DataGridView2.Rows(i).Cells(NameRule.Index).Value Then
-                            oDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value = DataGridView2.Rows(i).Cells(NameRule.Index).Value
+                        ' Documents are looked up by their original path, so they must already be open
+                        ' through the assembly.
+                        Dim oDoc As Inventor.Document = Globals.g_inventorApplication.Documents.ItemByName(DataGridView2.Rows(i).Cells(FilePath.Index).Value & DataGridView2.Rows(i).Cells(FileName.Index).Value)
+                        ' A DBNull rule cell is written as an empty rule.
+                        If IsDBNull(DataGridView2.Rows(i).Cells(NameRule.Index).Value) Then
+                            oDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value = ""
+                        Else
+                            If oDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> DataGridView2.Rows(i).Cells(NameRule.Index).Value Then
+                                oDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value = DataGridView2.Rows(i).Cells(NameRule.Index).Value
+                            End If
                         End If
+                        oDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value = DataGridView2.Rows(i).Cells(TemplateRule.Index).Value
+                        oDoc.Save()
+
                     End If
-                    oDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value = DataGridView2.Rows(i).Cells(TemplateRule.Index).Value
-                    oDoc.Save()
+                Catch ex As Exception
+                    MsgBox("写入特性错误：" & ex.Message)
+                End Try
 
-                End If
-            Catch ex As Exception
-                MsgBox("写入特性错误：" & ex.Message)
-            End Try
-
-        Next
+            Next
 
 
-        '**********另存部件*************
-        Dim oldpath As String = ""
-        Dim newpath As String = ""
-        Dim asmDoc As Inventor.AssemblyDocument = Globals.g_inventorApplication.Documents.ItemByName(DataGridView2.Rows(0).Cells(FilePath.Index).Value & DataGridView2.Rows(0).Cells(FileName.Index).Value)
-        asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value = DataGridView2.Rows(0).Cells(TemplateRule.Index).Value
+            '**********另存部件*************
+            Dim oldpath As String = ""
+            Dim newpath As String = ""
+            asmDoc = Globals.g_inventorApplication.Documents.ItemByName(DataGridView2.Rows(0).Cells(FilePath.Index).Value & DataGridView2.Rows(0).Cells(FileName.Index).Value)
+            asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value = DataGridView2.Rows(0).Cells(TemplateRule.Index).Value
 
-        Dim oldname As String = Strings.Right(asmDoc.FullFileName, Len(asmDoc.FullFileName) - InStrRev(asmDoc.FullFileName, "\"))
-        Dim newname As String = GetNewname(DataGridView2.Rows(0).Cells(NameRule.Index).Value) & Strings.Right(oldname, 4)
-        ' The top assembly is renamed only when its preview differs from the current name and it
-        ' has a rule. Otherwise it is updated in place.
-        If oldname <> newname And asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> "" Then
-            Dim blnNum As Boolean = True
-            Dim NumExpression As String = ""
-            Try
-                If InStr(oldname, asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value) <> 1 Then
-                    blnNum = False
-                    NumExpression = asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Expression
-                End If
+            Dim oldname As String = Strings.Right(asmDoc.FullFileName, Len(asmDoc.FullFileName) - InStrRev(asmDoc.FullFileName, "\"))
+            Dim newname As String = GetNewname(DataGridView2.Rows(0).Cells(NameRule.Index).Value) & Strings.Right(oldname, 4)
+            ' The top assembly is renamed only when its preview differs from the current name and it
+            ' has a rule. Otherwise it is updated in place.
+            If oldname <> newname And asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> "" Then
+                Dim blnNum As Boolean = True
+                Dim NumExpression As String = ""
+                Try
+                    If InStr(oldname, asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value) <> 1 Then
+                        blnNum = False
+                        NumExpression = asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Expression
+                    End If
 
-            Catch ex As Exception
-                MsgBox("替换文件错误：" & ex.Message)
+                Catch ex As Exception
+                    MsgBox("替换文件错误：" & ex.Message)
 
-            End Try
+                End Try
 
-            oldpath = Strings.Left(asmDoc.FullFileName, InStrRev(asmDoc.FullFileName, "\"))
-            newpath = oldpath & newname
+                oldpath = Strings.Left(asmDoc.FullFileName, InStrRev(asmDoc.FullFileName, "\"))
+                newpath = oldpath & newname
 
-            Try
-                ' This is a full SaveAs, not a copy, so asmDoc now refers to the renamed file.
-                ' Every later property write and the ReplaceFile pass change the new assembly and
-                ' leave the old one as it was.
-                asmDoc.SaveAs(newpath, False)
+                Try
+                    ' This is a full SaveAs, not a copy, so asmDoc now refers to the renamed file.
+                    ' Every later property write and the ReplaceFile pass change the new assembly and
+                    ' leave the old one as it was.
+                    asmDoc.SaveAs(newpath, False)
 
-                If blnNum Then
-                    asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = Strings.Left(newname, Len(newname) - 4)
+                    If blnNum Then
+                        asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = Strings.Left(newname, Len(newname) - 4)
 
-                Else
-                    asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Expression = NumExpression
-                End If
+                    Else
+                        asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Expression = NumExpression
+                    End If
 
+                    If asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> DataGridView2.Rows(0).Cells(NameRule.Index).Value Then
+                        asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value = DataGridView2.Rows(0).Cells(NameRule.Index).Value
+                    End If
+                    If asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value <> DataGridView2.Rows(0).Cells(TemplateRule.Index).Value Then
+                        asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value = DataGridView2.Rows(0).Cells(TemplateRule.Index).Value
+                    End If
+
+                    WriteInPara(asmDoc)
+                Catch ex As Exception
+                    MsgBox("部件另存错误：" & ex.Message)
+                    Exit Sub
+                End Try
+
+
+            Else
                 If asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> DataGridView2.Rows(0).Cells(NameRule.Index).Value Then
                     asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value = DataGridView2.Rows(0).Cells(NameRule.Index).Value
                 End If
                 If asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value <> DataGridView2.Rows(0).Cells(TemplateRule.Index).Value Then
                     asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value = DataGridView2.Rows(0).Cells(TemplateRule.Index).Value
                 End If
-
                 WriteInPara(asmDoc)
-            Catch ex As Exception
-                MsgBox("部件另存错误：" & ex.Message)
-            End Try
-
-
-        Else
-            If asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> DataGridView2.Rows(0).Cells(NameRule.Index).Value Then
-                asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value = DataGridView2.Rows(0).Cells(NameRule.Index).Value
             End If
-            If asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value <> DataGridView2.Rows(0).Cells(TemplateRule.Index).Value Then
-                asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value = DataGridView2.Rows(0).Cells(TemplateRule.Index).Value
+
+            ' References are swapped only after the top assembly has its new name, so the new assembly
+            ' holds the renamed components.
+            ReplaceFile(asmDoc, asmDoc.ReferencedDocuments)
+            asmDoc.Update2(True)
+            asmDoc.Save2(True)
+
+            ' Drawings are repointed in a second pass, after all parts and assemblies have their final
+            ' names.
+            FindDrw(asmDoc)
+
+            If PFV = PFN - 1 Then
+                PFN = PFN + 1
+                MyPF.ProgressBar1.Maximum = PFN
             End If
-            WriteInPara(asmDoc)
-        End If
-
-        ' References are swapped only after the top assembly has its new name, so the new assembly
-        ' holds the renamed components.
-        ReplaceFile(asmDoc, asmDoc.ReferencedDocuments)
-        asmDoc.Update2(True)
-        asmDoc.Save2(True)
-
-        ' Drawings are repointed in a second pass, after all parts and assemblies have their final
-        ' names.
-        FindDrw(asmDoc)
-
-        If PFV = PFN - 1 Then
-            PFN = PFN + 1
-            MyPF.ProgressBar1.Maximum = PFN
-        End If
-        PFV = PFV + 1
-        MyPF.ProgressBar1.Value = PFV
-        MyPF.Label1.Text = asmDoc.DisplayName & "  " & PFV & "/" & PFN
-        MyPF.Refresh()
+            PFV = PFV + 1
+            MyPF.ProgressBar1.Value = PFV
+            MyPF.Label1.Text = asmDoc.DisplayName & "  " & PFV & "/" & PFN
+            MyPF.Refresh()
 
 
-        If oldname <> newname And asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> "" Then
-            If Dir(oldpath & Strings.Left(oldname, Len(oldname) - 4) & ".dwg") <> "" Then  ' Test If File exists
-                Dim lastDrwDoc As Inventor.DrawingDocument = Nothing
-                ' The old drawing is copied to the new name only when no drawing with the new name
-                ' exists yet. In both cases the drawing at the new name is then opened and
-                ' repointed.
-                If Dir(Strings.Left(newpath, Len(newpath) - 4) & ".dwg") = "" Then
+            If oldname <> newname And asmDoc.PropertySets.Item("Design Tracking Properties").Item("Manufacturer").Value <> "" Then
+                If Dir(oldpath & Strings.Left(oldname, Len(oldname) - 4) & ".dwg") <> "" Then  ' Test If File exists
+                    Dim lastDrwDoc As Inventor.DrawingDocument = Nothing
+                    ' The old drawing is copied to the new name only when no drawing with the new name
+                    ' exists yet. In both cases the drawing at the new name is then opened and
+                    ' repointed.
+                    If Dir(Strings.Left(newpath, Len(newpath) - 4) & ".dwg") = "" Then
+
+                        Try
+                            lastDrwDoc = Globals.g_inventorApplication.Documents.ItemByName(oldpath & Strings.Left(oldname, Len(oldname) - 4) & ".dwg")
+                        Catch ex As Exception
+                            lastDrwDoc = Globals.g_inventorApplication.Documents.Open(oldpath & Strings.Left(oldname, Len(oldname) - 4) & ".dwg", True)
+                        End Try
+
+                        If PFV = PFN - 1 Then
+                            PFN = PFN + 1
+                            MyPF.ProgressBar1.Maximum = PFN
+                        End If
+                        PFV = PFV + 1
+                        MyPF.ProgressBar1.Value = PFV
+                        MyPF.Label1.Text = lastDrwDoc.DisplayName & "  " & PFV & "/" & PFN
+                        MyPF.Refresh()
+                        lastDrwDoc.SaveAsInventorDWG(Strings.Left(newpath, Len(newpath) - 4) & ".dwg", True)
+                        lastDrwDoc.Close(True)
+                        lastDrwDoc = Nothing
+                    End If
 
                     Try
-                        lastDrwDoc = Globals.g_inventorApplication.Documents.ItemByName(oldpath & Strings.Left(oldname, Len(oldname) - 4) & ".dwg")
+                        lastDrwDoc = Globals.g_inventorApplication.Documents.Open(Strings.Left(newpath, Len(newpath) - 4) & ".dwg", True)
+                        ' The drawing still refers to the old assembly path. That reference is swapped
+                        ' to the renamed assembly.
+                        lastDrwDoc.ReferencedDocumentDescriptors.Item(oldpath & oldname).ReferencedFileDescriptor.ReplaceReference(newpath)
+                        lastDrwDoc.Save()
                     Catch ex As Exception
-                        lastDrwDoc = Globals.g_inventorApplication.Documents.Open(oldpath & Strings.Left(oldname, Len(oldname) - 4) & ".dwg", True)
+                        MsgBox("工程图替换错误：" & ex.Message)
+                        If lastDrwDoc IsNot Nothing Then lastDrwDoc.Save()
                     End Try
+                    If lastDrwDoc IsNot Nothing Then lastDrwDoc.Close(True)
 
-                    If PFV = PFN - 1 Then
-                        PFN = PFN + 1
-                        MyPF.ProgressBar1.Maximum = PFN
-                    End If
-                    PFV = PFV + 1
-                    MyPF.ProgressBar1.Value = PFV
-                    MyPF.Label1.Text = lastDrwDoc.DisplayName & "  " & PFV & "/" & PFN
-                    MyPF.Refresh()
-                    lastDrwDoc.SaveAsInventorDWG(Strings.Left(newpath, Len(newpath) - 4) & ".dwg", True)
-                    lastDrwDoc.Close(True)
                 End If
 
-                Try
-                    lastDrwDoc = Globals.g_inventorApplication.Documents.Open(Strings.Left(newpath, Len(newpath) - 4) & ".dwg", True)
-                    ' The drawing still refers to the old assembly path. That reference is swapped
-                    ' to the renamed assembly.
-                    lastDrwDoc.ReferencedDocumentDescriptors.Item(oldpath & oldname).ReferencedFileDescriptor.ReplaceReference(newpath)
-                    lastDrwDoc.Save()
-                Catch ex As Exception
-                    MsgBox("工程图替换错误：" & ex.Message)
-                    lastDrwDoc.Save()
-                End Try
+                asmDoc.Save()
 
             End If
 
-            asmDoc.Save()
-
-        End If
-
-        Globals.g_inventorApplication.SilentOperation = False
-        MyPF.Close()
+        Finally
+            Globals.g_inventorApplication.SilentOperation = False
+            MyPF.Close()
+        End Try
 
         ' The path is read before closing, and the file is closed before its attributes change.
         NewAsName = asmDoc.FullFileName

@@ -132,4 +132,71 @@ Public Class AllParaTests
                End Sub)
     End Sub
 
+    ''' <summary>The run ended: Inventor's dialogs are on again and the progress form is closed.</summary>
+    Private Shared Sub AssertEnded(host As TestHost, f As DALVEVIO.AutoDesign)
+        Assert.False(host.App.SilentOperation)
+        Dim progress As Form = GetType(DALVEVIO.AutoDesign).GetField("MyPF", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+        Assert.True(progress.IsDisposed)
+    End Sub
+
+    ''' <summary>The files that the assembly saved at path references.</summary>
+    Private Shared Function References(path As String) As String()
+        Dim cab As AssemblyDocument = New Inventor.Application().Documents.Open(path)
+        Return cab.ReferencedDocuments.Cast(Of Document)().Select(Function(d) d.FullFileName).ToArray()
+    End Function
+
+    ''' <summary>The assembly's new name is a file that another program holds open.</summary>
+    <Fact>
+    Public Sub A_locked_new_assembly_name_stops_the_run_and_leaves_the_original_as_it_was()
+        Ui.Run(Sub()
+                   Using host As New TestHost("design/CAB-A-600.iam")
+                       Dim f As DALVEVIO.AutoDesign = Open(host)
+                       KeyRow(f, "W").Cells("ParaExpression").Value = "800"
+                       Using New FileStream("D:\Work\CAB-A-800.iam", FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+                           RunAll(f)
+                       End Using
+
+                       Assert.StartsWith("部件另存错误：", host.Dialogs.Messages.Single())
+                       Assert.False(System.IO.File.GetAttributes("D:\Work\CAB-A-600.iam").HasFlag(FileAttributes.ReadOnly))
+                       Assert.Equal({"D:\Work\SIDE-A-600.ipt", "D:\Work\Door.ipt"}, References("D:\Work\CAB-A-600.iam"))
+                       Assert.False(System.IO.File.Exists("D:\Work\SIDE-A-800.ipt"))
+                       AssertEnded(host, f)
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>A folder has the part's new name, so its copy cannot be written; the other files are still done.</summary>
+    <Fact>
+    Public Sub A_part_whose_copy_cannot_be_written_keeps_its_file_and_the_run_goes_on()
+        Ui.Run(Sub()
+                   Using host As New TestHost("design/CAB-A-600.iam")
+                       Directory.CreateDirectory("D:\Work\SIDE-A-800.ipt")
+                       Dim f As DALVEVIO.AutoDesign = Open(host)
+                       KeyRow(f, "W").Cells("ParaExpression").Value = "800"
+                       RunAll(f)
+
+                       Assert.StartsWith("替换文件错误：", host.Dialogs.Messages.Single())
+                       Assert.True(System.IO.File.GetAttributes("D:\Work\CAB-A-800.iam").HasFlag(FileAttributes.ReadOnly))
+                       Assert.Equal({"D:\Work\SIDE-A-600.ipt", "D:\Work\Door.ipt"}, References("D:\Work\CAB-A-800.iam"))
+                       Assert.Equal(80.0, CDbl(Part("D:\Work\Door.ipt").ComponentDefinition.Parameters("W").Value), 6)
+                       AssertEnded(host, f)
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>The part's new name is a file that another program holds open, so it cannot be loaded.</summary>
+    <Fact>
+    Public Sub A_run_ended_by_an_error_turns_silent_operation_off_and_closes_the_progress_form()
+        Ui.Run(Sub()
+                   Using host As New TestHost("design/CAB-A-600.iam")
+                       Dim f As DALVEVIO.AutoDesign = Open(host)
+                       KeyRow(f, "W").Cells("ParaExpression").Value = "800"
+                       Using New FileStream("D:\Work\SIDE-A-800.ipt", FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+                           Assert.ThrowsAny(Of Exception)(Sub() RunAll(f))
+                       End Using
+                       AssertEnded(host, f)
+                   End Using
+               End Sub)
+    End Sub
+
 End Class
