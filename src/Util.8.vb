@@ -82,9 +82,9 @@ Partial Module Util
                     ptDefWorkPlanesLeftRight = copyOccurrence2.Definition.WorkPlanes("WP_Left_Right")
                     copyOccurrence2.CreateGeometryProxy(ptDefWorkPlanesLeftRight, wp_leftRight)
                     If i = 1 Then
-                        AddConstraint(zoDefWorkPlanesLeftRight, wp_leftRight, "Flush", cabinetWidth / 2 - tpLis2(5) - copyOccurrence.Definition.parameters("母线夹厚度").value / 2)
+                        AddConstraint(zoDefWorkPlanesLeftRight, wp_leftRight, "Flush", cabinetWidth / 2 - tpLis2(5) - copyOccurrence2.Definition.parameters("母线夹厚度").value / 2)
                     Else
-                        AddConstraint(zoDefWorkPlanesLeftRight, wp_leftRight, "Flush", -(cabinetWidth / 2 - tpLis2(5) - copyOccurrence.Definition.parameters("母线夹厚度").value / 2))
+                        AddConstraint(zoDefWorkPlanesLeftRight, wp_leftRight, "Flush", -(cabinetWidth / 2 - tpLis2(5) - copyOccurrence2.Definition.parameters("母线夹厚度").value / 2))
                     End If
                 End If
             Next
@@ -307,124 +307,127 @@ Partial Module Util
     '''<remarks>零件命名规则: 前缀+数字；编号前缀（可在选择文件夹的时候获取pc_GetFileListOfTypePath）</remarks>
     Public Sub RenameFile(ByVal oDoc As AssemblyDocument, ByVal sPrefix As String, ByVal sNum As String, ByVal tpFileType As String)
 
-        ' Dialogs are suppressed while files are moved and saved. This is restored only at the
-        ' normal end.
+        ' Dialogs are suppressed while files are moved and saved. The Finally block restores this,
+        ' also when the rename stops early or fails.
         g_inventorApplication.SilentOperation = True
-        Dim sNumLen As Integer = HandleNum(sNum)
-        Dim iCount As Long = 0
-        ' iCount is still 0 here, so Substring(1) drops the first character of sNum and parses the
-        ' rest as the start number (for example, "X5" gives 5).
-        iCount = CLng(sNum.Substring(iCount + 1))
-        Dim oDef As AssemblyComponentDefinition = oDoc.ComponentDefinition
+        Try
+            Dim sNumLen As Integer = HandleNum(sNum)
+            Dim iCount As Long = 0
+            ' iCount is still 0 here, so Substring(1) drops the first character of sNum and parses the
+            ' rest as the start number (for example, "X5" gives 5).
+            iCount = CLng(sNum.Substring(iCount + 1))
+            Dim oDef As AssemblyComponentDefinition = oDoc.ComponentDefinition
 
-        Dim tpCol As ObjectCollection = g_inventorApplication.TransientObjects.CreateObjectCollection
-        For Each oComp As ComponentOccurrence In oDoc.ComponentDefinition.Occurrences
-            Try
-                ' Reference parts are skipped, and a part placed more than once is taken once. An
-                ' occurrence that throws here is silently left out of the rename.
-                If oComp.BOMStructure <> BOMStructureEnum.kReferenceBOMStructure AndAlso Not tpCol.Cast(Of Object).Contains(oComp.Definition.Document) Then
-                    '判断是否为铜排组件（即自制件）
-                    tpCol.Add(oComp.Definition.Document)
-                End If
-            Catch ex As Exception
+            Dim tpCol As ObjectCollection = g_inventorApplication.TransientObjects.CreateObjectCollection
+            For Each oComp As ComponentOccurrence In oDoc.ComponentDefinition.Occurrences
+                Try
+                    ' Reference parts are skipped, and a part placed more than once is taken once. An
+                    ' occurrence that throws here is silently left out of the rename.
+                    If oComp.BOMStructure <> BOMStructureEnum.kReferenceBOMStructure AndAlso Not tpCol.Cast(Of Object).Contains(oComp.Definition.Document) Then
+                        '判断是否为铜排组件（即自制件）
+                        tpCol.Add(oComp.Definition.Document)
+                    End If
+                Catch ex As Exception
 
-            End Try
-        Next
+                End Try
+            Next
 
-        For Each oRefDoc As Document In tpCol
+            For Each oRefDoc As Document In tpCol
 
-            If IsTpPartC(oRefDoc, "铜排") Then
-                Dim oRefPartDoc As PartDocument = oRefDoc
-                Dim tmpName1 As String = Right(oRefPartDoc.FullFileName, Len(oRefPartDoc.FullFileName) - InStrRev(oRefPartDoc.FullFileName, "\"))
-                ' This drops the folder and the last four characters, so "…\B001.ipt" gives
-                ' "B001".
-                Dim tmpName As String = Left(tmpName1, Len(tmpName1) - 4)
-                Dim tmpNewName As String
+                If IsTpPartC(oRefDoc, "铜排") Then
+                    Dim oRefPartDoc As PartDocument = oRefDoc
+                    Dim tmpName1 As String = Right(oRefPartDoc.FullFileName, Len(oRefPartDoc.FullFileName) - InStrRev(oRefPartDoc.FullFileName, "\"))
+                    ' This drops the folder and the last four characters, so "…\B001.ipt" gives
+                    ' "B001".
+                    Dim tmpName As String = Left(tmpName1, Len(tmpName1) - 4)
+                    Dim tmpNewName As String
 
-                Do '是否存在编号
-                    '生成新零件编号
-                    If iCount < 10 Then
-                        tmpNewName = sPrefix & "00" & CStr(iCount)
-                    ElseIf iCount < 100 Then
-                        tmpNewName = sPrefix & "0" & CStr(iCount)
+                    Do '是否存在编号
+                        '生成新零件编号
+                        If iCount < 10 Then
+                            tmpNewName = sPrefix & "00" & CStr(iCount)
+                        ElseIf iCount < 100 Then
+                            tmpNewName = sPrefix & "0" & CStr(iCount)
+                        Else
+                            tmpNewName = sPrefix & CStr(iCount)
+                        End If
+
+                        If (HasSN(tmpNewName)) Then '是否缓存了
+                            iCount = iCount + 1
+                        Else
+                            Exit Do
+                        End If
+
+                    Loop
+                    ' An empty result shows an error and moves to the next part. The connection
+                    ' message stops the whole rename. A result equal to tmpNewName uses the generated
+                    ' number, one equal to the current file name leaves the part alone, and any other
+                    ' result reuses that number.
+                    Dim tmp As String = HasErpNum(oRefPartDoc, tmpNewName) '是否存在物料号（可复用）
+                    If tmp = "" Then
+                        MsgBox(oRefPartDoc.FullFileName & "数据查询错误")
+                    ElseIf tmp = "无法连接到数据库获取信息" Then
+                        MsgBox("无法连接到数据库获取信息")
+                        ' This returns before oDoc.Save (the Finally block still sets SilentOperation
+                        ' back to False), so parts renamed earlier in this run are already saved on
+                        ' their own.
+                        Exit Sub
+                    ElseIf tmp = tmpNewName Then
+                        Dim strCheck As String = HasExistingFileNum(oRefPartDoc, tmpNewName)
+                        If strCheck = tmpNewName Then
+                            ' The file is moved on disk first, so that Replace below can point the
+                            ' occurrences at the new path.
+                            Dim strFullFileName As String = ChangeDiskFileName(oRefPartDoc.FullFileName, tmpNewName)
+                            For Each oRefOcc As ComponentOccurrence In oDoc.ComponentDefinition.Occurrences.AllReferencedOccurrences(oRefDoc)
+                                If oRefOcc.Definition.Document Is oRefDoc Then
+                                    ' Passing True replaces every occurrence of this document, which
+                                    ' is why the loop exits after the first match.
+                                    oRefOcc.Replace(strFullFileName, True)
+                                    Dim oPd As Document = oRefOcc.Definition.Document
+                                    Dim oPst As PropertySet = oPd.PropertySets.Item("Design Tracking Properties")
+                                    oPst.Item("Part Number").Value = tmpNewName
+
+                                    '修改分类
+                                    Dim oPst1 As PropertySet = oPd.PropertySets.Item("Inventor Document Summary Information")
+                                    oPst1.Item("Category").Value = tpFileType
+
+                                    oPd.Save()
+                                    Exit For
+                                End If
+                            Next
+
+                            ' The counter moves on only when a generated number is used. The
+                            ' unchanged-name branch does not consume a number.
+                            iCount = iCount + 1
+                        End If
+                    ElseIf tmp = tmpName Then '不改
                     Else
-                        tmpNewName = sPrefix & CStr(iCount)
-                    End If
+                        Dim strCheck As String = HasExistingFileNum(oRefPartDoc, tmp)
+                        If strCheck = tmp Then
+                            Dim strFullFileName As String = ChangeDiskFileName(oRefPartDoc.FullFileName, tmp)
+                            For Each oRefOcc As ComponentOccurrence In oDoc.ComponentDefinition.Occurrences.AllReferencedOccurrences(oRefDoc)
+                                If oRefOcc.Definition.Document Is oRefDoc Then
+                                    oRefOcc.Replace(strFullFileName, True)
+                                    Dim oPd As Document = oRefOcc.Definition.Document
+                                    Dim oPst As PropertySet = oPd.PropertySets.Item("Design Tracking Properties")
+                                    oPst.Item("Part Number").Value = tmp
 
-                    If (HasSN(tmpNewName)) Then '是否缓存了
-                        iCount = iCount + 1
-                    Else
-                        Exit Do
-                    End If
+                                    '修改分类
+                                    Dim oPst1 As PropertySet = oPd.PropertySets.Item("Inventor Document Summary Information")
+                                    oPst1.Item("Category").Value = tpFileType
 
-                Loop
-                ' An empty result shows an error and moves to the next part. The connection
-                ' message stops the whole rename. A result equal to tmpNewName uses the generated
-                ' number, one equal to the current file name leaves the part alone, and any other
-                ' result reuses that number.
-                Dim tmp As String = HasErpNum(oRefPartDoc, tmpNewName) '是否存在物料号（可复用）
-                If tmp = "" Then
-                    MsgBox(oRefPartDoc.FullFileName & "数据查询错误")
-                ElseIf tmp = "无法连接到数据库获取信息" Then
-                    MsgBox("无法连接到数据库获取信息")
-                    ' This returns before oDoc.Save and before SilentOperation is set back to
-                    ' False, so parts renamed earlier in this run are already saved on their own.
-                    Exit Sub
-                ElseIf tmp = tmpNewName Then
-                    Dim strCheck As String = HasExistingFileNum(oRefPartDoc, tmpNewName)
-                    If strCheck = tmpNewName Then
-                        ' The file is moved on disk first, so that Replace below can point the
-                        ' occurrences at the new path.
-                        Dim strFullFileName As String = ChangeDiskFileName(oRefPartDoc.FullFileName, tmpNewName)
-                        For Each oRefOcc As ComponentOccurrence In oDoc.ComponentDefinition.Occurrences.AllReferencedOccurrences(oRefDoc)
-                            If oRefOcc.Definition.Document Is oRefDoc Then
-                                ' Passing True replaces every occurrence of this document, which
-                                ' is why the loop exits after the first match.
-                                oRefOcc.Replace(strFullFileName, True)
-                                Dim oPd As Document = oRefOcc.Definition.Document
-                                Dim oPst As PropertySet = oPd.PropertySets.Item("Design Tracking Properties")
-                                oPst.Item("Part Number").Value = tmpNewName
-
-                                '修改分类
-                                Dim oPst1 As PropertySet = oPd.PropertySets.Item("Inventor Document Summary Information")
-                                oPst1.Item("Category").Value = tpFileType
-
-                                oPd.Save()
-                                Exit For
-                            End If
-                        Next
-
-                        ' The counter moves on only when a generated number is used. The
-                        ' unchanged-name branch does not consume a number.
-                        iCount = iCount + 1
-                    End If
-                ElseIf tmp = tmpName Then '不改
-                Else
-                    Dim strCheck As String = HasExistingFileNum(oRefPartDoc, tmp)
-                    If strCheck = tmp Then
-                        Dim strFullFileName As String = ChangeDiskFileName(oRefPartDoc.FullFileName, tmp)
-                        For Each oRefOcc As ComponentOccurrence In oDoc.ComponentDefinition.Occurrences.AllReferencedOccurrences(oRefDoc)
-                            If oRefOcc.Definition.Document Is oRefDoc Then
-                                oRefOcc.Replace(strFullFileName, True)
-                                Dim oPd As Document = oRefOcc.Definition.Document
-                                Dim oPst As PropertySet = oPd.PropertySets.Item("Design Tracking Properties")
-                                oPst.Item("Part Number").Value = tmp
-
-                                '修改分类
-                                Dim oPst1 As PropertySet = oPd.PropertySets.Item("Inventor Document Summary Information")
-                                oPst1.Item("Category").Value = tpFileType
-
-                                oPd.Save()
-                                Exit For
-                            End If
-                        Next
-                        iCount = iCount + 1
+                                    oPd.Save()
+                                    Exit For
+                                End If
+                            Next
+                        End If
                     End If
                 End If
-            End If
-        Next
-        oDoc.Save()
-        g_inventorApplication.SilentOperation = False
+            Next
+            oDoc.Save()
+        Finally
+            g_inventorApplication.SilentOperation = False
+        End Try
 
     End Sub
 

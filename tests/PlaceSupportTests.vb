@@ -39,6 +39,20 @@ Public Class PlaceSupportTests
     End Sub
 
     <Fact>
+    Public Sub An_N_row_part_is_set_in_by_its_own_thickness()
+        Ui.Run(Sub()
+                   Using host As New TestHost("support/Cabinet.iam")
+                       Dim np As String = "D:\BELRIZO-File\Inventor\files\Support\母线夹\NPJ-N排-A.ipt"
+                       IO.File.WriteAllText(np, IO.File.ReadAllText(np).Replace("""20 mm""", """40 mm"""))
+                       Find(Of Button)(Open(host), "btnOK").PerformClick()
+
+                       ' N row: 柜宽 80 / 2 - 侧边距 5 - 4 / 2 cm.
+                       Assert.Equal({"MXJ-A:1 34 15 190", "NPJ-N排-A:1 33 25 190", "MXJ-A:2 -34 15 190", "NPJ-N排-A:2 -33 25 190"}, Placed(host))
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Without_N_row_only_the_two_clamps_are_placed()
         Ui.Run(Sub()
                    Using host As New TestHost("support/Cabinet.iam")

@@ -78,10 +78,22 @@ Public Class RenameFileTests
                                         Documents(host.App.ActiveDocument).Select(Function(d) d.FullFileName))
                            Assert.True(IO.File.Exists("D:\Work\B001.ipt"))
                            Assert.True(IO.File.Exists("D:\Work\B002.ipt"))
+                           Assert.False(host.App.SilentOperation)
                        End Using
                    Finally
                        Environment.SetEnvironmentVariable("DALVEVIO_ERP", Nothing)
                    End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RenameFile_turns_silent_operation_off_when_an_error_ends_it()
+        Ui.Run(Sub()
+                   Using host As New TestHost("rename/Panel.iam")
+                       ' No 流水号: its number cannot be read.
+                       Assert.ThrowsAny(Of Exception)(Sub() Rename(host, ""))
+                       Assert.False(host.App.SilentOperation)
+                   End Using
                End Sub)
     End Sub
 
