@@ -194,10 +194,11 @@ Partial Module Util
             Select Case oIfeatureInput.Name
                 Case "参考直线1"
                     Dim oIfeatureInputLine As iFeatureEntityInput = oIfeatureInput
-                    oIfeatureInputLine.Entity = oEdge
+                    ' Still the picked proxy, unless the part's opposite edge replaced it above.
+                    oIfeatureInputLine.Entity = If(bool, oEdge.NativeObject, oEdge)
                 Case "草图平面1"
                     Dim oIfeatureSketchInput As iFeatureSketchPlaneInput = oIfeatureInput
-                    oIfeatureSketchInput.PlaneInput = oFace
+                    oIfeatureSketchInput.PlaneInput = oFace.NativeObject
                 Case "Width"
                     oIfeatureInputParam = oIfeatureInput
                     oIfeatureInputParam.Expression = tpW & "mm"
@@ -248,10 +249,10 @@ Partial Module Util
         For Each oParam In oIfeature.Parameters
             ' Matched by name fragment, because the parameter name carries a prefix.
             If oParam.Name.Contains(":距离") Then
-                Exit For
+                Return oParam
             End If
         Next
-        GetiFeatureParam = oParam
+        GetiFeatureParam = Nothing
     End Function
     Public Function IsCloseToMinPt(oFace As Face, oEdge As Edge, dirType As Integer) As Boolean
         Dim oPtMax, oPtMin As Point

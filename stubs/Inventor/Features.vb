@@ -91,6 +91,9 @@ Public Class iFeatures
         While List.Exists(Function(x) x.Name = baseName & ":" & n) : n += 1 : End While
         Dim f As New iFeature With {.Name = baseName & ":" & n, .Def = Def}
         Dim face As Face = Nothing, line As Edge = Nothing
+        ' As in Inventor, the sketch plane and the line are the part's own face and edge: an assembly's proxy is refused.
+        Dim entities = Definition.iFeatureInputs.List.Select(Function(i) If(TypeOf i Is iFeatureSketchPlaneInput, CType(i, iFeatureSketchPlaneInput).PlaneInput, TryCast(i, iFeatureEntityInput)?.Entity))
+        If entities.Any(Function(e) TypeOf e Is ModelEntity AndAlso CType(e, ModelEntity).ContainingOccurrence IsNot Nothing) Then Throw New ArgumentException("The parameter is incorrect.")
         For Each input As iFeatureInput In Definition.iFeatureInputs
             Select Case True
                 Case TypeOf input Is iFeatureSketchPlaneInput
