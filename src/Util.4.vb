@@ -109,13 +109,13 @@ Partial Module Util
     End Function
     Public Function GetOccAppearance(startFace As Inventor.Face, oDoc As Inventor.AssemblyDocument) As Asset
         Dim oAsset As Asset = Nothing
-        ' Matches on display name only, and the first asset with that name wins.
+        ' Matches on display name only, and the first asset with that name wins; Nothing when none has it.
         For Each oAsset In oDoc.AppearanceAssets
             If oAsset.DisplayName = startFace.Appearance.DisplayName Then
-                Exit For
+                Return oAsset
             End If
         Next
-        Return oAsset
+        Return Nothing
     End Function
     Public Function GetConnectionInfo(startEdgeV As Inventor.EdgeProxy, startEdgeH As Inventor.EdgeProxy, wa As Inventor.WorkPlaneProxy, endFace As Inventor.FaceProxy, endEdgeV As Object) As ArrayList
         Dim oMeasureTools As Inventor.MeasureTools = g_inventorApplication.MeasureTools
@@ -456,10 +456,11 @@ Partial Module Util
     End Function
     ''' <summary>
     ''' Only the first surface body of the part is searched. The returned edge is a proxy in oOcc's
-    ''' context, or Nothing when no edge carries that key.
+    ''' context, or Nothing when oOcc is Nothing or no edge carries that key.
     ''' </summary>
     Public Function GetEdge(sID As String, oOcc As ComponentOccurrence) As Inventor.EdgeProxy
         GetEdge = Nothing
+        If oOcc Is Nothing Then Return Nothing
         Dim oTemEdge As Edge = Nothing
         Dim tag As Boolean = False
         For Each oTemEdge In oOcc.Definition.SurfaceBodies(1).Edges
@@ -481,6 +482,7 @@ Partial Module Util
     ''' Same as GetEdge, matched on the face's InternalName.
     ''' </summary>
     Public Function GetFace(sID As String, oOcc As ComponentOccurrence) As Inventor.FaceProxy
+        If oOcc Is Nothing Then Return Nothing
         Dim oTemFace As Inventor.Face = Nothing
         Dim tag As Boolean = False
         For Each oTemFace In oOcc.Definition.SurfaceBodies(1).Faces

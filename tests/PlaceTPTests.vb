@@ -35,6 +35,23 @@ Public Class PlaceTPTests
                End Sub)
     End Sub
 
+    ''' <summary>Clamp:2 shows its part's grey, which is no appearance of the assembly: the bar keeps its own.</summary>
+    <Fact>
+    Public Sub A_bar_from_a_face_whose_appearance_the_assembly_lacks_keeps_its_own()
+        Ui.Run(Sub()
+                   Using host As New TestHost("tp/Bars.iam")
+                       Dim f As DALVEVIO.PlaceTP = OpenPlaceTP(host, "铜排-I")
+                       Pick(host, f, "btnStartFace", Face(Occ(host, "Clamp:2"), 5), 5, 80.5, 0)
+                       Pick(host, f, "btnEndFace", Face(Occ(host, "Clamp:1"), 3), 5, 0, -5)
+                       Pick(host, f, "btnMidFace", Face(Occ(host, "Clamp:2"), 2), 5, 80, -5)
+                       Press(f, "btnOK")
+
+                       Assert.Empty(host.Dialogs.Messages)
+                       Assert.Equal("184,115,51", Occ(host, "TP_I:1").Appearance.DisplayName)
+                   End Using
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub OK_without_a_start_face_shows_the_message_and_places_nothing()
         Ui.Run(Sub()
