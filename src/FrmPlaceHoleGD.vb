@@ -121,6 +121,7 @@ Public Class frmPlaceHoleGD
             Dim oEntity As Object = JustSelectedEntities.Item(JustSelectedEntities.Count)
             If stateTpFace = 1 And Not oEntity.Equals(faceTP) And TypeOf JustSelectedEntities.Item(JustSelectedEntities.Count) Is Face Then
                 faceTP = oEntity
+                oHL.Clear()
                 oHL.AddItem(faceTP)
                 '铜排面按钮未选中
                 btnTpFace.FlatStyle = FlatStyle.Standard
@@ -132,6 +133,7 @@ Public Class frmPlaceHoleGD
                 Dim edgeOut As Inventor.Edge = GetMiniEdgeClosePt(faceTP, faceTpPt)
                 If edgeOut IsNot Nothing Then
                     edgeTP = edgeOut
+                    oHL1.Clear()
                     oHL1.AddItem(edgeTP)
                     '位置参考按钮未选中
                     btnReference.FlatStyle = FlatStyle.Standard
@@ -140,6 +142,7 @@ Public Class frmPlaceHoleGD
                 End If
             ElseIf stateReference = 1 And Not oEntity.Equals(edgeTP) And TypeOf JustSelectedEntities.Item(JustSelectedEntities.Count) Is Edge Then
                 edgeTP = oEntity
+                oHL1.Clear()
                 oHL1.AddItem(edgeTP)
                 btnReference.FlatStyle = FlatStyle.Standard
                 btnReference.BackgroundImage = My.Resources.Selection2_2

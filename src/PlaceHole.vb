@@ -101,6 +101,7 @@ Public Class PlaceHole
             Dim oEntity As Object = JustSelectedEntities.Item(JustSelectedEntities.Count)
             If stateTpFace = 1 And Not oEntity.Equals(faceTP) And TypeOf oEntity Is Face Then
                 faceTP = oEntity
+                oHL.Clear()
                 oHL.AddItem(faceTP)
                 btnTpFace.FlatStyle = FlatStyle.Standard
                 btnTpFace.BackgroundImage = My.Resources.Selection2_4
@@ -110,6 +111,7 @@ Public Class PlaceHole
                 Dim edgeOut As Inventor.Edge = GetMiniEdgeClosePt(faceTP, faceTpPt)
                 If edgeOut IsNot Nothing Then
                     edgeTP = edgeOut
+                    oHL1.Clear()
                     oHL1.AddItem(edgeTP)
                     btnReference.FlatStyle = FlatStyle.Standard
                     btnReference.BackgroundImage = My.Resources.Selection2_2
@@ -117,6 +119,7 @@ Public Class PlaceHole
                 End If
             ElseIf stateReference = 1 And Not oEntity.Equals(edgeTP) And TypeOf oEntity Is Edge Then
                 edgeTP = oEntity
+                oHL1.Clear()
                 oHL1.AddItem(edgeTP)
                 btnReference.FlatStyle = FlatStyle.Standard
                 btnReference.BackgroundImage = My.Resources.Selection2_2

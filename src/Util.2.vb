@@ -393,8 +393,8 @@ Partial Module Util
         For Each oEdge As Edge In oFace2.Edges
             If oEdge.CurveType = CurveTypeEnum.kLineCurve Then
                 Dim oUnitVect1 As UnitVector = oEdge.Geometry.Direction
-                ' A tolerance of 0 keeps only edges exactly parallel to oFace1.
-                If oUnitVect1.IsPerpendicularTo(oUnitVect, 0) Then
+                ' Edges parallel to oFace1, within 0.00001.
+                If oUnitVect1.IsPerpendicularTo(oUnitVect, 0.00001) Then
                     Edgelist.Add(oEdge)
                 End If
             End If

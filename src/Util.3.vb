@@ -68,14 +68,14 @@ Partial Module Util
         norm1 = face1.Geometry.Normal
         norm2 = face2.Geometry.Normal
 
-        ' A tolerance of 0 demands an exact right angle, and the sign of the cross product then
-        ' picks 1 or 0.
-        If (norm1.IsPerpendicularTo(norm2, 0)) Then
+        ' At a right angle, within 0.00001, the sign of the cross product picks 1 or 0.
+        If (norm1.IsPerpendicularTo(norm2, 0.00001)) Then
             Dim x As Inventor.UnitVector
             x = norm1.CrossProduct(norm2)
             Res = GetVerticalRes(x)
         End If
-        If (face1.IsParamReversed And Not (face2.IsParamReversed)) Or (Not (face1.IsParamReversed) And face2.IsParamReversed) Then
+        ' A reversed face flips 1 and 0; "not perpendicular" stays 2.
+        If Res <> 2 And ((face1.IsParamReversed And Not (face2.IsParamReversed)) Or (Not (face1.IsParamReversed) And face2.IsParamReversed)) Then
             Res = 1 - Res
         End If
         GetFaceNormalVertical = Res
@@ -261,7 +261,10 @@ Partial Module Util
         ' True resets the rotation, so the matrix is a pure translation by Pt.
         oMatrix.SetTranslation(oTG.CreateVector(Pt.X, Pt.Y, Pt.Z), True)
 
-        oOcc.Transformation.TransformBy(oMatrix)
+        ' Transformation is a copy: it moves the occurrence only when it is set back.
+        Dim oOccMatrix As Matrix = oOcc.Transformation
+        oOccMatrix.TransformBy(oMatrix)
+        oOcc.Transformation = oOccMatrix
     End Sub
     '创建约束
     Public Function GetObjForConstraint(ByVal oOcc As Inventor.ComponentOccurrence, ByVal sName As String, ByVal objType As String) As Object
@@ -302,12 +305,12 @@ Partial Module Util
             ' Mate works the other way round, and "Mate2" never falls back. An unknown cosType
             ' returns Nothing.
             If (oConstraint.HealthStatus = Inventor.HealthStatusEnum.kInconsistentHealth) Then
-                oConstraint.ConvertToMateConstraint(oBrepEnt1, oBrepEnt2, dis, InferredTypeEnum.kNoInference, InferredTypeEnum.kNoInference)
+                oConstraint = oConstraint.ConvertToMateConstraint(oBrepEnt1, oBrepEnt2, dis, InferredTypeEnum.kNoInference, InferredTypeEnum.kNoInference)
             End If
         ElseIf cosType = "Mate" Then
             oConstraint = oAsm.Constraints.AddMateConstraint(oBrepEnt1, oBrepEnt2, dis, InferredTypeEnum.kNoInference, InferredTypeEnum.kNoInference)
             If (oConstraint.HealthStatus = Inventor.HealthStatusEnum.kInconsistentHealth) Then
-                oConstraint.ConvertToFlushConstraint(oBrepEnt1, oBrepEnt2, dis)
+                oConstraint = oConstraint.ConvertToFlushConstraint(oBrepEnt1, oBrepEnt2, dis)
             End If
         ElseIf cosType = "Mate2" Then
             oConstraint = oAsm.Constraints.AddMateConstraint(oBrepEnt1, oBrepEnt2, dis, InferredTypeEnum.kNoInference, InferredTypeEnum.kNoInference)
@@ -445,7 +448,7 @@ Partial Module Util
                 Dim FC As Integer = oDef.Features.Count
                 For j = 1 To FC
                     If oDef.Features.Item(j).Type = FeatureType Then
-                        oDef.Features.Item(j).Suppressed = True
+                        oDef.Features.Item(j).Suppressed = False
                         Exit For
                     End If
                 Next
