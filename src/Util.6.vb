@@ -197,7 +197,7 @@ Partial Module Util
         Dim NewFace = GetTopFace(oDef, oFace, oEdge)
         Dim proxyFace As FaceProxy
         _Occurrence.CreateGeometryProxy(NewFace, proxyFace)
-        Dim _Cons2 As FlushConstraint = AddConstraint(_ObjTwo, proxyFace, "Flush", 0)
+        Dim _Cons2 As AssemblyConstraint = AddConstraint(_ObjTwo, proxyFace, "Flush", 0)
         ' The tag is how BreakTp finds this constraint again to set its offset to the cut length.
         _Cons2.AttributeSets.Add("打断后头部约束")
 
