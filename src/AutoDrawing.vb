@@ -8,15 +8,15 @@ Public Class AutoDrawing
     Function CreateAllDrawing() As Integer
 
         ' Silent mode suppresses API dialogs while documents are opened and saved. It is switched
-        ' off again below even after an error, because the outer Try swallows all exceptions.
+        ' off again below even after an error, because the outer Try catches all exceptions.
         g_inventorApplication.SilentOperation = True
         Dim rNum As Integer = 0
         Dim oAsm As Inventor.AssemblyDocument
-        oAsm = CType(g_inventorApplication.ActiveDocument, Inventor.AssemblyDocument)
         Dim objBOMView As Inventor.BOMView
         Dim strTempP As String = "D:\BELRIZO-File\Inventor\files\Template\"
 
         Try
+            oAsm = CType(g_inventorApplication.ActiveDocument, Inventor.AssemblyDocument)
             'make sure the parts only BOM view is enabled
             oAsm.ComponentDefinition.BOM.PartsOnlyViewEnabled = True
 
@@ -74,7 +74,7 @@ Public Class AutoDrawing
             Next
 
         Catch ex As Exception
-
+            MsgBox("创建工程图错误：" & ex.Message)
         End Try
         g_inventorApplication.SilentOperation = False
         Return rNum
@@ -95,7 +95,11 @@ Public Class AutoDrawing
             End If
             oDraDoc.Update()
         Catch ex As Exception
-
+            ' A copy not pointed at the part is closed unsaved and removed, and the error skips
+            ' the part, so it is not counted and a later run tries it again.
+            oDraDoc.Close(True)
+            Kill(Left(oDocName, Len(oDocName) - 4) & ".idw")
+            Throw
         End Try
         ' Repair errors are ignored so the drawing is still saved and closed.
         Try
@@ -614,10 +618,14 @@ dddd:
 
     Private Function ComparerX(ByVal x As Inventor.DrawingCurve, ByVal y As Inventor.DrawingCurve) _
 As Integer
+        ' Sort does not keep the order of equal items, so holes of one column take ComparerYRE's.
+        If x.CenterPoint.X = y.CenterPoint.X Then Return ComparerYRE(x, y)
         Return x.CenterPoint.X.CompareTo(y.CenterPoint.X)
     End Function
     Private Function ComparerY(ByVal x As Inventor.DrawingCurve, ByVal y As Inventor.DrawingCurve) _
 As Integer
+        ' Sort does not keep the order of equal items, so holes of one row take ComparerXRE's.
+        If x.CenterPoint.Y = y.CenterPoint.Y Then Return ComparerXRE(x, y)
         Return y.CenterPoint.Y.CompareTo(x.CenterPoint.Y)
     End Function
     Private Function ComparerXRE(ByVal x As Inventor.DrawingCurve, ByVal y As Inventor.DrawingCurve) _

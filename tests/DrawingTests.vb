@@ -46,6 +46,17 @@ Public Class DrawingTests
     End Sub
 
     <Fact>
+    Public Sub CreateTPDrawing_with_a_part_active_makes_none_and_ends_silent_mode()
+        Ui.Run(Sub()
+                   Using host As New TestHost("drawings/BarI.ipt")
+                       host.Click("CreateTPDrawingCmd")
+                       Assert.Equal("创建完成0张工程图", host.Dialogs.Messages.Last())
+                       Assert.False(host.App.SilentOperation)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub RepairDrawing_lays_out_the_view_and_redoes_its_annotations()
         Ui.Run(Sub()
                    Using host As New TestHost("drawings/Repair.idw")
