@@ -52,12 +52,12 @@ Public Class Draw4Bars
                         Dim FenGeviewName As String
                         FenGeviewName = oASD.AttributeSets.Item("水平排分割视图").Item(k).Value
                         For Each oSurfaceBody In oASD.SurfaceBodies
+                            Dim doc As PartDocument = Nothing
                             Try
                                 ' Bodies match only as "+name+" or a trailing "+name" inside the
                                 ' "BD+a+b" list, so body "A1" is not picked up by a list holding
                                 ' "A12".
                                 If FenGeviewName.Contains("+" & oSurfaceBody.Name & "+") Or FenGeviewName.EndsWith("+" & oSurfaceBody.Name) Then
-                                    Dim doc As PartDocument
                                     ' Only a part file not already open is built, numbered and
                                     ' added to dsList. One that ItemByName finds open is left out
                                     ' of this segment's assembly.
@@ -114,7 +114,10 @@ ENDEXPORT:
                                     End Try
                                 End If
                             Catch ex As Exception
-
+                                ' The body's part is closed, so that a later run builds it again
+                                ' instead of finding it open and leaving it out.
+                                If doc IsNot Nothing Then doc.Close(True)
+                                MsgBox(oSurfaceBody.Name & "生成零件错误：" & ex.Message)
                             End Try
                         Next
                         If dsList.Count > 0 Then
@@ -134,7 +137,7 @@ ENDEXPORT:
                                 Dim FenGeSketch As PlanarSketch
                                 ' The sketch is found by the attribute name, which Load gave to
                                 ' the segment sketch. If that rename failed, this throws and the
-                                ' whole segment is skipped.
+                                ' whole segment is skipped with a message.
                                 FenGeSketch = oADoc.ComponentDefinition.Sketches.Item(oASD.AttributeSets.Item("水平排分割视图").Item(k).Name)
 
                                 Dim FenGeGeo As PlanarSketchProxy
@@ -221,7 +224,7 @@ ENDEXPORT:
 
                                 End Try
                             Catch ex As Exception
-
+                                MsgBox(oASD.AttributeSets.Item("水平排分割视图").Item(k).Name & "出图错误：" & ex.Message)
                             End Try
                         End If
                     Catch ex As Exception
@@ -229,9 +232,12 @@ ENDEXPORT:
                     End Try
                 Next
                 ' Segment sheets are added after the template's own sheet, so sheet 1 is the
-                ' template sheet. Dropping it leaves the first segment sheet active.
-                newdrawingDocument.Sheets.Item(1).Delete(False)
-                newdrawingDocument.Sheets.Item(1).Activate()
+                ' template sheet. Dropping it leaves the first segment sheet active; without a
+                ' segment sheet it stays.
+                If newdrawingDocument.Sheets.Count > 1 Then
+                    newdrawingDocument.Sheets.Item(1).Delete(False)
+                    newdrawingDocument.Sheets.Item(1).Activate()
+                End If
             End If
             g_inventorApplication.SilentOperation = False
             Me.Close()

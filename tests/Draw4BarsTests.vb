@@ -80,6 +80,25 @@ Public Class Draw4BarsTests
                End Sub)
     End Sub
 
+    ''' <summary>A second run in the session finds the bars' parts still open and makes no segment
+    ''' sheet; it still ends, out of silent mode.</summary>
+    <Fact>
+    Public Sub A_run_that_makes_no_segment_sheet_ends_silent_mode()
+        Ui.Run(Sub()
+                   Using host As New TestHost("rows/Row.ipt")
+                       Dim row As PartDocument = host.App.ActiveDocument
+                       For pass = 1 To 2
+                           row.Activate()
+                           host.Dialogs.Answers.Enqueue(DialogResult.Yes)
+                           Dim f = Open(host)
+                           CreateDrawings(f)
+                           Assert.True(f.IsDisposed)
+                           Assert.False(host.App.SilentOperation)
+                       Next
+                   End Using
+               End Sub)
+    End Sub
+
     ''' <summary>A cabinet wider than 420 cm asks to widen to 500; without that nothing is planned.</summary>
     <Fact>
     Public Sub A_cabinet_wider_than_the_window_asks_to_widen_it()
