@@ -120,6 +120,7 @@ Public Class DsnChkAss
 
                     ThisDoc.ComponentDefinition.BOM.SetPartNumberMergeSettings(True)
                 Catch ex As Exception
+                    oWaitProcess.Close()
                     ThisDoc.ComponentDefinition.BOM.SetPartNumberMergeSettings(True)
                     MsgBox(ex.Message)
 
@@ -623,7 +624,7 @@ Public Class DsnChkAss
                             ThisDoc.PropertySets("Inventor User Defined Properties").Item("零件工艺").Value = .Cells(Me.PartProcess.Index).Value
                         End If
                         If .Cells(Me.Cailiaoxinghaoguige.Index).Tag = "M" Then
-                            ThisDoc.PropertySets("Inventor User Defined Properties").Item("型号材料规格").Value = .Cells(Me.Cailiaoxinghaoguige.Index).Value
+                            ThisDoc.PropertySets("Inventor User Defined Properties").Item("材料型号规格").Value = .Cells(Me.Cailiaoxinghaoguige.Index).Value
                         End If
                         If .Cells(Me.Yongliang.Index).Tag = "M" Then
                             ThisDoc.PropertySets("Inventor User Defined Properties").Item("用量").Value = .Cells(Me.Yongliang.Index).Value
@@ -670,17 +671,18 @@ Public Class DsnChkAss
 
     ''' <summary>
     ''' Each row not marked read-only is written to its own file. If the file is not already open,
-    ''' it is opened invisibly, saved and closed. Files already open are changed in memory but not
-    ''' saved here. A file listed on several rows is written once per row.
+    ''' it is opened invisibly, saved and closed (closed unsaved if a write fails). Files already
+    ''' open are changed in memory but not saved here. A file listed on several rows is written
+    ''' once per row.
     ''' </summary>
     Private Function oBomOut() As Integer
         For i = 1 To DataGridView2.Rows.Count - 1
             Dim oTopcRow As DataGridViewRow = Me.DataGridView2.Rows(i)
+            Dim tempA As Boolean = False
+            Dim tempDoc As Inventor.Document = Nothing
 
             Try
                 If oTopcRow.Cells(Me.RO.Index).Value = False Then
-                    Dim tempA As Boolean = False
-                    Dim tempDoc As Inventor.Document
                     Try
                         ' Open documents are looked up by the full path stored in FileName.
                         ' Failing that lookup is the signal to open the file.
@@ -718,7 +720,7 @@ Public Class DsnChkAss
                         End If
 
                         If .Cells(Me.Cailiaoxinghaoguige.Index).Tag = "M" Then
-                            tempDoc.PropertySets("Inventor User Defined Properties").Item("型号材料规格").Value = .Cells(Me.Cailiaoxinghaoguige.Index).Value
+                            tempDoc.PropertySets("Inventor User Defined Properties").Item("材料型号规格").Value = .Cells(Me.Cailiaoxinghaoguige.Index).Value
                         End If
                         If .Cells(Me.Yongliang.Index).Tag = "M" Then
                             tempDoc.PropertySets("Inventor User Defined Properties").Item("用量").Value = .Cells(Me.Yongliang.Index).Value
@@ -758,7 +760,8 @@ Public Class DsnChkAss
                 End If
             Catch ex As Exception
                 ' The message uses a 1-based row number, i + 1. A failing row does not stop the
-                ' following rows.
+                ' following rows; a file opened for it is closed unsaved.
+                If tempA = True Then tempDoc.Close(True)
                 MsgBox("第" & i + 1 & "行：" & _
                                       Me.DataGridView2.Rows(i).Cells(Me.PartNum.Index).Value & _
                                       "-" & ex.Message)
@@ -787,6 +790,8 @@ Public Class DsnChkAss
                     ' runs only when Italic is not already set, so the sum never carries into
                     ' another flag. For example, Bold (1) + 2 = 3, which is Bold and Italic.
                     f = New Font(System.Windows.Forms.Control.DefaultFont, Me.DataGridView2.Rows(e.RowIndex).Cells(e.ColumnIndex).Style.Font.Style + 2)
+                Else
+                    f = Me.DataGridView2.Rows(e.RowIndex).Cells(e.ColumnIndex).Style.Font
                 End If
                 Me.DataGridView2.Rows(e.RowIndex).Cells(e.ColumnIndex).Style.ForeColor = Color.Blue
                 Me.DataGridView2.Rows(e.RowIndex).Cells(e.ColumnIndex).Style.Font = f

@@ -66,9 +66,9 @@ Public Class DsnChkPart
             ' This is a count of failed checks, not rows. One part can add several errors even
             ' though all results share the single row.
             oerrorcountP = oerrorcountP + 1
-            ' Some checks replace the Result text and others append to it. When several checks
-            ' fail, only the text from the last replacing check survives, followed by anything
-            ' appended after it.
+            ' Some checks replace the Result text and others append to it (or replace the pass
+            ' text when they are the first to fail). When several checks fail, only the text from
+            ' the last replacing check survives, followed by anything appended after it.
             Row.Cells(Result.Index).Value = "物料种类不能为空"
             Try
                 Comment2.Value = System.IO.File.ReadAllBytes(ImgPath & "wrong.png")
@@ -118,7 +118,7 @@ Public Class DsnChkPart
                 Row.DefaultCellStyle.BackColor = System.Drawing.Color.Orange
                 oDoc.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
                 oerrorcountP = oerrorcountP + 1
-                Row.Cells(Result.Index).Value = Row.Cells(Result.Index).Value & "零件代号之后不能有空格"
+                Row.Cells(Result.Index).Value = If(Row.Cells(Result.Index).Value = "核查通过", "", Row.Cells(Result.Index).Value) & "零件代号之后不能有空格"
                 Try
                     Comment2.Value = System.IO.File.ReadAllBytes(ImgPath & "wrong.png")
                 Catch ex As Exception
@@ -130,7 +130,7 @@ Public Class DsnChkPart
                 Row.DefaultCellStyle.BackColor = System.Drawing.Color.Orange
                 oDoc.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
                 oerrorcountP = oerrorcountP + 1
-                Row.Cells(Result.Index).Value = Row.Cells(Result.Index).Value & " & " & "零件代号之前不能有空格"
+                Row.Cells(Result.Index).Value = If(Row.Cells(Result.Index).Value = "核查通过", "", Row.Cells(Result.Index).Value & " & ") & "零件代号之前不能有空格"
                 Try
                     Comment2.Value = System.IO.File.ReadAllBytes(ImgPath & "wrong.png")
                 Catch ex As Exception
@@ -144,15 +144,18 @@ Public Class DsnChkPart
             Row.DefaultCellStyle.BackColor = System.Drawing.Color.Orange
             oDoc.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
             oerrorcountP = oerrorcountP + 1
-            Row.Cells(Result.Index).Value = Row.Cells(Result.Index).Value & " & " & "描述不能为空"
-            Comment2.Value = System.IO.File.ReadAllBytes(ImgPath & "wrong.png")
+            Row.Cells(Result.Index).Value = If(Row.Cells(Result.Index).Value = "核查通过", "", Row.Cells(Result.Index).Value & " & ") & "描述不能为空"
+            Try
+                Comment2.Value = System.IO.File.ReadAllBytes(ImgPath & "wrong.png")
+            Catch ex As Exception
+            End Try
         Else
             '描述前后不能有空格
             If Microsoft.VisualBasic.Right(oDoc.PropertySets.Item("Design Tracking Properties").Item("Description").Value, 1) = " " Then
                 Row.DefaultCellStyle.BackColor = System.Drawing.Color.Orange
                 oDoc.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
                 oerrorcountP = oerrorcountP + 1
-                Row.Cells(Result.Index).Value = Row.Cells(Result.Index).Value & " & " & "描述之后不能有空格"
+                Row.Cells(Result.Index).Value = If(Row.Cells(Result.Index).Value = "核查通过", "", Row.Cells(Result.Index).Value & " & ") & "描述之后不能有空格"
                 Try
                     Comment2.Value = System.IO.File.ReadAllBytes(ImgPath & "wrong.png")
                 Catch ex As Exception
@@ -162,7 +165,7 @@ Public Class DsnChkPart
                 Row.DefaultCellStyle.BackColor = System.Drawing.Color.Orange
                 oDoc.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
                 oerrorcountP = oerrorcountP + 1
-                Row.Cells(Result.Index).Value = Row.Cells(Result.Index).Value & " & " & "描述之前不能有空格"
+                Row.Cells(Result.Index).Value = If(Row.Cells(Result.Index).Value = "核查通过", "", Row.Cells(Result.Index).Value & " & ") & "描述之前不能有空格"
                 Try
                     Comment2.Value = System.IO.File.ReadAllBytes(ImgPath & "wrong.png")
                 Catch ex As Exception

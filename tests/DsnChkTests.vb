@@ -123,6 +123,55 @@ Public Class DsnChkTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Assembly_check_adds_both_design_check_properties()
+        Ui.Run(Sub()
+                   Using host As New TestHost("dsnchk/Asm.iam")
+                       CheckAssembly(host)
+                       Dim checks As Inventor.PropertySet = host.App.ActiveDocument.PropertySets.Item("_设计检查")
+                       Assert.Equal({"_干涉分析", "_合规性检查"}, checks.Cast(Of Inventor.Property)().Select(Function(p) p.Name).ToArray())
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The write-back (属性反写, a hidden button) writes the cells tagged "M", as an edit made while
+    ''' tagging is on leaves them: here 材料型号规格 of the top row and of Clean.ipt's row under Sub.
+    ''' </summary>
+    <Fact>
+    Public Sub Assembly_write_back_writes_the_material_spec_it_lists()
+        Ui.Run(Sub()
+                   Using host As New TestHost("dsnchk/Asm.iam")
+                       Dim grid = CheckAssembly(host)
+                       For Each row In {0, 2}
+                           grid.Rows(row).Cells("Cailiaoxinghaoguige").Value = "TMY-60X6"
+                           grid.Rows(row).Cells("Cailiaoxinghaoguige").Tag = "M"
+                       Next
+                       grid.FindForm().Controls.Find("YYbutton", True).Single().Visible = True
+                       host.Dialogs.Answers.Enqueue(DialogResult.Yes)
+                       Press(grid, "YYbutton")
+
+                       Assert.Equal({"是否将修改的内容写入文件数据", "已完成更新，请重新发起检查"}, host.Dialogs.Messages)
+                       For Each doc In {host.App.ActiveDocument, host.App.Documents.ItemByName("D:\Work\Clean.ipt")}
+                           Assert.Equal("TMY-60X6", doc.PropertySets.Item("Inventor User Defined Properties").Item("材料型号规格").Value)
+                       Next
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Part_check_without_the_failed_picture_still_runs_every_check()
+        Ui.Run(Sub()
+                   Using host As New TestHost("dsnchk/Clean.ipt")
+                       IO.File.Delete("D:\BELRIZO-File\Inventor\files\wrong.png")
+                       SetProperty(host, "Design Tracking Properties", "Description", "")
+                       Dim row = CheckPart(host)
+                       Assert.Contains("描述不能为空", CStr(row.Cells("Result").Value))
+                       Assert.Equal(1, row.Cells("ItemNumber").Value)
+                   End Using
+               End Sub)
+    End Sub
+
     ' ---- the rules: description characters
 
     <Theory>

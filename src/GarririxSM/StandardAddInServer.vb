@@ -361,6 +361,8 @@ Public Class StandardAddInServer
 
         ' Release objects.
         m_uiEvents = Nothing
+        oUserInputEvents = Nothing
+        DocumentEvent = Nothing
         g_inventorApplication = Nothing
 
         ' Forcing a collection and waiting for finalizers releases the COM wrappers just set to
@@ -723,13 +725,14 @@ Public Class StandardAddInServer
         End Try
         Try
             ' This follows the same pattern as the part check: the set and its property are
-            ' created only if the set is new.
+            ' created only if the set is new. _合规性检查 is then added to the set, new or not,
+            ' unless it is there already.
             g_inventorApplication.ActiveDocument.PropertySets.Add("_设计检查").Add("", "_干涉分析")
         Catch ex As Exception
 
         End Try
         Try
-            g_inventorApplication.ActiveDocument.PropertySets.Add("_设计检查").Add("", "_合规性检查")
+            g_inventorApplication.ActiveDocument.PropertySets.Item("_设计检查").Add("", "_合规性检查")
         Catch ex As Exception
 
         End Try
