@@ -366,7 +366,7 @@ Public Class StandardAddInServer
         g_inventorApplication = Nothing
 
         ' Forcing a collection and waiting for finalizers releases the COM wrappers just set to
-        ' Nothing, so the add-in holds no references into Inventor.
+        ' Nothing, so the add-in holds no references into Inventor but its button definitions.
         System.GC.Collect()
         System.GC.WaitForPendingFinalizers()
 
