@@ -106,6 +106,7 @@ Public Class SetDrawingViews
             oCurveGraphic.LineScale = 2
             oCurveGraphic.ColorSet = oCLRS
             oGN.Selectable = True
+            i = i + 1
         Next
         g_inventorApplication.ActiveView.Update()
         ' This is set only after the grid is filled. Filling the grid raises CellValueChanged,
@@ -159,13 +160,13 @@ Public Class SetDrawingViews
             '修改graphic框
             '修改临时数据集，用于图框
             Dim oGrDtS As GraphicsDataSets = oSheet.GraphicsDataSetsCollection("视图界限")
-            Dim oCLRS As GraphicsColorSet = oGrDtS.CreateColorSet(1)
+            Dim oCLRS As GraphicsColorSet = oGrDtS.CreateColorSet(oGrDtS.Count + 1)
             oCLRS.Add(1, 250, 190, 0)
             Dim oClGrS As ClientGraphics = oDrwDoc.ActiveSheet.ClientGraphicsCollection("视图比例")
             Dim bh As Integer
             bh = e.RowIndex
             Dim oCoordSet As GraphicsCoordinateSet
-            oCoordSet = oGrDtS.CreateCoordinateSet(1)
+            oCoordSet = oGrDtS.CreateCoordinateSet(oGrDtS.Count + 1)
             Dim oaaa As Double() = New Double(3) {}
             oaaa(0) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value - DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
             oaaa(1) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value - DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
@@ -228,7 +229,8 @@ Public Class SetDrawingViews
         End If
     End Sub
     ''' <summary>
-    ''' The temporary frames are removed so they do not stay on the sheet after the window closes.
+    ''' The temporary frames are removed so they do not stay on the sheet after the window closes, and
+    ''' the selection started on load is stopped.
     ''' </summary>
     Private Sub SetDrawingViews_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Dim oDrwDoc As DrawingDocument = g_inventorApplication.ActiveDocument
@@ -238,6 +240,10 @@ Public Class SetDrawingViews
         End Try
         Try
             oDrwDoc.ActiveSheet.ClientGraphicsCollection("视图比例").Delete()
+        Catch ex As Exception
+        End Try
+        Try
+            oIE.Stop()
         Catch ex As Exception
         End Try
 

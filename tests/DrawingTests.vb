@@ -110,6 +110,25 @@ Public Class DrawingTests
                End Sub)
     End Sub
 
+    ''' <summary>Each view gets its own frame on loading, and a frame follows every later edit of its row.</summary>
+    <Fact>
+    Public Sub SetDrawingViews_frames_each_view_and_redraws_a_frame_on_each_edit()
+        Ui.Run(Sub()
+                   Using host As New TestHost("drawings/Views.idw")
+                       host.Click("SetDraw")
+                       Dim form = TestHost.Forms(Of DALVEVIO.SetDrawingViews)().Single()
+                       Dim grid = CType(form.Controls("DataGridView2"), DataGridView)
+                       Dim sheet = CType(host.App.ActiveDocument, DrawingDocument).ActiveSheet
+                       Dim corner = Function() CType(sheet.ClientGraphicsCollection("视图比例")(2)(1), LineGraphics).CoordinateSet(1)
+                       Assert.Equal({-0.3, 4.45}, {Math.Round(corner().X, 6), Math.Round(corner().Y, 6)})
+
+                       grid.Rows(1).Cells(3).Value = "200"
+                       grid.Rows(1).Cells(4).Value = "31"
+                       Assert.Equal({5.0, 3.45}, {Math.Round(corner().X, 6), Math.Round(corner().Y, 6)})
+                   End Using
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub SetDrawingViews_records_the_layout_that_RepairDrawing_applies()
         Ui.Run(Sub()
