@@ -34,9 +34,9 @@ Public Class SplitBars
 
         Dim Doffset As Double = 0
         Dim oLnG As LineGraphics
-        ' Each line gets its own coordinate set and colour set ID, counted from 1 in the order A,
-        ' B, C, N, P.
-        Dim nLID As Integer = 1
+        ' Each line gets its own coordinate set and colour set ID, counted on from the sets that
+        ' earlier previews left in the data sets, in the order A, B, C, N, P.
+        Dim nLID As Integer = oDataSets.Count + 1
         Dim oCS As GraphicsCoordinateSet
         Dim oCOLS As GraphicsColorSet
         If cbXSA.Checked Then
@@ -213,6 +213,7 @@ Public Class SplitBars
             oSketchPlane = oDoc.ComponentDefinition.Sketches.Add(oSkeL.Parent.PlanarEntity, False)
         Catch ex As Exception
             MsgBox("为找到草图线:" & ex.Message)
+            oTR.Abort()
             Return
         End Try
 
@@ -319,6 +320,20 @@ Public Class SplitBars
                         Dim nBy = oSBDS.Count
                         While nB_I <= nBy
                             If oSBDS.Item(nB_I).faces.item(1).Appearance.DisplayName.ToString.StartsWith(48 & "," & 135 & "," & 227) Or oSBDS.Item(nB_I).faces.item(1).Appearance.DisplayName.ToString.StartsWith("蓝色" & " - " & "墙漆" & " - " & "有光泽") Then
+                                oSBD = oSBDS.Item(nB_I)
+                                Try
+                                    SplitBar(oSkl, oSBD)
+                                Catch ex As Exception
+                                End Try
+                                oSketchPlane.Shared = True
+                            End If
+                            nB_I += 1
+                        End While
+                    ElseIf oSkl.OverrideColor.Blue = sBrown.Blue AndAlso oSkl.OverrideColor.Green = sBrown.Green AndAlso oSkl.OverrideColor.Red = sBrown.Red Then
+                        nB_I = 1
+                        Dim nBy = oSBDS.Count
+                        While nB_I <= nBy
+                            If oSBDS.Item(nB_I).faces.item(1).Appearance.DisplayName.ToString.StartsWith(221 & "," & 124 & "," & 15) Then
                                 oSBD = oSBDS.Item(nB_I)
                                 Try
                                     SplitBar(oSkl, oSBD)

@@ -7,15 +7,21 @@ Imports Inventor
 ''' </summary>
 Public Class SplitBarsTests
 
-    ''' <summary>Clicks 打断母线 (the reference line answers its pick), checks the phases and presses OK.</summary>
-    Friend Shared Function Split(host As TestHost, ParamArray phases() As String) As PartComponentDefinition
+    ''' <summary>Clicks 打断母线; the reference line answers its pick.</summary>
+    Private Shared Function Open(host As TestHost) As DALVEVIO.SplitBars
         Dim part As PartComponentDefinition = host.App.ActiveDocument.ComponentDefinition
         host.App.CommandManager.PickAnswer = part.Sketches.Item(1).SketchLines.Item(1)
         host.Click("PlaceBreakMXCmd")
         ' Shown picks the line and draws the preview.
         System.Windows.Forms.Application.DoEvents()
-        Dim form = TestHost.Forms(Of DALVEVIO.SplitBars)().Single()
-        For Each phase In {"A", "B", "C", "N"}
+        Return TestHost.Forms(Of DALVEVIO.SplitBars)().Single()
+    End Function
+
+    ''' <summary>Clicks 打断母线 (the reference line answers its pick), checks the phases and presses OK.</summary>
+    Friend Shared Function Split(host As TestHost, ParamArray phases() As String) As PartComponentDefinition
+        Dim part As PartComponentDefinition = host.App.ActiveDocument.ComponentDefinition
+        Dim form = Open(host)
+        For Each phase In {"A", "B", "C", "N", "P"}
             BarForms.Ctl(Of CheckBox)(form, "cbXS" & phase).Checked = phases.Contains(phase)
         Next
         BarForms.Press(form, "btnOK")
@@ -73,6 +79,49 @@ Public Class SplitBarsTests
                        Assert.Equal({"0..57, 0", "50..200, 0"}, Pieces(part, "48,135,227"))
                        Assert.Equal({"0..200, 0"}, Pieces(part, "178,0,0"))
                        Assert.Equal(5, part.SurfaceBodies.Count)
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>After the first preview B is unchecked and N checked: each redraw shows the lines of the checked phases at their offsets.</summary>
+    <Fact>
+    Public Sub Each_redraw_of_the_preview_shows_the_checked_phases()
+        Ui.Run(Sub()
+                   Using host As New TestHost("split/Phases.ipt")
+                       Dim form = Open(host)
+                       BarForms.Ctl(Of CheckBox)(form, "cbXSB").Checked = False
+                       BarForms.Ctl(Of CheckBox)(form, "cbXSN").Checked = True
+
+                       Dim node As GraphicsNode = host.App.ActiveDocument.ComponentDefinition.ClientGraphicsCollection.Item("SplitLine").Item(1)
+                       Assert.Equal({30.0, 70.0, 50.0}, node.Cast(Of LineGraphics)().Select(Function(l) l.CoordinateSet.Item(1).X))
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>P's bar (split/P.ipt: one bar like B, coloured "221,124,15") splits at P's offset, 500 mm.</summary>
+    <Fact>
+    Public Sub The_P_phase_splits_its_bar()
+        Ui.Run(Sub()
+                   Using host As New TestHost("split/P.ipt")
+                       Dim part = Split(host, "P")
+
+                       Assert.Empty(host.Dialogs.Messages)
+                       Assert.Equal({"0..58, 8", "50..200, 8"}, Pieces(part, "221,124,15"))
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>Esc at the pick leaves no reference line: OK reports it and aborts the transaction it started.</summary>
+    <Fact>
+    Public Sub OK_without_a_reference_line_aborts_its_transaction()
+        Ui.Run(Sub()
+                   Using host As New TestHost("split/Phases.ipt")
+                       host.Click("PlaceBreakMXCmd")
+                       System.Windows.Forms.Application.DoEvents()
+                       BarForms.Press(TestHost.Forms(Of DALVEVIO.SplitBars)().Single(), "btnOK")
+
+                       Assert.StartsWith("为找到草图线:", host.Dialogs.Messages.Single())
+                       Assert.Equal("aborted", host.App.TransactionManager.Transactions.Single(Function(t) t.DisplayName = "分割水平排").State)
                    End Using
                End Sub)
     End Sub
