@@ -2,7 +2,7 @@ Imports Inventor
 Public Class SafeDistance
     ''' <summary>
     ''' Holds one highlight set for each measured pair. The sets are created in the load handler and
-    ''' stay referenced by the form.
+    ''' deleted when the form closes.
     ''' </summary>
     Private oHL As New List(Of HighlightSet)  '存放要置亮的对象
     Private Sub SafeDistance_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -126,15 +126,15 @@ Public Class SafeDistance
                             Next
                         Next
                     End If
-PairDone:
-                    outD1.Add(Pt1)
-                    outD2.Add(Pt2)
-                    PartList1.Add(oPart1)
-                    PartList2.Add(oPart2)
-                    outdistence.Add(tempdis)
                 Catch ex As Exception
                     MsgBox("检查错误：" & ex.Message)
                 End Try
+PairDone:
+                outD1.Add(Pt1)
+                outD2.Add(Pt2)
+                PartList1.Add(oPart1)
+                PartList2.Add(oPart2)
+                outdistence.Add(tempdis)
 
             Next
         Next
@@ -145,7 +145,7 @@ PairDone:
             ' Failures here are ignored.
             If DataBC.GraphicsDataSetsCollection.Count > 0 Then
                 For a As Integer = 0 To DataBC.GraphicsDataSetsCollection.Count - 1
-                    DataBC.GraphicsDataSetsCollection.Item(DataBC.GraphicsDataSetsCollection.Count - a).Delete()
+                    DataBC.GraphicsDataSetsCollection.Item(DataBC.GraphicsDataSetsCollection.Count).Delete()
                 Next
             End If
         Catch ex As Exception
@@ -155,7 +155,7 @@ PairDone:
         Dim oGdss As GraphicsDataSets = DataBC.GraphicsDataSetsCollection.Add("安全距离")
         Try
             If DataBC.ComponentDefinition.ClientGraphicsCollection.Count > 0 Then
-                DataBC.ComponentDefinition.ClientGraphicsCollection.Item(1).Delete()
+                DataBC.ComponentDefinition.ClientGraphicsCollection.Item("安全距离").Delete()
                 For m As Integer = 0 To DataBC.ComponentDefinition.ClientGraphicsCollection.Count - 1
                     DataBC.ComponentDefinition.ClientGraphicsCollection.Item("安全距离").Delete()
                 Next
@@ -169,7 +169,7 @@ PairDone:
             Try
                 ' Lines are drawn only when end points were returned and a distance was measured.
                 If outD1(iLines) IsNot Nothing And outdistence(iLines) <> 999.9 Then
-                    Dim oCrv As GraphicsCoordinateSet = oGdss.CreateCoordinateSet(1)
+                    Dim oCrv As GraphicsCoordinateSet = oGdss.CreateCoordinateSet(iLines + 1)
                     Dim oCoords(5) As Double
                     oCoords(0) = outD1(iLines).X
                     oCoords(1) = outD1(iLines).Y
@@ -189,7 +189,7 @@ PairDone:
                     ' between parts that hide it.
                     oLines.BurnThrough = True
                     Dim oColorSet1 As GraphicsColorSet
-                    oColorSet1 = oGdss.CreateColorSet(1)
+                    oColorSet1 = oGdss.CreateColorSet(iLines + 1)
                     oColorSet1.Add(1, 0, 255, 0)
                     oLines.ColorSet = oColorSet1
                     'highlihgt width
@@ -305,8 +305,8 @@ PairDone:
     End Sub
 
     ''' <summary>
-    ''' Removes the data set and client graphics named 安全距离 that were added on load, then refreshes
-    ''' the view so they disappear.
+    ''' Removes the data set and client graphics named 安全距离 and the highlight sets that were added on
+    ''' load, then refreshes the view so they disappear.
     ''' </summary>
     Private Sub SafeDistance_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Dim oAS As AssemblyDocument = g_inventorApplication.ActiveDocument
@@ -325,6 +325,9 @@ PairDone:
         Catch ex As Exception
 
         End Try
+        For Each oHighlightSet As HighlightSet In oHL
+            oHighlightSet.Delete()
+        Next
         g_inventorApplication.ActiveView.Update()
         oAS = Nothing
     End Sub

@@ -72,4 +72,24 @@ Public Class SafeDistanceTests
                End Sub)
     End Sub
 
+    ''' <summary>The suppressed A bar cannot be measured: each of its four pairs reports the error and shows a dash, the others keep their cells.</summary>
+    <Fact>
+    Public Sub A_pair_that_cannot_be_measured_keeps_its_place_in_the_table()
+        Ui.Run(Sub()
+                   Using host As New TestHost("phases/Suppressed.iam")
+                       host.Click("SafeDisCmd")
+                       Dim form = TestHost.Forms(Of DALVEVIO.SafeDistance)().Single()
+                       Dim red As List(Of String) = Nothing
+
+                       Assert.Equal({({"A", "-", "-", "-", "-", "-"}),
+                                     ({"B", "-", "-", "120", "130", "140"}),
+                                     ({"C", "-", "120", "-", "0", "270"}),
+                                     ({"N", "-", "130", "0", "-", "280"})}, Table(form, red))
+                       Assert.Equal({"CN", "NC"}, red)
+                       Assert.Equal(4, host.Dialogs.Messages.Count)
+                       Assert.All(host.Dialogs.Messages, Sub(m) Assert.StartsWith("检查错误：", m))
+                   End Using
+               End Sub)
+    End Sub
+
 End Class

@@ -29,16 +29,24 @@ Public Class GraphicsDataSetsCollection
     End Function
 End Class
 
+''' <summary>The coordinate and colour sets created in it; creating a set with the ID of one of its kind throws.</summary>
 Public Class GraphicsDataSets
+    Inherits InvList(Of Object)
     Friend Owner As GraphicsDataSetsCollection
     Public Property Name As String
 
     Public Function CreateCoordinateSet(Id As Integer) As GraphicsCoordinateSet
-        Return New GraphicsCoordinateSet With {.Id = Id}
+        Return Created(New GraphicsCoordinateSet With {.Id = Id}, Id)
     End Function
 
     Public Function CreateColorSet(Id As Integer) As GraphicsColorSet
-        Return New GraphicsColorSet With {.Id = Id}
+        Return Created(New GraphicsColorSet With {.Id = Id}, Id)
+    End Function
+
+    Private Function Created(Of T)(s As T, Id As Integer) As T
+        If List.Exists(Function(x) TypeOf x Is T AndAlso CallByName(x, "Id", CallType.Get) = Id) Then Throw New ArgumentException("The parameter is incorrect: " & GetType(T).Name & " " & Id & " exists")
+        List.Add(s)
+        Return s
     End Function
 
     Public Sub Delete()

@@ -1,6 +1,7 @@
 ' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): measuring. Entities
 ' become axis-aligned boxes (faces and edges flat ones, points empty ones) or planes in the
-' assembly's space, and the distance is the real minimum distance between them.
+' assembly's space, and the distance is the real minimum distance between them. As in Inventor, a
+' suppressed occurrence cannot be measured.
 Imports System.Math
 
 Public Class MeasureTools
@@ -69,6 +70,7 @@ Public Class MeasureTools
                     l.Add(New Shape With {.Box = x.Local().Transformed(b.Xform)})
                 Next
             Case TypeOf e Is ComponentOccurrence
+                If CType(e, ComponentOccurrence).Suppressed Then Throw New ArgumentException("Cannot measure a suppressed occurrence")
                 For Each b As SurfaceBody In CType(e, ComponentOccurrence).SurfaceBodies
                     l.AddRange(Shapes(b))
                 Next
