@@ -143,7 +143,7 @@ Public Class PlaceTP
             ' The bar runs along the axis on which the start and end picks lie furthest apart; the
             ' start face's edge along it is the H edge, the one across it the V edge.
             Dim tpDir As Integer = GetTypeTPDir(startFace, startPt, endFace, endPt)
-            Dim faceDir As Integer = Math.Abs(GetFaceNormalAlingedToAxis(startFace))
+            Dim faceDir As Integer = Math.Abs(GetFaceNormalAlignedToAxis(startFace))
             Dim lisEdge As ArrayList = GetCloseEdgesWithPt(startFace, startPt, tpDir, 6 - tpDir - faceDir)
             Dim startEdgeH As EdgeProxy = lisEdge.Item(0)
             Dim startEdgeV As EdgeProxy = lisEdge.Item(1)

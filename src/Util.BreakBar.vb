@@ -298,12 +298,12 @@ Partial Module Util
                     _segPos = 1
                 Else
                     '寻找对面
-                    Dim oFace2 As Face = GetOpositeFace(oFace)
+                    Dim oFace2 As Face = GetOppositeFace(oFace)
                     If Not oFace2 Is Nothing Then
                         If _face.InternalName = oFace2.InternalName Then
                             _segPos = 1
                         Else '跟法线垂直 当成末尾
-                            Dim _Sign As Integer = GetFaceNormalAlingedToAxis(oFace)
+                            Dim _Sign As Integer = GetFaceNormalAlignedToAxis(oFace)
                             If Not _Sign = 0 Then _segPos = 2
                         End If
                     Else '跟法线垂直 当成末尾
@@ -315,7 +315,7 @@ Partial Module Util
         Return _segPos
     End Function
     '获取对面
-    Public Function GetOpositeFace(oFace As FaceProxy, Optional isEndFace As Boolean = False) As Face
+    Public Function GetOppositeFace(oFace As FaceProxy, Optional isEndFace As Boolean = False) As Face
         Dim _partOcc As ComponentOccurrence = oFace.ContainingOccurrence
         '回答角度不要
         If IsDpInfoAttr(_partOcc) Then Return Nothing

@@ -39,7 +39,7 @@ Partial Module Util
     End Function
     Public Function GetTwoFacePos(ByVal startFace As Face, ByVal endFace As Face) As Boolean
         Dim isPos As Boolean = False
-        Dim index As Integer = GetFaceNormalAlingedToAxis(startFace)
+        Dim index As Integer = GetFaceNormalAlignedToAxis(startFace)
         ' A positive index returns True when the start face lies at the larger coordinate; a
         ' negative index reverses this. Equal coordinates give False for a positive index and True
         ' for a negative one. Any other index returns False.
@@ -257,7 +257,7 @@ Partial Module Util
                     If iFace.SurfaceType = SurfaceTypeEnum.kPlaneSurface Then
                         ' A face touching several edges of oFace1 can be added more than once,
                         ' which does not change the minimum.
-                        If Math.Abs(GetFaceNormalAlingedToAxis(iFace)) = iDir Then
+                        If Math.Abs(GetFaceNormalAlignedToAxis(iFace)) = iDir Then
                             fList1.Add(iFace)
                         End If
                     End If
@@ -269,7 +269,7 @@ Partial Module Util
             For Each iFace As Face In iEgde.Faces
                 If Not iFace.Equals(oFace2) Then
                     If iFace.SurfaceType = SurfaceTypeEnum.kPlaneSurface Then
-                        If Math.Abs(GetFaceNormalAlingedToAxis(iFace)) = iDir Then
+                        If Math.Abs(GetFaceNormalAlignedToAxis(iFace)) = iDir Then
                             fList2.Add(iFace)
                         End If
                     End If
@@ -309,7 +309,7 @@ Partial Module Util
         Next
         Dim sDirHList As New ArrayList
         For Each oEdge As Edge In oEdgeLoop.Edges
-            Dim idir As Integer = GetEdgeDirecionWithAxis(oEdge)
+            Dim idir As Integer = GetEdgeDirectionWithAxis(oEdge)
             If idir = dirH Then
                 sDirHList.Add(oEdge)
             End If
@@ -317,7 +317,7 @@ Partial Module Util
 
         Dim sDirVList As New ArrayList
         For Each oEdge As Edge In oEdgeLoop.Edges
-            Dim idir As Integer = GetEdgeDirecionWithAxis(oEdge)
+            Dim idir As Integer = GetEdgeDirectionWithAxis(oEdge)
             If idir = dirV Then
                 sDirVList.Add(oEdge)
             End If
@@ -350,7 +350,7 @@ Partial Module Util
     ''' <summary>
     ''' 获取边方向
     ''' </summary>
-    Public Function GetEdgeDirecionWithAxis(ByVal oEdge As Edge) As Integer
+    Public Function GetEdgeDirectionWithAxis(ByVal oEdge As Edge) As Integer
         Dim maxP As Point = oEdge.Evaluator.RangeBox.MaxPoint
         Dim minP As Point = oEdge.Evaluator.RangeBox.MinPoint
         Dim iType As Integer = 0
@@ -417,7 +417,7 @@ Partial Module Util
                                  ByVal oPt1 As Point, _
                                  ByVal oFace2 As Face, _
                                  ByVal oPt2 As Point) As Integer
-        Dim dir As Integer = Math.Abs(GetFaceNormalAlingedToAxis(oFace1))
+        Dim dir As Integer = Math.Abs(GetFaceNormalAlignedToAxis(oFace1))
         Dim dis1 As Double
         Dim dis2 As Double
         Dim iType As Integer = 0

@@ -182,7 +182,7 @@ Partial Module Util
         Dim oIfeatureInputParam As iFeatureParameterInput
         Dim oIfeature As iFeature
 
-        edgeDirec = GetEdgeDirecionWithAxis(oMinEdfe)
+        edgeDirec = GetEdgeDirectionWithAxis(oMinEdfe)
         ' dirType comes from the shortest edge's axis direction. If the chosen edge is not on the
         ' expected side, the parallel opposite edge is used, and the distance is later measured
         ' from that edge.

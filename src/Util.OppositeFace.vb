@@ -10,13 +10,13 @@ Partial Module Util
     ''' in a part without the Dp info, or in a stacked part at the stack span. tpT defaults to 0,
     ''' so the stacked span is used unless the computed thickness equals tpT.
     ''' </summary>
-    Public Function GetOpositeFaceEdges(oFace As FaceProxy, startEdgeV As EdgeProxy, startEdgeH As EdgeProxy, Optional tpT As Double = Nothing) As ArrayList
+    Public Function GetOppositeFaceEdges(oFace As FaceProxy, startEdgeV As EdgeProxy, startEdgeH As EdgeProxy, Optional tpT As Double = Nothing) As ArrayList
         Dim oOcc As ComponentOccurrence = oFace.ContainingOccurrence
         ' This flag selects the stacked-part search, where the opposite face is looked for in
         ' another occurrence rather than in this part.
         Dim isDp As Boolean = Util.IsDpInfoAttr(oOcc)
         Dim thickens As Double = Nothing
-        thickens = GetThickenss(oFace, startEdgeV, startEdgeH)
+        thickens = GetThickness(oFace, startEdgeV, startEdgeH)
         Dim tempFace As Face = Nothing
         Dim tempEdge1 As Edge = Nothing
         Dim tempEdge2 As Edge = Nothing
@@ -214,7 +214,7 @@ Partial Module Util
         Return result
     End Function
 
-    Public Function GetThickenss(oFace As FaceProxy, startEdgeV As EdgeProxy, startEdgeH As EdgeProxy) As Double
+    Public Function GetThickness(oFace As FaceProxy, startEdgeV As EdgeProxy, startEdgeH As EdgeProxy) As Double
         ' Parts of the 铜排 type take the thickness straight from their 厚度 parameter, not from the
         ' geometry.
         If IsTpPartA(oFace.ContainingOccurrence, "铜排") Then
@@ -264,7 +264,7 @@ Partial Module Util
                 tempLX_small2 = Math.Min(tempLY2, tempLX2)
             End If
             ' The smaller of the two side-face thicknesses is used, rounded to five decimals to
-            ' match the distance comparisons in GetOpositeFaceEdges.
+            ' match the distance comparisons in GetOppositeFaceEdges.
             Return Math.Round(Math.Min(tempLX_small1, tempLX_small2), 5)
         End If
     End Function

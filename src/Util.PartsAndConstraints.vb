@@ -94,7 +94,7 @@ Partial Module Util
     ''' Returns ±1, ±2 or ±3 when the normal lies along ±X, ±Y or ±Z, and 0 otherwise. The sign is
     ''' negated for a face with a reversed parameterisation.
     ''' </summary>
-    Public Function GetFaceNormalAlingedToAxis(ByVal face1 As Face) As Integer
+    Public Function GetFaceNormalAlignedToAxis(ByVal face1 As Face) As Integer
         Dim Res As Integer
         Res = 0
         Dim norm1 As UnitVector
@@ -121,9 +121,9 @@ Partial Module Util
             Res = -3
         End If
         If face1.IsParamReversed = False Then
-            GetFaceNormalAlingedToAxis = Res
+            GetFaceNormalAlignedToAxis = Res
         Else
-            GetFaceNormalAlingedToAxis = 0 - Res
+            GetFaceNormalAlignedToAxis = 0 - Res
         End If
     End Function
     Public Function GetMaterial(ByVal oDoc As Inventor.PartDocument, ByVal sTxt As String) As Inventor.MaterialAsset

@@ -107,7 +107,7 @@ Partial Module Util
     Public Function GetShaoZiDirection(ByVal midFace As FaceProxy, ByVal endFace As FaceProxy, ByVal endOffset As Double, ByVal midOffset As Double) As Integer
         Dim ndirection As Integer = 0
 
-        Dim nMidNormal As Integer = GetFaceNormalAlingedToAxis(midFace)
+        Dim nMidNormal As Integer = GetFaceNormalAlignedToAxis(midFace)
         Dim nEndNormal As Integer = GetFaceNormalAligned(midFace, endFace)
         Dim pMidFace As Inventor.Point = midFace.PointOnFace
         Dim pEndFace As Inventor.Point = endFace.PointOnFace

@@ -32,7 +32,7 @@ Partial Module Util
         If endFace IsNot Nothing Then
             typeTpdir = GetTypeTPDir(startFace, startPt, endFace, endPt)
         Else
-            typeTpdir = Math.Abs(GetFaceNormalAlingedToAxis(midFace))
+            typeTpdir = Math.Abs(GetFaceNormalAlignedToAxis(midFace))
         End If
 
         ' Types 3 and 4 return three values: start to end face, start edge to middle face, and
