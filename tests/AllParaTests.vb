@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Inventor
 
 ''' <summary>
-''' Job 18: 全局参数 opens AutoDesign on the active assembly; 全部执行 writes renamed copies with the
+''' 全局参数 opens AutoDesign on the active assembly; 全部执行 writes renamed copies with the
 ''' new key parameter values. The model: CAB-A-600.iam (rule CAB-&lt;Type&gt;-&lt;W&gt;, key parameters
 ''' Type, W and 门) holding SIDE-A-600.ipt (rule SIDE-&lt;Type&gt;-&lt;W&gt;) and Door.ipt (no rule); SIDE-B-00.ipt
 ''' is the type template for Type B.

@@ -1,6 +1,6 @@
 Imports Inventor
 
-''' <summary>Job 15, 合并水平排 (CombineBar), on split/Halves.ipt: two bars per phase A, B, C, end to end along X.</summary>
+''' <summary>合并水平排 (CombineBar), on split/Halves.ipt: two bars per phase A, B, C, end to end along X.</summary>
 Public Class CombineBarTests
 
     <Fact>

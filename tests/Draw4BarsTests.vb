@@ -2,7 +2,7 @@ Imports System.IO
 Imports Inventor
 
 ''' <summary>
-''' Job 17: 水平排出图 (Drw4BarCmd) plans segments of a part's horizontal bars over the cabinet blocks
+''' 水平排出图 (Drw4BarCmd) plans segments of a part's horizontal bars over the cabinet blocks
 ''' of its sketch 水平排 and 创建工程图 makes per segment a sheet, an assembly and a derived part and
 ''' a drawing per bar. Row.ipt: cabinets AH1, AH2, AH3 (160, 160, 200 cm) side by side from X 0,
 ''' three phase bars split at X 318 into A1, B1, C1 (5 to 318) and A2, B2 (318 to 515) and C2 (318

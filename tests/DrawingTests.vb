@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Inventor
 
-''' <summary>Jobs 9-11: 创建工程图 (CreateTPDrawingCmd), 修复工程图 (RepairDraw) and 设置工程图 (SetDraw).</summary>
+''' <summary>创建工程图 (CreateTPDrawingCmd), 修复工程图 (RepairDraw) and 设置工程图 (SetDraw).</summary>
 Public Class DrawingTests
 
     Private Shared Function Dimensions(sheet As Sheet) As List(Of DrawingDimension)

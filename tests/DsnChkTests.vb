@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Reflection
 
 ''' <summary>
-''' Jobs 12/13, AI审图: the design check of an assembly's structured BOM (DsnChkAss) and of a part
+''' AI审图: the design check of an assembly's structured BOM (DsnChkAss) and of a part
 ''' (DsnChkPart), each through its button, then the naming and property rules they rest on. The
 ''' model dsnchk/Asm.iam holds Sub.iam (Clean.ipt, NoDesc.ipt with an empty description), two
 ''' Clean.ipt and Renamed.ipt (Part Number B-100, and no drawing beside it).

@@ -1,6 +1,6 @@
 Imports Inventor
 
-''' <summary>Job 1: 编辑铜排, the marking-menu entry on a busbar occurrence and its form frmEditTP.</summary>
+''' <summary>编辑铜排, the marking-menu entry on a busbar occurrence and its form frmEditTP.</summary>
 Public Class EditTPTests
 
     Private Shared Function Occ(host As TestHost, name As String) As ComponentOccurrence

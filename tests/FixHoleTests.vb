@@ -1,7 +1,7 @@
 Imports Inventor
 
 ''' <summary>
-''' Job 8, 放置固定孔 (frmPlaceHoleGD), on holes/Bars.iam: Bar100:1 is 1000 x 100 x 10 mm along X,
+''' 放置固定孔 (frmPlaceHoleGD), on holes/Bars.iam: Bar100:1 is 1000 x 100 x 10 mm along X,
 ''' its top face at z = 51 cm, grounded.
 ''' </summary>
 Public Class FixHoleTests

@@ -1,7 +1,7 @@
 Imports Inventor
 
 ''' <summary>
-''' Job 7, 放置搭接孔 (PlaceHole), on holes/Bars.iam: bars 1000 mm long and 10 mm thick along X, 100,
+''' 放置搭接孔 (PlaceHole), on holes/Bars.iam: bars 1000 mm long and 10 mm thick along X, 100,
 ''' 80, 60 and 90 mm wide; the rules table 搭接孔 (stubs/erp/erp.sql) has rows for 100 (four Ø17 holes
 ''' 50 apart), 80 (four 13×20 slots 40 apart) and 60 (two Ø13 holes 30 apart), none for 90.
 ''' </summary>

@@ -1,6 +1,6 @@
 Imports Inventor
 
-''' <summary>Job 0: loading the add-in (Activate) builds its ribbon UI, and its buttons reach their handlers.</summary>
+''' <summary>Loading the add-in (Activate) builds its ribbon UI, and its buttons reach their handlers.</summary>
 Public Class LoadAddInTests
 
     Private Shared Function Names(panel As RibbonPanel) As String()

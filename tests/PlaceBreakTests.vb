@@ -1,6 +1,6 @@
 Imports Inventor
 
-''' <summary>Job 5, 打断铜排: the form breaks a placed bar in two with BreakTp.</summary>
+''' <summary>打断铜排: the form breaks a placed bar in two with BreakTp.</summary>
 Public Class PlaceBreakTests
 
     Private Shared Sub Break(host As TestHost, face As Face, x As Double, y As Double, z As Double, dis As String, gap As String)

@@ -1,6 +1,6 @@
 Imports Inventor
 
-''' <summary>Job 3, 放置母线: the form places the bars of every phase and piece between the two clamps that 放置辅助支架 places.</summary>
+''' <summary>放置母线: the form places the bars of every phase and piece between the two clamps that 放置辅助支架 places.</summary>
 Public Class PlaceMXTests
 
     ''' <summary>

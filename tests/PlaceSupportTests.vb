@@ -1,6 +1,6 @@
 Imports Inventor
 
-''' <summary>Job 4: 放置辅助支架 places clamps from the style list and the rules workbook, or one clamp on a picked bar.</summary>
+''' <summary>放置辅助支架 places clamps from the style list and the rules workbook, or one clamp on a picked bar.</summary>
 Public Class PlaceSupportTests
 
     Private Shared Function Find(Of T As Control)(f As Form, name As String) As T

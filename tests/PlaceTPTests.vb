@@ -1,6 +1,6 @@
 Imports Inventor
 
-''' <summary>Job 2, 放置铜排: the form places a bar between picked faces (GetTPControlPos, UpdatePart, constraints).</summary>
+''' <summary>放置铜排: the form places a bar between picked faces (GetTPControlPos, UpdatePart, constraints).</summary>
 Public Class PlaceTPTests
 
     <Fact>

@@ -1,7 +1,7 @@
 Imports Inventor
 
 ''' <summary>
-''' Job 6: 文件重命名 gives each busbar part of the assembly the prefix and a three-digit number (or
+''' 文件重命名 gives each busbar part of the assembly the prefix and a three-digit number (or
 ''' the ERP's own number for it) on the company database's stand-in (stubs/erp, started by test.sh).
 ''' The code puts a renamed file beside the part's folder, so under Mono it is the file
 ''' "work\A12.345.6005.ipt" next to the working folder.

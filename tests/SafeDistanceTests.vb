@@ -1,6 +1,6 @@
 Imports Inventor
 
-''' <summary>Job 14, 安全距离: clearances between the phase bars A, B, C, N and the cabinet, read from the form's table.</summary>
+''' <summary>安全距离: clearances between the phase bars A, B, C, N and the cabinet, read from the form's table.</summary>
 Public Class SafeDistanceTests
 
     ''' <summary>The table's cells as text, row by row, and whether each is red.</summary>

@@ -1,7 +1,7 @@
 Imports Inventor
 
 ''' <summary>
-''' Job 16, 打断母线 (SplitBars), on split/Phases.ipt: bars A, B, C (2000 mm along X, 10 mm thick, 80
+''' 打断母线 (SplitBars), on split/Phases.ipt: bars A, B, C (2000 mm along X, 10 mm thick, 80
 ''' mm high) and N (70 mm high, a width the 搭接孔 table lacks), coloured by phase, and a sketch line
 ''' across them at X = 0.
 ''' </summary>
