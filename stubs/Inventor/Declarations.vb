@@ -1,6 +1,6 @@
 ' Stand-in for Autodesk Inventor (a CAD host program that cannot run here): declarations of the
 ' types and members the add-in names that the stand-in does not do yet. Each throws
-' NotImplementedException until a job needs it and it is given real behaviour elsewhere.
+' NotImplementedException until a command needs it and it is given real behaviour elsewhere.
 
 Friend Module Missing
     Function Nope(name As String) As Object

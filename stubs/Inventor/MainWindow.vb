@@ -16,7 +16,7 @@ Friend Class MainWindow
     Private ReadOnly status As New Label With {.Dock = DockStyle.Bottom, .Height = 20}
     Private ReadOnly watch As New Timer With {.Interval = 1000}
     Private shown As String
-    ' The tab last selected on each ribbon: a ribbon shown again (after a job opened or closed a
+    ' The tab last selected on each ribbon: a ribbon shown again (after a command opened or closed a
     ' document of another kind) comes back on it.
     Private ReadOnly selectedTabs As New Dictionary(Of Ribbon, String)
     Private shownRibbon As Ribbon
@@ -42,7 +42,7 @@ Friend Class MainWindow
                                 End If
                             End Sub
         AddHandler FormClosing, Sub() app.CommandManager.PickFilter = Nothing
-        ' A job changes the model without telling the window: the tree follows once a second.
+        ' A command changes the model without telling the window: the tree follows once a second.
         AddHandler watch.Tick, Sub()
                                    Try
                                        If Outline() <> shown Then FillTree()
