@@ -229,9 +229,9 @@ Public Class frmPlaceHoleGD
                 End If
                 ' The insulator is placed only when its hole was created.
                 If jyzHole IsNot Nothing Then
-                    Dim cPt As ArrayList = CreateWaOnPt(faceTP, jyzHole)
+                    Dim holeAxes As ArrayList = CreateWaOnPt(faceTP, jyzHole)
                     Dim thick As String = partDef.Parameters.Item("厚度").Value
-                    PlaceJWZ(g_inventorApplication.ActiveDocument, faceTP, jyzPath & cbxJYZStyle.SelectedItem.ToString() & ".ipt", cPt, thick)
+                    PlaceJWZ(g_inventorApplication.ActiveDocument, faceTP, jyzPath & cbxJYZStyle.SelectedItem.ToString() & ".ipt", holeAxes, thick)
                 End If
 
 
@@ -242,8 +242,8 @@ Public Class frmPlaceHoleGD
                 Else
                     ' For example, "12*18" gives "12" as the size and "18" as the extra value
                     ' passed to PlaceIfeature.
-                    Dim strX() As String = cbxHoleStyle.SelectedItem.ToString.Split("*")
-                    PlaceIfeature(faceTP, edgeTP, holeFilePath, strX(0), tbOffset.Text, widthTp, strX(1), indexT)
+                    Dim sizeParts() As String = cbxHoleStyle.SelectedItem.ToString.Split("*")
+                    PlaceIfeature(faceTP, edgeTP, holeFilePath, sizeParts(0), tbOffset.Text, widthTp, sizeParts(1), indexT)
                 End If
 
             End If

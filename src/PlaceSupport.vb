@@ -24,8 +24,7 @@ Public Class PlaceSupport
         ' first part type.
         cbxSupportPart.SelectedIndex = 0
         '从母线夹型号规则txt中获取型号
-        Dim path As String = WholePath & "MXJ_Style.txt"
-        Dim mxjStyle As ArrayList = ReadTpStyleTxt(path)
+        Dim mxjStyle As ArrayList = ReadTpStyleTxt(WholePath & "MXJ_Style.txt")
         For i = 0 To mxjStyle.Count - 1
             ' Style names containing "N排" fill the N-row list; all others are clamp models.
             If mxjStyle(i).ToString.Contains("N排") = False Then
