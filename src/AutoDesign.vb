@@ -311,7 +311,7 @@ Public Class AutoDesign
     '***************推导模板名称***************
     Private Function GetTemplateName(oRule As String, oName As String) As String
         Try
-            Dim TemplateRight As Boolean = False
+            Dim typeDiffers As Boolean = False
             If oRule <> "" Then
                 If InStr(oRule, "<") <> 0 And InStr(oRule, ">") <> 0 Then
 
@@ -336,7 +336,7 @@ Public Class AutoDesign
                                 If DataGridView1.Rows(j1).Cells(UnitS.Index).Value = "Text" Then
                                     oRule = Replace(oRule, DataGridView1.Rows(j1).Cells(ParaName.Index).Value, DataGridView1.Rows(j1).Cells(ParaExpression.Index).Value)
                                     If FSplit(i) <> DataGridView1.Rows(j1).Cells(ParaExpression.Index).Value Then
-                                        TemplateRight = True
+                                        typeDiffers = True
                                     End If
                                 Else
                                     oRule = Replace(oRule, DataGridView1.Rows(j1).Cells(ParaName.Index).Value, "00")
@@ -347,7 +347,7 @@ Public Class AutoDesign
                     ' A name is returned only when at least one Text segment differs from the
                     ' current file name. An empty result means the file already matches the
                     ' selected type.
-                    If TemplateRight Then
+                    If typeDiffers Then
                         Return oRule & Strings.Right(oName, 4)
                     Else
                         Return ""
@@ -406,11 +406,11 @@ Public Class AutoDesign
                         AsDoc.ReferencedDocumentDescriptors.Item(oDoc.FullDocumentName).ReferencedFileDescriptor.ReplaceReference(newfs)
 
                     Catch ex As Exception
-                        Dim oRefDoc As Inventor.ComponentOccurrence
-                        For Each oRefDoc In CObj(AsDoc).ComponentDefinition.Occurrences
-                            If oRefDoc.ReferencedDocumentDescriptor.FullDocumentName = oDoc.FullDocumentName Then
+                        Dim oRefOcc As Inventor.ComponentOccurrence
+                        For Each oRefOcc In CObj(AsDoc).ComponentDefinition.Occurrences
+                            If oRefOcc.ReferencedDocumentDescriptor.FullDocumentName = oDoc.FullDocumentName Then
                                 Try
-                                    oRefDoc.Replace(newfs, True)
+                                    oRefOcc.Replace(newfs, True)
                                 Catch ex1 As Exception
                                     MsgBox(ex1.Message)
                                 End Try
@@ -439,10 +439,10 @@ Public Class AutoDesign
                         Try
                             AsDoc.ReferencedDocumentDescriptors.Item(oDoc.FullDocumentName).ReferencedFileDescriptor.ReplaceReference(newpath & Template)
                         Catch ex As Exception
-                            Dim oRefDoc As Inventor.ComponentOccurrence
-                            For Each oRefDoc In CObj(AsDoc).ComponentDefinition.Occurrences
-                                If oRefDoc.ReferencedDocumentDescriptor.FullDocumentName = oDoc.FullDocumentName Then
-                                    oRefDoc.Replace(newpath & Template, True)
+                            Dim oRefOcc As Inventor.ComponentOccurrence
+                            For Each oRefOcc In CObj(AsDoc).ComponentDefinition.Occurrences
+                                If oRefOcc.ReferencedDocumentDescriptor.FullDocumentName = oDoc.FullDocumentName Then
+                                    oRefOcc.Replace(newpath & Template, True)
                                     Exit For
                                 End If
                             Next
@@ -471,10 +471,10 @@ Public Class AutoDesign
                         Try
                             AsDoc.ReferencedDocumentDescriptors.Item(oDoc.FullDocumentName).ReferencedFileDescriptor.ReplaceReference(newfs)
                         Catch ex As Exception
-                            Dim oRefDoc As Inventor.ComponentOccurrence
-                            For Each oRefDoc In CObj(AsDoc).ComponentDefinition.Occurrences
-                                If oRefDoc.ReferencedDocumentDescriptor.FullDocumentName = oDoc.FullDocumentName Then
-                                    oRefDoc.Replace(newfs, True)
+                            Dim oRefOcc As Inventor.ComponentOccurrence
+                            For Each oRefOcc In CObj(AsDoc).ComponentDefinition.Occurrences
+                                If oRefOcc.ReferencedDocumentDescriptor.FullDocumentName = oDoc.FullDocumentName Then
+                                    oRefOcc.Replace(newfs, True)
                                     Exit For
                                 End If
                             Next
@@ -626,13 +626,13 @@ Public Class AutoDesign
                             Try
                                 AsDoc.ReferencedDocumentDescriptors.Item(oDoc.FullDocumentName).ReferencedFileDescriptor.ReplaceReference(newfs)
                             Catch ex As Exception
-                                Dim oRefDoc As Inventor.ComponentOccurrence
-                                For Each oRefDoc In CObj(AsDoc).ComponentDefinition.Occurrences
-                                    If oRefDoc.ReferencedDocumentDescriptor.FullDocumentName = oDoc.FullDocumentName Then
+                                Dim oRefOcc As Inventor.ComponentOccurrence
+                                For Each oRefOcc In CObj(AsDoc).ComponentDefinition.Occurrences
+                                    If oRefOcc.ReferencedDocumentDescriptor.FullDocumentName = oDoc.FullDocumentName Then
                                         Try
-                                            oRefDoc.Replace(newfs, True)
+                                            oRefOcc.Replace(newfs, True)
                                         Catch ex1 As Exception
-                                            MsgBox(oRefDoc.Name & "无法替换为" & newfs & ",请检查" & newfs & "文件的正确性。")
+                                            MsgBox(oRefOcc.Name & "无法替换为" & newfs & ",请检查" & newfs & "文件的正确性。")
                                             Exit For
                                         End Try
                                     End If
@@ -669,19 +669,19 @@ Public Class AutoDesign
     '************判断名称预览是否合法***********
     Private Function Check_NamePre() As Boolean
         ' Marks every preview that still contains "<" in red and returns False if there is any.
-        Dim TFS As Boolean = True
+        Dim allPreviewsValid As Boolean = True
         For i As Integer = 0 To DataGridView2.Rows.Count - 1
             If InStr(DataGridView2.Rows(i).Cells(NamePreview.Index).Value, "<") <> 0 Then
                 DataGridView2.Rows(i).Cells(NamePreview.Index).Style.BackColor = Color.Red
-                TFS = False
+                allPreviewsValid = False
             End If
         Next
-        Return TFS
+        Return allPreviewsValid
     End Function
     '************按钮2全部执行******
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         ' Previews are refreshed from the current grid values before any check or file operation.
-        REFNAME()
+        RefreshPreviews()
         If Dir(DataGridView2.Rows(0).Cells(FilePath.Index).Value & DataGridView2.Rows(0).Cells(NamePreview.Index).Value) <> "" Then
             ' The target top-level file already exists and is read-only. It is returned as the
             ' result without regenerating anything.
@@ -787,7 +787,7 @@ Public Class AutoDesign
 
             '**********另存部件*************
             Dim oldpath As String = ""
-            Dim newpath As String = ""
+            Dim newFullPath As String = ""
             asmDoc = Globals.g_inventorApplication.Documents.ItemByName(DataGridView2.Rows(0).Cells(FilePath.Index).Value & DataGridView2.Rows(0).Cells(FileName.Index).Value)
             asmDoc.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Parameterized Template").Value = DataGridView2.Rows(0).Cells(TemplateRule.Index).Value
 
@@ -810,13 +810,13 @@ Public Class AutoDesign
                 End Try
 
                 oldpath = Strings.Left(asmDoc.FullFileName, InStrRev(asmDoc.FullFileName, "\"))
-                newpath = oldpath & newname
+                newFullPath = oldpath & newname
 
                 Try
                     ' This is a full SaveAs, not a copy, so asmDoc now refers to the renamed file.
                     ' Every later property write and the ReplaceFile pass change the new assembly and
                     ' leave the old one as it was.
-                    asmDoc.SaveAs(newpath, False)
+                    asmDoc.SaveAs(newFullPath, False)
 
                     If blnNum Then
                         asmDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = Strings.Left(newname, Len(newname) - 4)
@@ -875,7 +875,7 @@ Public Class AutoDesign
                     ' The old drawing is copied to the new name only when no drawing with the new name
                     ' exists yet. In both cases the drawing at the new name is then opened and
                     ' repointed.
-                    If Dir(Strings.Left(newpath, Len(newpath) - 4) & ".dwg") = "" Then
+                    If Dir(Strings.Left(newFullPath, Len(newFullPath) - 4) & ".dwg") = "" Then
 
                         Try
                             lastDrwDoc = Globals.g_inventorApplication.Documents.ItemByName(oldpath & Strings.Left(oldname, Len(oldname) - 4) & ".dwg")
@@ -891,16 +891,16 @@ Public Class AutoDesign
                         MyPF.ProgressBar1.Value = PFV
                         MyPF.Label1.Text = lastDrwDoc.DisplayName & "  " & PFV & "/" & PFN
                         MyPF.Refresh()
-                        lastDrwDoc.SaveAsInventorDWG(Strings.Left(newpath, Len(newpath) - 4) & ".dwg", True)
+                        lastDrwDoc.SaveAsInventorDWG(Strings.Left(newFullPath, Len(newFullPath) - 4) & ".dwg", True)
                         lastDrwDoc.Close(True)
                         lastDrwDoc = Nothing
                     End If
 
                     Try
-                        lastDrwDoc = Globals.g_inventorApplication.Documents.Open(Strings.Left(newpath, Len(newpath) - 4) & ".dwg", True)
+                        lastDrwDoc = Globals.g_inventorApplication.Documents.Open(Strings.Left(newFullPath, Len(newFullPath) - 4) & ".dwg", True)
                         ' The drawing still refers to the old assembly path. That reference is swapped
                         ' to the renamed assembly.
-                        lastDrwDoc.ReferencedDocumentDescriptors.Item(oldpath & oldname).ReferencedFileDescriptor.ReplaceReference(newpath)
+                        lastDrwDoc.ReferencedDocumentDescriptors.Item(oldpath & oldname).ReferencedFileDescriptor.ReplaceReference(newFullPath)
                         lastDrwDoc.Save()
                     Catch ex As Exception
                         MsgBox("工程图替换错误：" & ex.Message)
@@ -963,13 +963,13 @@ Public Class AutoDesign
             Next
 
         ElseIf oDoc.DocumentType = Inventor.DocumentTypeEnum.kPartDocumentObject Then
-            Dim oAsmDoc As Inventor.PartDocument = oDoc
+            Dim oPartDoc As Inventor.PartDocument = oDoc
 
             Dim oParam As Inventor.Parameter = Nothing
             Dim i As Integer = 0
             For i = 0 To DataGridView1.Rows.Count - 1
                 Try
-                    For Each oParam In oAsmDoc.ComponentDefinition.Parameters.UserParameters
+                    For Each oParam In oPartDoc.ComponentDefinition.Parameters.UserParameters
                         If oParam.Name = Mid(DataGridView1.Rows(i).Cells(ParaName.Index).Value, 2, Len(DataGridView1.Rows(i).Cells(ParaName.Index).Value) - 2) Then
                             Dim NewStr As String
                             Try
@@ -997,7 +997,7 @@ Public Class AutoDesign
         End If
     End Sub
     '***********重命名参数***********
-    Private Sub REFNAME()
+    Private Sub RefreshPreviews()
         For i As Integer = 0 To DataGridView2.Rows.Count - 1
             Try
                 With DataGridView2.Rows(i)

@@ -7,8 +7,8 @@ Public Class Checkall
     ''' </summary>
     Public Shared Function GetThreadInterference(ByVal oBody As SurfaceBody, ByVal oOcc1 As ComponentOccurrence, ByVal oOcc2 As ComponentOccurrence) As ArrayList
         Dim Ha1 As Boolean = False
-        Dim Ha2 As Boolean = False
-        Dim thread2 As Boolean = False
+        Dim isMatchingPair As Boolean = False
+        Dim hasThread As Boolean = False
 
         Dim FaceCollection As FaceCollection = Globals.g_inventorApplication.TransientObjects.CreateFaceCollection()
         Dim face As Face
@@ -23,10 +23,10 @@ Public Class Checkall
         Dim Face2 As Face = Nothing
 
         For Each face In oOcc1.SurfaceBodies(1).Faces
-            For Each Facet As Face In FaceCollection
+            For Each overlapFace As Face In FaceCollection
                 ' Faces are paired with the overlap body's faces by InternalName. Only the first
                 ' body of each part is searched, and the search stops at the first threaded match.
-                If face.InternalName = Facet.InternalName Then
+                If face.InternalName = overlapFace.InternalName Then
                     If face.ThreadInfos IsNot Nothing Then
                         Face1 = face
                         Exit For
@@ -37,8 +37,8 @@ Public Class Checkall
         Next
 
         For Each face In oOcc2.SurfaceBodies(1).Faces
-            For Each Facet As Face In FaceCollection
-                If face.InternalName = Facet.InternalName Then
+            For Each overlapFace As Face In FaceCollection
+                If face.InternalName = overlapFace.InternalName Then
                     If face.ThreadInfos IsNot Nothing Then
                         Face2 = face
                         Exit For
@@ -48,7 +48,7 @@ Public Class Checkall
             If Face2 IsNot Nothing Then Exit For
         Next
 
-        If Face1 IsNot Nothing Or Face2 IsNot Nothing Then thread2 = True
+        If Face1 IsNot Nothing Or Face2 IsNot Nothing Then hasThread = True
         If Face1 IsNot Nothing And Face2 IsNot Nothing Then
             ' Only the first thread on each face is compared.
             Dim ThreadInfos1 As Object = Face1.ThreadInfos.Item(1)
@@ -58,15 +58,15 @@ Public Class Checkall
             If ThreadInfos1.Internal = False And ThreadInfos2.Internal = True Or ThreadInfos1.Internal = True And ThreadInfos2.Internal = False Then
                 If ThreadInfos1.ThreadDesignation = ThreadInfos2.ThreadDesignation Then
                     If ThreadInfos1.RightHanded = ThreadInfos2.RightHanded Then
-                        Ha2 = True
+                        isMatchingPair = True
                     End If
                 End If
             End If
         End If
 
         Dim anyList As ArrayList = New ArrayList()
-        anyList.Add(thread2)
-        anyList.Add(Ha2)
+        anyList.Add(hasThread)
+        anyList.Add(isMatchingPair)
 
         Return anyList
 

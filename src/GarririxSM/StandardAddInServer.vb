@@ -439,9 +439,9 @@ Public Class StandardAddInServer
                     Try
                         ' A document without the 对象类型 user property throws here and leaves IsTP
                         ' False. A match only needs 铜排 somewhere in the value.
-                        Dim Si As String = oPropSet("对象类型").Value.ToString
+                        Dim sObjectType As String = oPropSet("对象类型").Value.ToString
 
-                        If Si.Contains("铜排") Then
+                        If sObjectType.Contains("铜排") Then
                             IsTP = True
                         End If
                     Catch
