@@ -22,7 +22,7 @@ Public Class DsnChkAss
     Dim OutFaces As New ArrayList
     Dim InFaces As New ArrayList
     Dim StartC As Boolean
-    Dim GSresault As Boolean
+    Dim GSresult As Boolean
     Dim CPNum As String
     Dim oWaitProcess As New WaitForm
     Dim GXCi As Integer
@@ -31,7 +31,7 @@ Public Class DsnChkAss
 
     Private Sub DsnChkA_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         StartC = False
-        GSresault = False
+        GSresult = False
         Try
             Me.HGRKButton.Enabled = False
         Catch ex As Exception
@@ -158,19 +158,19 @@ Public Class DsnChkAss
 
     ''' <summary>
     ''' This adds row 0 for the top assembly itself, with level "0", item "1" and quantity "1". The
-    ''' grid is empty when Load calls this, so oNba is 0. The checks below address Rows(0) directly,
+    ''' grid is empty when Load calls this, so oTopRow is 0. The checks below address Rows(0) directly,
     ''' YYbutton writes row 0 to ThisDoc, and oBomOut starts at row 1.
     ''' </summary>
     Private Sub DesignRule()
 
         Try
-            Dim oNba As Integer = Me.DataGridView2.Rows.Add()
-            Me.DataGridView2.Rows(oNba).HeaderCell.Value = "-"
-            Me.DataGridView2.Rows(oNba).Cells(Me.Ex.Index).Value = "-"
-            Me.DataGridView2.Rows(oNba).Cells(Me.Item.Index).Value = ""
-            Me.DataGridView2.Rows(oNba).Cells(Me.ItemNumber.Index).Value = "1"
-            Me.DataGridView2.Rows(oNba).Cells(Me.Ins.Index).Value = "0"
-            Me.DataGridView2.Rows(oNba).Cells(Me.FileName.Index).Value = ThisDoc.FullFileName
+            Dim oTopRow As Integer = Me.DataGridView2.Rows.Add()
+            Me.DataGridView2.Rows(oTopRow).HeaderCell.Value = "-"
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.Ex.Index).Value = "-"
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.Item.Index).Value = ""
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.ItemNumber.Index).Value = "1"
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.Ins.Index).Value = "0"
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.FileName.Index).Value = ThisDoc.FullFileName
 
             Try
                 Dim oTX As String
@@ -181,31 +181,31 @@ Public Class DsnChkAss
                     oTX = oProp.Name
                     Select Case oTX
                         Case "材料型号规格"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Cailiaoxinghaoguige.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Cailiaoxinghaoguige.Index).Value = oProp.Value
                         Case "用量"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Yongliang.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Yongliang.Index).Value = oProp.Value
                         Case "重量"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Zhongliang.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Zhongliang.Index).Value = oProp.Value
                         Case "展开长"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Zhankaichang.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Zhankaichang.Index).Value = oProp.Value
                         Case "展开宽"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Zhankaikuan.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Zhankaikuan.Index).Value = oProp.Value
                         Case "展开尺寸"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Zhankaichicun.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Zhankaichicun.Index).Value = oProp.Value
                         Case "长度"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Changdu.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Changdu.Index).Value = oProp.Value
                         Case "宽度"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Kuandu.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Kuandu.Index).Value = oProp.Value
                         Case "高度"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Gaodu.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Gaodu.Index).Value = oProp.Value
                         Case "外形尺寸"
-                            Me.DataGridView2.Rows(oNba).Cells(Me.Waixingchicun.Index).Value = oProp.Value
+                            Me.DataGridView2.Rows(oTopRow).Cells(Me.Waixingchicun.Index).Value = oProp.Value
                     End Select
                 Next
             Catch ex As Exception
             End Try
 
-            Me.DataGridView2.Rows(oNba).Cells(Me.DesC.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Description").Value
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.DesC.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Description").Value
             ' Checks run in this order. An empty value stops further checks. Otherwise trailing
             ' and leading spaces are tested separately, and then only the first of "+", "%" and
             ' "……" found is flagged. Each hit overwrites the tooltip, so the last failing check's
@@ -252,37 +252,37 @@ Public Class DsnChkAss
 
             ' Only "外购件" requires a stock number, and an empty one counts as an error.
             If ThisDoc.PropertySets("Inventor Document Summary Information").Item("Category").Value = "外购件" Then
-                Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Stock Number").Value
+                Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Stock Number").Value
 
-                If Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).Value = "" Then
-                    Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).Style.BackColor = Color.Orange
-                    Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).ToolTipText = "外购件库存编码不能为空"
+                If Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).Value = "" Then
+                    Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).Style.BackColor = Color.Orange
+                    Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).ToolTipText = "外购件库存编码不能为空"
                     oerrorcount += 1
                     g_inventorApplication.ActiveDocument.PropertySets("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
                 End If
             Else
-                Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Part Number").Value
+                Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Part Number").Value
             End If
 
 
-            Me.DataGridView2.Rows(oNba).Cells(Me.DType.Index).Value = ThisDoc.PropertySets("Inventor Document Summary Information").Item("Category").Value
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.DType.Index).Value = ThisDoc.PropertySets("Inventor Document Summary Information").Item("Category").Value
             ' PartNum is set to Part Number here whatever the category. The file-name comparison
             ' below uses this value.
-            Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Part Number").Value
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Part Number").Value
 
             Try
-                If Me.DataGridView2.Rows(oNba).Cells(Me.DType.Index).Value <> "外购件" Then
+                If Me.DataGridView2.Rows(oTopRow).Cells(Me.DType.Index).Value <> "外购件" Then
                     ' The file name is compared with the part number. For example,
                     ' "C:\a\B-100.iam" gives oUnig "B-100.iam", and dropping the last 4 characters
                     ' gives "B-100". This assumes a three-letter extension. A mismatch is coloured
                     ' orange but does not add to oerrorcount, and any exception leaves the cell
                     ' unflagged.
-                    Dim oUnig As String = Microsoft.VisualBasic.Right(Me.DataGridView2.Rows(oNba).Cells(Me.FileName.Index).Value, Len(Me.DataGridView2.Rows(oNba).Cells(Me.FileName.Index).Value) - InStrRev(Me.DataGridView2.Rows(oNba).Cells(Me.FileName.Index).Value, "\"))
+                    Dim oUnig As String = Microsoft.VisualBasic.Right(Me.DataGridView2.Rows(oTopRow).Cells(Me.FileName.Index).Value, Len(Me.DataGridView2.Rows(oTopRow).Cells(Me.FileName.Index).Value) - InStrRev(Me.DataGridView2.Rows(oTopRow).Cells(Me.FileName.Index).Value, "\"))
                     Dim ounig2 As String = Microsoft.VisualBasic.Left(oUnig, Len(oUnig) - 4)
 
-                    If ounig2 <> Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).Value Then
-                        Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).ToolTipText = "零件内外号不一致"
-                        Me.DataGridView2.Rows(oNba).Cells(Me.PartNum.Index).Style.BackColor = Color.Orange
+                    If ounig2 <> Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).Value Then
+                        Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).ToolTipText = "零件内外号不一致"
+                        Me.DataGridView2.Rows(oTopRow).Cells(Me.PartNum.Index).Style.BackColor = Color.Orange
                         g_inventorApplication.ActiveDocument.PropertySets("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
                     End If
 
@@ -293,8 +293,8 @@ Public Class DsnChkAss
             End Try
 
 
-            Me.DataGridView2.Rows(oNba).Cells(Me.Qty.Index).Value = "1"
-            Me.DataGridView2.Rows(oNba).Cells(Me.DMat.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Material").Value
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.Qty.Index).Value = "1"
+            Me.DataGridView2.Rows(oTopRow).Cells(Me.DMat.Index).Value = ThisDoc.PropertySets("Design Tracking Properties").Item("Material").Value
 
             Dim oFile1 As String
             oFile1 = ThisDoc.FullFileName
@@ -303,17 +303,17 @@ Public Class DsnChkAss
             ' drawing is yellow, not orange, so the orange-only filter and navigation buttons skip
             ' it.
             If Microsoft.VisualBasic.FileSystem.Dir(Microsoft.VisualBasic.Left(oFile1, Len(oFile1) - 4) + ".dwg") <> "" Then
-                Me.DataGridView2.Rows(oNba).Cells(Me.Drawing.Index).Value = "有"
+                Me.DataGridView2.Rows(oTopRow).Cells(Me.Drawing.Index).Value = "有"
             Else
-                Me.DataGridView2.Rows(oNba).Cells(Me.Drawing.Index).Value = "无"
-                Me.DataGridView2.Rows(oNba).Cells(Me.Drawing.Index).Style.BackColor = Color.Yellow
-                Me.DataGridView2.Rows(oNba).Cells(Me.Drawing.Index).ToolTipText = "本地没有的工程图，请依据实际情况完成对应工程图"
+                Me.DataGridView2.Rows(oTopRow).Cells(Me.Drawing.Index).Value = "无"
+                Me.DataGridView2.Rows(oTopRow).Cells(Me.Drawing.Index).Style.BackColor = Color.Yellow
+                Me.DataGridView2.Rows(oTopRow).Cells(Me.Drawing.Index).ToolTipText = "本地没有的工程图，请依据实际情况完成对应工程图"
             End If
             ' GetAttr Mod 2 = 1 tests the ReadOnly bit (value 1). Such rows get red text, locked
             ' cells and RO = True. Write-back skips any row whose RO is True.
             If GetAttr(ThisDoc.FullFileName) Mod 2 = 1 Then
-                Me.DataGridView2.Rows(oNba).Cells(Me.RO.Index).Value = True
-                For Each oCell As DataGridViewCell In Me.DataGridView2.Rows(oNba).Cells
+                Me.DataGridView2.Rows(oTopRow).Cells(Me.RO.Index).Value = True
+                For Each oCell As DataGridViewCell In Me.DataGridView2.Rows(oTopRow).Cells
                     oCell.Style.ForeColor = Color.Red
                     oCell.ReadOnly = True
                 Next
@@ -812,12 +812,12 @@ Public Class DsnChkAss
             For i = 0 To Me.DataGridView2.Rows.Count - 1
                 For o = 0 To Me.DataGridView2.ColumnCount - 1
                     If Me.DataGridView2.Rows(i).Cells(o).Style.BackColor = Color.Orange Then
-                        ' Jumping to ccc skips the hide for a row with at least one orange cell.
-                        GoTo ccc
+                        ' Jumping to NextRow skips the hide for a row with at least one orange cell.
+                        GoTo NextRow
                     End If
                 Next
                 Me.DataGridView2.Rows(i).Visible = False
-ccc:
+NextRow:
             Next
             Me.Button8.Text = "全部显示"
             Me.Button8.BackColor = Color.Transparent

@@ -59,42 +59,42 @@ Public Class SetDrawingViews
         For bh = 0 To DataGridView2.RowCount - 1
             Dim oCoordSet As GraphicsCoordinateSet
             oCoordSet = oGrDtS.CreateCoordinateSet(i)
-            Dim oaaa As Double() = New Double(3) {}
+            Dim oBounds As Double() = New Double(3) {}
             ' The grid values are converted back to centimetres. The frame's corners are the
             ' centre plus or minus half the size. For example, X = 100 and width = 106 give an x
             ' range of 4.7 to 15.3.
-            oaaa(0) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value - DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
-            oaaa(1) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value - DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
-            oaaa(2) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value + DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
-            oaaa(3) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value + DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
+            oBounds(0) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value - DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
+            oBounds(1) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value - DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
+            oBounds(2) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value + DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
+            oBounds(3) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value + DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
             ' These are eight points on the z = 0 plane. Line graphics join each consecutive pair,
             ' so the four pairs draw the bottom, left, right and top edges of the frame.
             Dim MeshCoords(8 * 3 - 1) As Double
-            MeshCoords(0) = oaaa(0)
-            MeshCoords(1) = oaaa(1)
+            MeshCoords(0) = oBounds(0)
+            MeshCoords(1) = oBounds(1)
             MeshCoords(2) = 0
-            MeshCoords(3) = oaaa(2)
-            MeshCoords(4) = oaaa(1)
+            MeshCoords(3) = oBounds(2)
+            MeshCoords(4) = oBounds(1)
             MeshCoords(5) = 0
-            MeshCoords(6) = oaaa(0)
-            MeshCoords(7) = oaaa(1)
+            MeshCoords(6) = oBounds(0)
+            MeshCoords(7) = oBounds(1)
             MeshCoords(8) = 0
-            MeshCoords(9) = oaaa(0)
-            MeshCoords(10) = oaaa(3)
+            MeshCoords(9) = oBounds(0)
+            MeshCoords(10) = oBounds(3)
             MeshCoords(11) = 0
 
-            MeshCoords(12) = oaaa(2)
-            MeshCoords(13) = oaaa(1)
+            MeshCoords(12) = oBounds(2)
+            MeshCoords(13) = oBounds(1)
             MeshCoords(14) = 0
-            MeshCoords(15) = oaaa(2)
-            MeshCoords(16) = oaaa(3)
+            MeshCoords(15) = oBounds(2)
+            MeshCoords(16) = oBounds(3)
             MeshCoords(17) = 0
 
-            MeshCoords(18) = oaaa(0)
-            MeshCoords(19) = oaaa(3)
+            MeshCoords(18) = oBounds(0)
+            MeshCoords(19) = oBounds(3)
             MeshCoords(20) = 0
-            MeshCoords(21) = oaaa(2)
-            MeshCoords(22) = oaaa(3)
+            MeshCoords(21) = oBounds(2)
+            MeshCoords(22) = oBounds(3)
             MeshCoords(23) = 0
 
             oCoordSet.PutCoordinates((MeshCoords))
@@ -167,37 +167,37 @@ Public Class SetDrawingViews
             bh = e.RowIndex
             Dim oCoordSet As GraphicsCoordinateSet
             oCoordSet = oGrDtS.CreateCoordinateSet(oGrDtS.Count + 1)
-            Dim oaaa As Double() = New Double(3) {}
-            oaaa(0) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value - DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
-            oaaa(1) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value - DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
-            oaaa(2) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value + DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
-            oaaa(3) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value + DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
+            Dim oBounds As Double() = New Double(3) {}
+            oBounds(0) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value - DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
+            oBounds(1) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value - DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
+            oBounds(2) = (DataGridView2.Rows(bh).Cells(Xweizhi.Index).Value + DataGridView2.Rows(bh).Cells(kuandu.Index).Value / 2) / 10
+            oBounds(3) = (DataGridView2.Rows(bh).Cells(Yweizhi.Index).Value + DataGridView2.Rows(bh).Cells(gaodu.Index).Value / 2) / 10
             Dim MeshCoords(8 * 3 - 1) As Double
-            MeshCoords(0) = oaaa(0)
-            MeshCoords(1) = oaaa(1)
+            MeshCoords(0) = oBounds(0)
+            MeshCoords(1) = oBounds(1)
             MeshCoords(2) = 0
-            MeshCoords(3) = oaaa(2)
-            MeshCoords(4) = oaaa(1)
+            MeshCoords(3) = oBounds(2)
+            MeshCoords(4) = oBounds(1)
             MeshCoords(5) = 0
-            MeshCoords(6) = oaaa(0)
-            MeshCoords(7) = oaaa(1)
+            MeshCoords(6) = oBounds(0)
+            MeshCoords(7) = oBounds(1)
             MeshCoords(8) = 0
-            MeshCoords(9) = oaaa(0)
-            MeshCoords(10) = oaaa(3)
+            MeshCoords(9) = oBounds(0)
+            MeshCoords(10) = oBounds(3)
             MeshCoords(11) = 0
 
-            MeshCoords(12) = oaaa(2)
-            MeshCoords(13) = oaaa(1)
+            MeshCoords(12) = oBounds(2)
+            MeshCoords(13) = oBounds(1)
             MeshCoords(14) = 0
-            MeshCoords(15) = oaaa(2)
-            MeshCoords(16) = oaaa(3)
+            MeshCoords(15) = oBounds(2)
+            MeshCoords(16) = oBounds(3)
             MeshCoords(17) = 0
 
-            MeshCoords(18) = oaaa(0)
-            MeshCoords(19) = oaaa(3)
+            MeshCoords(18) = oBounds(0)
+            MeshCoords(19) = oBounds(3)
             MeshCoords(20) = 0
-            MeshCoords(21) = oaaa(2)
-            MeshCoords(22) = oaaa(3)
+            MeshCoords(21) = oBounds(2)
+            MeshCoords(22) = oBounds(3)
             MeshCoords(23) = 0
 
             oCoordSet.PutCoordinates((MeshCoords))
