@@ -184,7 +184,7 @@ Public Class AutoDrawing
                             End Try
                             ' Without DrwStd the scale step is skipped, and dimension placement
                             ' still runs.
-                            If DwrDimStd = "" Then GoTo ddd
+                            If DwrDimStd = "" Then GoTo PlaceDims
 
                             strPrts = Split(DwrDimStd, ",")
                             ' DrwStd is split on commas into one leading field and then five
@@ -271,7 +271,7 @@ Public Class AutoDrawing
                             MsgBox(oDrwDoc.DisplayName & "修改视图比例错误：" & ex.Message)
                         End Try
 
-ddd:
+PlaceDims:
                         SetDGI = g_inventorApplication.TransientObjects.CreateObjectCollection()
                         '标注尺寸到正确的位置
                         For Each oDimT As Inventor.DrawingDimension In oSht.DrawingDimensions.GeneralDimensions
@@ -344,24 +344,24 @@ ddd:
         For Each oView In oSht.DrawingViews
             ' Only views that use true general dimensions get hole dimensions. All other views go
             ' straight to the next one.
-            If Not oView.GeneralDimensionType = Inventor.GeneralDimensionTypeEnum.kTrueGeneralDimension Then GoTo dddd
+            If Not oView.GeneralDimensionType = Inventor.GeneralDimensionTypeEnum.kTrueGeneralDimension Then GoTo NextView
             Dim oVCurves As List(Of Inventor.DrawingCurve) = New List(Of Inventor.DrawingCurve)
-            Dim oCUVE As Inventor.DrawingCurve
-            For Each oCUVE In oView.DrawingCurves
+            Dim oCurve As Inventor.DrawingCurve
+            For Each oCurve In oView.DrawingCurves
 
-                If oCUVE.CurveType = Inventor.CurveTypeEnum.kCircleCurve Then
+                If oCurve.CurveType = Inventor.CurveTypeEnum.kCircleCurve Then
                     If oHoles.Count > 0 Then
                         For i = 1 To oHoles.Count
-                            If oCUVE Is oHoles.Item(i) Then
+                            If oCurve Is oHoles.Item(i) Then
 
-                                GoTo dddeee
+                                GoTo CurveDone
                             End If
                         Next
 
-                        oVCurves.Add(oCUVE)
-dddeee:
+                        oVCurves.Add(oCurve)
+CurveDone:
                     Else
-                        oVCurves.Add(oCUVE)
+                        oVCurves.Add(oCurve)
                     End If
                 End If
             Next
@@ -385,8 +385,8 @@ dddeee:
 
                 Dim oDR As List(Of Double)
                 oDR = New List(Of Double)
-                Dim oDC As List(Of Double)
-                oDC = New List(Of Double)
+                Dim oDY As List(Of Double)
+                oDY = New List(Of Double)
                 Dim oDX As List(Of Double)
                 oDX = New List(Of Double)
                 '标注的时候,判断方向,如果是横向的
@@ -425,8 +425,8 @@ dddeee:
                             End If
 
                         End If
-                        If Not oDC.Contains(Round(oVCurves.Item(i).CenterPoint.Y, 3)) Then
-                            oDC.Add(Round(oVCurves.Item(i).CenterPoint.Y, 3))
+                        If Not oDY.Contains(Round(oVCurves.Item(i).CenterPoint.Y, 3)) Then
+                            oDY.Add(Round(oVCurves.Item(i).CenterPoint.Y, 3))
                             DimYPos(oVCurves.Item(i), YPreV, IsVertical)
                             YPreV = oVCurves.Item(i)
                         End If
@@ -438,7 +438,7 @@ dddeee:
                             oDR.Add(Round(oVCurves.Item(i).ModelGeometry.Geometry.Radius, 3))
                             DimHole(oVCurves.Item(i))
                         End If
-                        If Not oDC.Contains(Round(oVCurves.Item(i).CenterPoint.Y, 3)) Then
+                        If Not oDY.Contains(Round(oVCurves.Item(i).CenterPoint.Y, 3)) Then
                             Try
                                 ' When the column changes, Y dimensions restart from the top edge
                                 ' line instead of chaining from the previous hole. If reading
@@ -447,7 +447,7 @@ dddeee:
                             Catch ex As Exception
 
                             End Try
-                            oDC.Add(Round(oVCurves.Item(i).CenterPoint.Y, 3))
+                            oDY.Add(Round(oVCurves.Item(i).CenterPoint.Y, 3))
                             ' Holes on the view's horizontal center line get no Y position
                             ' dimension.
                             If Not Round(oVCurves.Item(i).CenterPoint.Y, 3) = Round(oView.Center.Y, 3) Or IsVertical Then
@@ -466,13 +466,13 @@ dddeee:
                     Next
                 End If
             End If
-dddd:
+NextView:
         Next
 
 
         Return rValue
     End Function
-    Private Function DimXPos(ByVal oHole As Inventor.DrawingCurve, ByVal oLL As Inventor.DrawingCurve, ByVal XDic As Boolean) As Boolean
+    Private Function DimXPos(ByVal oHole As Inventor.DrawingCurve, ByVal oLL As Inventor.DrawingCurve, ByVal bVertical As Boolean) As Boolean
         '面对X位置进行标注的时候,所识别的尺寸方向就是镜像后的方向
         Dim rValue As Boolean = False
         Try
@@ -494,7 +494,7 @@ dddd:
 
             ' Tall views put the X dimension text 1.5 above the hole. Wide views put it 0.5 above
             ' the top edge of the view.
-            If XDic Then
+            If bVertical Then
                 YP = oHole.CenterPoint.Y + 1.5
             Else
                 YP = oDwrV.Center.Y + oDwrV.Height / 2 + 0.5
@@ -509,7 +509,7 @@ dddd:
         rValue = True
         Return rValue
     End Function
-    Private Function DimYPos(ByVal oHole As Inventor.DrawingCurve, ByVal oHL As Inventor.DrawingCurve, ByVal XDic As Boolean) As Boolean
+    Private Function DimYPos(ByVal oHole As Inventor.DrawingCurve, ByVal oHL As Inventor.DrawingCurve, ByVal bVertical As Boolean) As Boolean
         Dim rValue As Boolean = False
         Try
             Dim oSht As Inventor.Sheet
@@ -521,7 +521,7 @@ dddd:
 
             ' Tall views put the Y dimension text 0.5 left of the view's left edge. Wide views put
             ' it 1.5 left of the hole.
-            If XDic Then
+            If bVertical Then
                 XP = oDwrV.Center.X - oDwrV.Width / 2 - 0.5
             Else
                 XP = oHole.CenterPoint.X - 1.5

@@ -15,16 +15,16 @@ Public Class Draw4Bars
         oASD = oADoc.ComponentDefinition
 
 
-        Dim flag3 As Boolean
-        flag3 = False
+        Dim hasViews As Boolean
+        hasViews = False
         Try
-            ' Item throws when the set is missing, and flag3 then stays False.
+            ' Item throws when the set is missing, and hasViews then stays False.
             If oASD.AttributeSets.Item("水平排分割视图").Count > 0 Then
-                flag3 = True
+                hasViews = True
             End If
         Catch ex As Exception
         End Try
-        If Not flag3 Then
+        If Not hasViews Then
             MsgBox("未找到可输出的视图，请先规划视图。")
             g_inventorApplication.SilentOperation = False
         Else
@@ -86,17 +86,17 @@ Public Class Draw4Bars
                                         oDerivedComp = doc.ComponentDefinition.ReferenceComponents.DerivedPartComponents.Add(pteDef)
                                         Dim moment(2) As Double
                                         doc.ComponentDefinition.MassProperties.PrincipalMomentsOfInertia(moment(0), moment(1), moment(2))
-                                        Dim momentsum As String
+                                        Dim momentKey As String
                                         ' Bodies whose principal moments agree to 6 places count
                                         ' as the same part and share one part number. The key
                                         ' reads "m1_m2_m3".
-                                        momentsum = Math.Round(moment(0), 6) & "_" & Math.Round(moment(1), 6) & "_" & Math.Round(moment(2), 6)
+                                        momentKey = Math.Round(moment(0), 6) & "_" & Math.Round(moment(1), 6) & "_" & Math.Round(moment(2), 6)
                                         If dsList.Count > 0 Then
                                             For t = 0 To dsList.Count - 1
                                                 ' dsList holds only this segment, while izbh runs
                                                 ' across all segments, so identical bodies in
                                                 ' different segments get different numbers.
-                                                If dsList(t)(2) = momentsum Then
+                                                If dsList(t)(2) = momentKey Then
                                                     doc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = dsList(t)(1)
                                                     dsList.Add(New String() {doc.FullFileName, dsList(t)(1), dsList(t)(2)})
                                                     GoTo ENDEXPORT
@@ -105,7 +105,7 @@ Public Class Draw4Bars
                                         End If
                                         ' Numbers read FileName, "T", then three digits, e.g.
                                         ' "RowT007" for izbh 7.
-                                        dsList.Add(New String() {doc.FullFileName, FileName & "T" & Format(izbh, "000"), momentsum})
+                                        dsList.Add(New String() {doc.FullFileName, FileName & "T" & Format(izbh, "000"), momentKey})
                                         doc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = FileName & "T" & Format(izbh, "000")
                                         izbh = izbh + 1
 ENDEXPORT:
@@ -467,12 +467,12 @@ ENDEXPORT:
                                 Dim newBlockDef As SketchBlockDefinition
                                 newBlockDef = refBlockDef.CopyTo(oADoc, False)
                                 newBlockDef.Name = "ABC搭接"
-                                Dim extypercount As Integer
-                                For extypercount = 1 To newBlockDef.DimensionConstraints.Count
-                                    If refBlockDef.DimensionConstraints.Item(extypercount).Parameter.Name = "厚度" Then
-                                        newBlockDef.DimensionConstraints.Item(extypercount).Parameter.Name = "ABC厚度"
-                                    ElseIf refBlockDef.DimensionConstraints.Item(extypercount).Parameter.Name = "宽度" Then
-                                        newBlockDef.DimensionConstraints.Item(extypercount).Parameter.Name = "ABC宽度"
+                                Dim dimIndex As Integer
+                                For dimIndex = 1 To newBlockDef.DimensionConstraints.Count
+                                    If refBlockDef.DimensionConstraints.Item(dimIndex).Parameter.Name = "厚度" Then
+                                        newBlockDef.DimensionConstraints.Item(dimIndex).Parameter.Name = "ABC厚度"
+                                    ElseIf refBlockDef.DimensionConstraints.Item(dimIndex).Parameter.Name = "宽度" Then
+                                        newBlockDef.DimensionConstraints.Item(dimIndex).Parameter.Name = "ABC宽度"
                                     End If
                                 Next
                                 oADoc.ComponentDefinition.Parameters.Item("ABC厚度").Value = ofeature.RangeBox.MaxPoint.Y - ofeature.RangeBox.MinPoint.Y

@@ -372,7 +372,7 @@ Public Class SplitBars
         End Try
 
         Dim oSF As SplitFeature = oDoc.ComponentDefinition.Features.SplitFeatures.SplitBody(oPath, oSBD)
-        Dim oSMF As SurfaceBody
+        Dim oOtherHalf As SurfaceBody
         Dim oFace As Face
         For Each oFace In oSF.Faces
             Try
@@ -390,12 +390,12 @@ Public Class SplitBars
         ' The half that owns the +X split face becomes oBD and gets the joint. The other half
         ' becomes oBD2, which supplies the appearance and receives the holes.
         If oSF.SurfaceBodies.Item(1) Is oFace.SurfaceBody Then
-            oSMF = oSF.SurfaceBodies.Item(2)
+            oOtherHalf = oSF.SurfaceBodies.Item(2)
         Else
-            oSMF = oSF.SurfaceBodies.Item(1)
+            oOtherHalf = oSF.SurfaceBodies.Item(1)
         End If
 
-        CreateSpFeature(oFace, oSMF)
+        CreateSpFeature(oFace, oOtherHalf)
 
     End Sub
 
@@ -462,13 +462,13 @@ Public Class SplitBars
         ' name lets later dimensions follow the bar size.
         Dim oDimW As TwoPointDistanceDimConstraint = oSkelp.DimensionConstraints.AddTwoPointDistance(oSkl1.StartSketchPoint, oSkl1.EndSketchPoint, DimensionOrientationEnum.kAlignedDim, g_inventorApplication.TransientGeometry.CreatePoint2d(oSkl1.Geometry.MidPoint.X, oSkl1.Geometry.MidPoint.Y + 2), True)
 
-        Dim SThicktDimnN1 As String = oDimW.Parameter.Name
+        Dim sDimWName As String = oDimW.Parameter.Name
         Dim oW As Double = oDimW.Parameter.Value
 
         ' It is measured from oSkl1's start to oSklSecond's end, so it equals the spacing of the
         ' two lines only when those points lie opposite each other.
         Dim oDimH As TwoPointDistanceDimConstraint = oSkelp.DimensionConstraints.AddTwoPointDistance(oSkl1.StartSketchPoint, oSklSecond.EndSketchPoint, DimensionOrientationEnum.kAlignedDim, g_inventorApplication.TransientGeometry.CreatePoint2d(oSkl1.Geometry.StartPoint.X + 2, (oSkl1.Geometry.MidPoint.Y + oSklSecond.Geometry.MidPoint.Y) / 2), True)
-        Dim SThicktDimnN2 As String = oDimH.Parameter.Name
+        Dim sDimHName As String = oDimH.Parameter.Name
         Dim oH As Double = oDimH.Parameter.Value
 
 
@@ -512,8 +512,7 @@ Public Class SplitBars
         End If
 
 
-        Dim oSkiL1 As SketchEntity = oSkp1.AddByProjectingEntity(oEdg)
-        Dim oSKl As SketchLine = oSkiL1
+        Dim oSKl As SketchLine = oSkp1.AddByProjectingEntity(oEdg)
         Dim oSpI As SketchPoint = oSKl.StartSketchPoint
         Dim oSpf As SketchPoint = oSKl.EndSketchPoint
         Dim nAF As Integer = 1
@@ -546,21 +545,21 @@ Public Class SplitBars
         ' exactly one bar width.
         oSkp1.DimensionConstraints.AddTwoPointDistance(oSkL2.StartSketchPoint, oSkL2.EndSketchPoint, DimensionOrientationEnum.kHorizontalDim, g_inventorApplication.TransientGeometry.CreatePoint2d(oSkL2.Geometry.MidPoint.X, oSkL2.Geometry.MidPoint.Y + 2), False)
         Dim oDimW1 As TwoPointDistanceDimConstraint = oSkp1.DimensionConstraints.AddTwoPointDistance(oSkL2.StartSketchPoint, oSkL2.EndSketchPoint, DimensionOrientationEnum.kVerticalDim, g_inventorApplication.TransientGeometry.CreatePoint2d(oSkL2.Geometry.MidPoint.X + 2, oSkL2.Geometry.MidPoint.Y))
-        oDimW1.Parameter.Expression = SThicktDimnN1
+        oDimW1.Parameter.Expression = sDimWName
         Dim oDimH1 As TwoPointDistanceDimConstraint = oSkp1.DimensionConstraints.AddTwoPointDistance(oSkL4.StartSketchPoint, oSkL4.EndSketchPoint, DimensionOrientationEnum.kHorizontalDim, g_inventorApplication.TransientGeometry.CreatePoint2d(oSkL4.Geometry.MidPoint.X, oSkL4.Geometry.MidPoint.Y + 2), False)
 
 
-        oDimH1.Parameter.Expression = SThicktDimnN2 & " + 10 mm"
+        oDimH1.Parameter.Expression = sDimHName & " + 10 mm"
 
-        Dim sPofile1 As Profile = oSkp1.Profiles.AddForSolid
+        Dim oProfile1 As Profile = oSkp1.Profiles.AddForSolid
 
 
-        Dim oExtDef1 As ExtrudeDefinition = oDoc.ComponentDefinition.Features.ExtrudeFeatures.CreateExtrudeDefinition(sPofile1, PartFeatureOperationEnum.kJoinOperation)
+        Dim oExtDef1 As ExtrudeDefinition = oDoc.ComponentDefinition.Features.ExtrudeFeatures.CreateExtrudeDefinition(oProfile1, PartFeatureOperationEnum.kJoinOperation)
         oExtDef1.AffectedBodies = oBDS
 
 
         ' The extent is given as the parameter name, so the joint depth follows oH.
-        oExtDef1.SetDistanceExtent(SThicktDimnN2, PartFeatureExtentDirectionEnum.kNegativeExtentDirection)
+        oExtDef1.SetDistanceExtent(sDimHName, PartFeatureExtentDirectionEnum.kNegativeExtentDirection)
         Dim oETF1 As ExtrudeFeature = oDoc.ComponentDefinition.Features.ExtrudeFeatures.Add(oExtDef1)
 
 
@@ -582,8 +581,8 @@ Public Class SplitBars
                     Dim nEdg As Integer = ofaceP2.Edges.Count
                     Dim nEdg_I As Integer = 1, ofaceP3 As Face
                     While nEdg_I <= nEdg
-                        Dim otYp1 As UnitVector
-                        Dim otYp2 As UnitVector
+                        Dim oNormalP3 As UnitVector
+                        Dim oNormalP2 As UnitVector
                         ' A failed fillet on one edge is ignored and the next edge is tried.
                         Try
                             If ofaceP2.Edges.Item(nEdg_I).Faces.Item(1).InternalName = ofaceP2.InternalName Then
@@ -596,13 +595,13 @@ Public Class SplitBars
                                 Dim oT(1) As Double
                                 oT(0) = 0.5
                                 oT(1) = 0.5
-                                otYp1 = ofaceP3.Geometry.Normal
-                                otYp2 = ofaceP2.Geometry.Normal
+                                oNormalP3 = ofaceP3.Geometry.Normal
+                                oNormalP2 = ofaceP2.Geometry.Normal
 
                                 ' Perpendicular neighbours stay sharp. Every other planar
                                 ' neighbour gets a fillet of 2 cm or 1 cm, depending on which side
                                 ' of the sloped face it lies.
-                                If otYp2.IsPerpendicularTo(otYp1, 0.001) Then
+                                If oNormalP2.IsPerpendicularTo(oNormalP3, 0.001) Then
                                 Else
                                     Dim oFF As FilletDefinition = oDoc.ComponentDefinition.Features.FilletFeatures.CreateFilletDefinition
                                     Dim oFcolL As FaceCollection
@@ -618,8 +617,8 @@ Public Class SplitBars
                                     Else
                                         oFF.AddFaceSet(oFcolL, oFcolS, 1, True)
                                     End If
-                                    Dim oFetRn As FilletFeature = oDoc.ComponentDefinition.Features.FilletFeatures.Add(oFF, True, True, False)
-                                    For Each oFace As Face In oFetRn.Faces
+                                    Dim oFillet As FilletFeature = oDoc.ComponentDefinition.Features.FilletFeatures.Add(oFF, True, True, False)
+                                    For Each oFace As Face In oFillet.Faces
                                         Try
                                             oFace.Appearance = oASET
                                         Catch ex As Exception
@@ -682,21 +681,21 @@ Public Class SplitBars
         ' The faces next to these two edges give the hole pattern its X and Y directions.
         Dim oEng As Edge = oCD.ReferencedEntity.item(1)
         Dim oFcd As Face
-        For Each sszL As Face In oEng.Faces
-            If sszL Is oFaceS Then
+        For Each oAdjFace As Face In oEng.Faces
+            If oAdjFace Is oFaceS Then
 
             Else
-                oFcd = sszL
+                oFcd = oAdjFace
                 Exit For
             End If
         Next
         oEng = oCF.ReferencedEntity.item(1)
         Dim oFcF As Face
-        For Each sszL As Face In oEng.Faces
-            If sszL Is oFaceS Then
+        For Each oAdjFace As Face In oEng.Faces
+            If oAdjFace Is oFaceS Then
 
             Else
-                oFcF = sszL
+                oFcF = oAdjFace
                 Exit For
             End If
         Next
@@ -733,7 +732,7 @@ Public Class SplitBars
                                                              g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * oPaRers("初始孔长度方向位置") / 10 - oPaRers("孔长") / 20 + oPaRers("孔径") / 20, oPaRers("初始孔宽度方向位置") / 10), oPaRers("孔径") / 10)
         Else
             ' The radius is half of 孔径, so 13 gives 0.65 cm.
-            Dim oCiRLe As SketchCircle = oSkL16.SketchCircles.AddByCenterRadius(g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * oPaRers("初始孔长度方向位置") / 10, oPaRers("初始孔宽度方向位置") / 10), oPaRers("孔径") / 20)
+            Dim oCircle As SketchCircle = oSkL16.SketchCircles.AddByCenterRadius(g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * oPaRers("初始孔长度方向位置") / 10, oPaRers("初始孔宽度方向位置") / 10), oPaRers("孔径") / 20)
         End If
 
         Dim oP As Profile = oSkL16.Profiles.AddForSolid(False)
@@ -769,13 +768,13 @@ Public Class SplitBars
             oEfC1.Add(oBD)
             oEfC1.Add(oBD2)
             oPdf.AffectedBodies = oEfC1
-            Dim oFt5 As RectangularPatternFeature = oDoc.ComponentDefinition.Features.RectangularPatternFeatures.AddByDefinition(oPdf)
+            Dim oPattern As RectangularPatternFeature = oDoc.ComponentDefinition.Features.RectangularPatternFeatures.AddByDefinition(oPdf)
             If oPaRers("孔数") = "2" Then
-                oFt5.PatternElements.Item(3).Suppressed = True
-                oFt5.PatternElements.Item(2).Suppressed = True
+                oPattern.PatternElements.Item(3).Suppressed = True
+                oPattern.PatternElements.Item(2).Suppressed = True
             End If
 
-            For Each oFace As Face In oFt5.Faces
+            For Each oFace As Face In oPattern.Faces
                 Try
                     oFace.Appearance = oASET
                 Catch ex As Exception
