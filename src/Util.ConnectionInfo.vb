@@ -9,8 +9,8 @@ Partial Module Util
     Public Function GetDefaultMidOrEndFace(startFace As Inventor.Face, startEdgeV As Inventor.Edge, startEdgeH As Inventor.Edge, midTag As Boolean) As Inventor.Face
         Dim defFace As Inventor.Face = Nothing
 
-        Dim occDoc As ComponentOccurrence = CType(startFace.Parent.Parent, Inventor.ComponentOccurrence)
-        Dim partDef As PartComponentDefinition = CType(occDoc.Definition, Inventor.PartComponentDefinition)
+        Dim oOcc As ComponentOccurrence = CType(startFace.Parent.Parent, Inventor.ComponentOccurrence)
+        Dim partDef As PartComponentDefinition = CType(oOcc.Definition, Inventor.PartComponentDefinition)
 
         Dim oMeasureTools As Inventor.MeasureTools = g_inventorApplication.MeasureTools
 
@@ -35,8 +35,8 @@ Partial Module Util
         Else
             si = 1
         End If
-        Dim vec30 As UnitVector = startEdgeV.Geometry.Direction
-        Dim vec90 As UnitVector = startEdgeH.Geometry.Direction
+        Dim vEdgeDir As UnitVector = startEdgeV.Geometry.Direction
+        Dim hEdgeDir As UnitVector = startEdgeH.Geometry.Direction
         Dim viewFace As Inventor.Face
         Dim viewEdge As Inventor.Edge
         Dim oEdgeLoop As EdgeLoop = Nothing
@@ -54,8 +54,8 @@ Partial Module Util
                         If viewEdge.Equals(startEdgeV) = False And viewEdge.Equals(startEdgeH) = False Then
                             For Each viewFace In viewEdge.Faces
                                 If viewFace.Equals(startFace) = False And viewFace.SurfaceType = SurfaceTypeEnum.kPlaneSurface Then
-                                    Dim vec30Temp As UnitVector = viewFace.Geometry.Normal
-                                    If vec30Temp.IsPerpendicularTo(vec30, 0.00001) And vec30Temp.IsParallelTo(vec90, 0.00001) Then
+                                    Dim faceNormal As UnitVector = viewFace.Geometry.Normal
+                                    If faceNormal.IsPerpendicularTo(vEdgeDir, 0.00001) And faceNormal.IsParallelTo(hEdgeDir, 0.00001) Then
                                         defFace = viewFace
                                         Exit For
                                     End If
@@ -71,8 +71,8 @@ Partial Module Util
                         If viewEdge.Equals(startEdgeV) Then
                             For Each viewFace In viewEdge.Faces
                                 If viewFace.Equals(startFace) = False And viewFace.SurfaceType = SurfaceTypeEnum.kPlaneSurface Then
-                                    Dim vec30Temp As UnitVector = viewFace.Geometry.Normal
-                                    If vec30Temp.IsPerpendicularTo(vec30, 0.00001) And vec30Temp.IsParallelTo(vec90, 0.00001) Then
+                                    Dim faceNormal As UnitVector = viewFace.Geometry.Normal
+                                    If faceNormal.IsPerpendicularTo(vEdgeDir, 0.00001) And faceNormal.IsParallelTo(hEdgeDir, 0.00001) Then
                                         defFace = viewFace
                                         Exit For
                                     End If
@@ -89,8 +89,8 @@ Partial Module Util
                     If viewEdge.Equals(startEdgeV) And viewEdge.Equals(startEdgeH) = False Then
                         For Each viewFace In viewEdge.Faces
                             If viewFace.Equals(startFace) = False And viewFace.SurfaceType = SurfaceTypeEnum.kPlaneSurface Then
-                                Dim vec30Temp As UnitVector = viewFace.Geometry.Normal
-                                If vec30Temp.IsPerpendicularTo(vec30, 0.00001) And vec30Temp.IsParallelTo(vec90, 0.00001) Then
+                                Dim faceNormal As UnitVector = viewFace.Geometry.Normal
+                                If faceNormal.IsPerpendicularTo(vEdgeDir, 0.00001) And faceNormal.IsParallelTo(hEdgeDir, 0.00001) Then
                                     defFace = viewFace
                                     Exit For
                                 End If
@@ -131,9 +131,9 @@ Partial Module Util
         Dim nSolutionType4 As Integer = InferredTypeEnum.kPointInferredType
         Dim dMinimumDistance2 As Double = oMeasureTools.GetMinimumDistance(startEdgeHStartVertex, startEdgeHStopVertex, nSolutionType3, nSolutionType4)
 
-        Dim vec30 As UnitVector = startEdgeV.Geometry.Direction
-        Dim vec90 As UnitVector = startEdgeH.Geometry.Direction
-        Dim ivec30 As UnitVector = g_inventorApplication.TransientGeometry.CreateUnitVector(0, 0, 1)
+        Dim vEdgeDir As UnitVector = startEdgeV.Geometry.Direction
+        Dim hEdgeDir As UnitVector = startEdgeH.Geometry.Direction
+        Dim zAxisDir As UnitVector = g_inventorApplication.TransientGeometry.CreateUnitVector(0, 0, 1)
         Dim alArr1 As ArrayList = New ArrayList()
         Dim alArr2 As ArrayList = New ArrayList()
 
@@ -142,7 +142,7 @@ Partial Module Util
         ' edge runs along (0,0,1). alArr2 equals alArr1 when H is the longer edge and is its
         ' inverse when V is longer.
         If dMinimumDistance1 > dMinimumDistance2 Then
-            If ivec30.IsParallelTo(vec30, 0.00001) = False Then
+            If zAxisDir.IsParallelTo(vEdgeDir, 0.00001) = False Then
                 alArr1.Add(0)
                 alArr2.Add(1)
             Else
@@ -151,7 +151,7 @@ Partial Module Util
             End If
             ui = 0
         Else
-            If ivec30.IsParallelTo(vec30, 0.00001) = False Then
+            If zAxisDir.IsParallelTo(vEdgeDir, 0.00001) = False Then
                 alArr1.Add(0)
                 alArr2.Add(0)
             Else
@@ -171,20 +171,20 @@ Partial Module Util
             ' endEdgeV is late-bound, so only an edge proxy is handled. Anything else leaves
             ' alArr4 empty and ti at -1.
             If endEdgeV.Type = Inventor.ObjectTypeEnum.kEdgeProxyObject Then
-                Dim ti1 As Integer = IsMinEdgeInFace(endFace, endEdgeV)
+                Dim minEdgeResult As Integer = IsMinEdgeInFace(endFace, endEdgeV)
                 ' -1 means the edge does not bound endFace.
-                If ti1 <> -1 Then
-                    Dim uv30 As UnitVector = endEdgeV.geometry.direction
+                If minEdgeResult <> -1 Then
+                    Dim endEdgeDir As UnitVector = endEdgeV.geometry.direction
                     ' The end flag is 1 when the edge runs along Z and is not the shortest in the
                     ' face, or is the shortest and does not run along Z.
-                    If ti1 = 0 Then
-                        If uv30.IsParallelTo(ivec30, 0.00001) = False Then
+                    If minEdgeResult = 0 Then
+                        If endEdgeDir.IsParallelTo(zAxisDir, 0.00001) = False Then
                             alArr4.Add(0)
                         Else
                             alArr4.Add(1)
                         End If
                     Else
-                        If uv30.IsParallelTo(ivec30, 0.00001) = False Then
+                        If endEdgeDir.IsParallelTo(zAxisDir, 0.00001) = False Then
                             alArr4.Add(1)
                         Else
                             alArr4.Add(0)
@@ -220,15 +220,15 @@ Partial Module Util
     ''' between the edge's two vertices.
     ''' </summary>
     Public Function IsMinEdgeInFace(oFace As Inventor.Face, oEdge As Inventor.Edge) As Integer
-        Dim issign1 As Boolean = False
+        Dim isEdgeOfFace As Boolean = False
 
         For Each oTempEdge As Inventor.Edge In oFace.Edges
             If oTempEdge.Equals(oEdge) Then
-                issign1 = True
+                isEdgeOfFace = True
                 Exit For
             End If
         Next
-        If issign1 = False Then
+        If isEdgeOfFace = False Then
             Return -1
         End If
         Dim oEdgeLoop As EdgeLoop = Nothing
@@ -238,7 +238,7 @@ Partial Module Util
             End If
         Next
         Dim oMeasureTools As Inventor.MeasureTools = g_inventorApplication.MeasureTools
-        Dim issign2 As Boolean = True
+        Dim isShortest As Boolean = True
         Dim startEdgeVStartVertex As Vertex = oEdge.StartVertex
         Dim startEdgeVStopVertex As Vertex = oEdge.StopVertex
         Dim nSolutionType1 As Integer = InferredTypeEnum.kPointInferredType
@@ -251,11 +251,11 @@ Partial Module Util
             Dim nSolutionType4 As Integer = InferredTypeEnum.kPointInferredType
             Dim dMinimumDistance2 As Double = oMeasureTools.GetMinimumDistance(startEdgeHStartVertex, startEdgeHStopVertex, nSolutionType3, nSolutionType4)
             If dMinimumDistance2 < dMinimumDistance1 Then
-                issign2 = False
+                isShortest = False
                 Exit For
             End If
         Next
-        If issign1 = True And issign2 = True Then
+        If isEdgeOfFace = True And isShortest = True Then
             Return 1
         Else
             Return 0
@@ -295,14 +295,14 @@ Partial Module Util
         End If
     End Sub
     Public Sub AddDpInfoInDoc(oCol As ObjectCollection)
-        Dim tls As String = ""
+        Dim occNames As String = ""
         Dim val As Integer = oCol.Count
         For i1 As Integer = 1 To val
             Dim oOcc As ComponentOccurrence = oCol.Item(i1)
             ' Each name is put in front with a trailing ";". Occurrences A:1 then B:1 give
             ' "B:1;A:1;". Readers rely on that trailing separator. Every occurrence in the
             ' collection receives the same full list, including itself.
-            tls = oOcc.Name + ";" + tls
+            occNames = oOcc.Name + ";" + occNames
         Next
         Dim val1 As Integer = oCol.Count
         For j1 As Integer = 1 To val1
@@ -312,10 +312,10 @@ Partial Module Util
                 ' Add fails when the occurrence already carries a DpInfo set. The Catch then
                 ' overwrites the existing DpOcc value instead.
                 oDpInfo = oOcc.AttributeSets.Add("DpInfo")
-                oDpInfo.Add("DpOcc", Inventor.ValueTypeEnum.kStringType, tls)
+                oDpInfo.Add("DpOcc", Inventor.ValueTypeEnum.kStringType, occNames)
             Catch ex As Exception
                 oDpInfo = oOcc.AttributeSets.Item("DpInfo")
-                oDpInfo.Item("DpOcc").Value = tls
+                oDpInfo.Item("DpOcc").Value = occNames
             End Try
         Next
     End Sub

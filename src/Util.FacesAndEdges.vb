@@ -251,8 +251,8 @@ Partial Module Util
         Dim fList1 As New ArrayList
         Dim fList2 As New ArrayList
 
-        For Each iEgde As Edge In oFace1.Edges
-            For Each iFace As Face In iEgde.Faces
+        For Each iEdge As Edge In oFace1.Edges
+            For Each iFace As Face In iEdge.Faces
                 If Not iFace.Equals(oFace1) Then
                     If iFace.SurfaceType = SurfaceTypeEnum.kPlaneSurface Then
                         ' A face touching several edges of oFace1 can be added more than once,
@@ -265,8 +265,8 @@ Partial Module Util
             Next
         Next
 
-        For Each iEgde As Edge In oFace2.Edges
-            For Each iFace As Face In iEgde.Faces
+        For Each iEdge As Edge In oFace2.Edges
+            For Each iFace As Face In iEdge.Faces
                 If Not iFace.Equals(oFace2) Then
                     If iFace.SurfaceType = SurfaceTypeEnum.kPlaneSurface Then
                         If Math.Abs(GetFaceNormalAlignedToAxis(iFace)) = iDir Then

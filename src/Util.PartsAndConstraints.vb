@@ -17,12 +17,12 @@ Partial Module Util
     End Function
     Public Function IsTpPartB(ByVal oOcc As Inventor.ComponentOccurrence, ByVal sTxt As String) As Boolean
         IsTpPartB = False
-        Dim DD As Inventor.Document
+        Dim oDoc As Inventor.Document
         Dim MetaPSet As Inventor.PropertySet
-        DD = oOcc.Definition.Document
+        oDoc = oOcc.Definition.Document
         ' The document must have the user-defined property set. Only the value read falls back to
         ' False, and the match must be exact.
-        MetaPSet = DD.PropertySets.Item("Inventor User Defined Properties")
+        MetaPSet = oDoc.PropertySets.Item("Inventor User Defined Properties")
         Try
             If MetaPSet("对象类型").Value.ToString = sTxt Then
                 IsTpPartB = True
@@ -145,11 +145,11 @@ Partial Module Util
         cPartDoc = g_inventorApplication.Documents.Open(addPartPath, False)
         Dim c_def As SheetMetalComponentDefinition
         c_def = cPartDoc.ComponentDefinition
-        Dim AM As MaterialAsset
+        Dim oMaterial As MaterialAsset
         '获取材料
-        AM = GetMaterial(cPartDoc, ptMaterial)
-        If AM IsNot Nothing Then
-            cPartDoc.ActiveMaterial = AM
+        oMaterial = GetMaterial(cPartDoc, ptMaterial)
+        If oMaterial IsNot Nothing Then
+            cPartDoc.ActiveMaterial = oMaterial
         End If
         Dim addPartArr() As String
         addPartArr = addPartPath.Split("\")
@@ -246,10 +246,7 @@ Partial Module Util
         oMatrix.SetToRotation(angle_rad, oTG.CreateVector(0, 1, 0), oTG.CreatePoint(0.0, 0.0, 0.0))
         oMatrix.SetTranslation(oTG.CreateVector(Pt.X, Pt.Y, Pt.Z), False)
 
-        Dim oRefOcc As ComponentOccurrence = AD_Def.Occurrences.Add(addPartPath, oMatrix)
-
-
-        AddComponentPos = oRefOcc
+        AddComponentPos = AD_Def.Occurrences.Add(addPartPath, oMatrix)
 
     End Function
     Public Sub MoveComp(ByVal oOcc As Inventor.ComponentOccurrence, ByVal Pt As Inventor.Point)
@@ -457,7 +454,7 @@ Partial Module Util
         Next
     End Sub
     '创建图纸中的视图
-    Public Sub CreateDrawingView(ByVal oModel As Inventor.Document, ByVal oPos As Point2d, ByVal sScale As Double, ByVal sTemplate As String, ByVal removeHildeLine As Boolean, ByVal dvName As String, ByVal includeSurf As Boolean, Optional ByVal boardIndex As Integer = 4, Optional ByVal tbIndex As Integer = 3)
+    Public Sub CreateDrawingView(ByVal oModel As Inventor.Document, ByVal oPos As Point2d, ByVal sScale As Double, ByVal sTemplate As String, ByVal removeHiddenLine As Boolean, ByVal dvName As String, ByVal includeSurf As Boolean, Optional ByVal boardIndex As Integer = 4, Optional ByVal tbIndex As Integer = 3)
         '新建图纸
         Dim oDrawingDoc As DrawingDocument
         oDrawingDoc = g_inventorApplication.Documents.Add(Inventor.DocumentTypeEnum.kDrawingDocumentObject, "", True)
@@ -484,9 +481,9 @@ Partial Module Util
     Public Sub AssignColor(ByVal oOcc As Inventor.ComponentOccurrence, ByVal sColor As String)
         Dim oDoc As Inventor.AssemblyDocument
         oDoc = oOcc.Parent.Parent
-        Dim AP As Inventor.Asset
-        AP = GetAppearance(oDoc, sColor)
-        oOcc.Appearance = AP
+        Dim oAppearance As Inventor.Asset
+        oAppearance = GetAppearance(oDoc, sColor)
+        oOcc.Appearance = oAppearance
     End Sub
     Public Function GetAppearance(ByVal oDoc As Inventor.AssemblyDocument, ByVal sTxt As String) As Inventor.Asset
         GetAppearance = Nothing

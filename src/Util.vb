@@ -48,11 +48,11 @@ Partial Module Util
             End If
 
             If endFace IsNot Nothing Then
-                Dim endNormalAlinged As Integer = GetFaceNormalAligned(startFace, endFace)
+                Dim endNormalAligned As Integer = GetFaceNormalAligned(startFace, endFace)
                 Dim endPos As Boolean = GetTwoFacePos(startFace, endFace)
                 ' The alignment result decides whether the end offset and thickness are subtracted
                 ' or added. A value other than 0 or 1 leaves offset1 at 0.
-                If endNormalAlinged = 0 Then
+                If endNormalAligned = 0 Then
                     ' A face measured against itself is not measured, so only the offset and
                     ' thickness remain.
                     If Not startFace.Equals(endFace) Then
@@ -66,7 +66,7 @@ Partial Module Util
                     Else
                         offset1 = offsetEnd / 10 - tpT / 10
                     End If
-                ElseIf endNormalAlinged = 1 Then
+                ElseIf endNormalAligned = 1 Then
                     If Not startFace.Equals(endFace) Then
                         If endPos = False Then
                             offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(startFace, endFace) + offsetEnd / 10
@@ -81,9 +81,9 @@ Partial Module Util
                 ' A face end compares alignment against midFace. The sign of the end offset
                 ' follows alignment, and the distance sign follows position.
                 If TypeOf endEdgeV Is Face Then
-                    Dim midNormalAlinged As Integer = GetFaceNormalAligned(midFace, endEdgeV)
+                    Dim midNormalAligned As Integer = GetFaceNormalAligned(midFace, endEdgeV)
                     Dim midPos As Boolean = GetTwoFacePos(midFace, endEdgeV)
-                    If midNormalAlinged = 1 Then
+                    If midNormalAligned = 1 Then
                         If midPos = False Then
                             offset3 = g_inventorApplication.MeasureTools.GetMinimumDistance(startEdgeV, endEdgeV) - offsetStartV / 10 + offsetEndV / 10
                         Else
@@ -117,10 +117,10 @@ Partial Module Util
                     If endEdgeV.ContainingOccurrence.Equals(startFace.ContainingOccurrence) Then
                         offset1 = offset1 - offsetStartV / 10 + Math.Abs(offsetEndV / 10)
                     Else
-                        Dim endNormalAlinged As Integer = GetFaceNormalAligned(midFaceTemp, endEdgeV)
-                        If endNormalAlinged = 1 Then
+                        Dim endNormalAligned As Integer = GetFaceNormalAligned(midFaceTemp, endEdgeV)
+                        If endNormalAligned = 1 Then
                             offset1 = offset1 - offsetStartV / 10 + offsetEndV / 10
-                        ElseIf endNormalAlinged = 0 Then
+                        ElseIf endNormalAligned = 0 Then
                             offset1 = offset1 - offsetStartV / 10 - offsetEndV / 10
                         End If
 
@@ -131,16 +131,16 @@ Partial Module Util
             End If
         ElseIf tpType = 2 Then
             ' Type 2 returns offset1 always, but offset2 only when endFace is set.
-            Dim endNormalAlinged As Integer = GetFaceNormalAligned(midFace, endFace)
+            Dim endNormalAligned As Integer = GetFaceNormalAligned(midFace, endFace)
             Dim endPos As Boolean = GetTwoFacePos(midFace, endFace)
             If endPos = False Then
-                If endNormalAlinged = 0 Then
+                If endNormalAligned = 0 Then
                     offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(startEdgeV, endFace) - offsetStartV / 10 - offsetEnd / 10
                 Else
                     offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(startEdgeV, endFace) - offsetStartV / 10 + offsetEnd / 10
                 End If
             Else
-                If endNormalAlinged = 0 Then
+                If endNormalAligned = 0 Then
                     offset1 = -g_inventorApplication.MeasureTools.GetMinimumDistance(startEdgeV, endFace) - offsetStartV / 10 - offsetEnd / 10
                 Else
                     offset1 = -g_inventorApplication.MeasureTools.GetMinimumDistance(startEdgeV, endFace) - offsetStartV / 10 + offsetEnd / 10
@@ -186,10 +186,10 @@ Partial Module Util
                 ' The two branches differ only in plate thickness when the faces align: type 0
                 ' subtracts it, other types add it.
                 If shaoziType = 0 Then
-                    Dim endNormalAlinged As Integer = GetFaceNormalAligned(midFace, endFace)
-                    If endNormalAlinged = 0 Then
+                    Dim endNormalAligned As Integer = GetFaceNormalAligned(midFace, endFace)
+                    If endNormalAligned = 0 Then
                         offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(wPlaneM, wPlaneE)
-                    ElseIf endNormalAlinged = 1 Then
+                    ElseIf endNormalAligned = 1 Then
                         offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(wPlaneM, wPlaneE) - tpT / 10
                     End If
 
@@ -215,10 +215,10 @@ Partial Module Util
                     offset2 = g_inventorApplication.MeasureTools.GetMinimumDistance(startEdgeV, midFace) + offsetMid / 10 - offsetStartV / 10
                 Else
 
-                    Dim endNormalAlinged As Integer = GetFaceNormalAligned(midFace, endFace)
-                    If endNormalAlinged = 0 Then
+                    Dim endNormalAligned As Integer = GetFaceNormalAligned(midFace, endFace)
+                    If endNormalAligned = 0 Then
                         offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(wPlaneM, wPlaneE)
-                    ElseIf endNormalAlinged = 1 Then
+                    ElseIf endNormalAligned = 1 Then
                         offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(wPlaneM, wPlaneE) + tpT / 10
                     End If
 
@@ -253,8 +253,8 @@ Partial Module Util
         ElseIf tpType = 7 Then
             ' Type 7 returns start to end face, end reference to middle face, and start edge to
             ' middle face.
-            Dim startNormalAlinged As Integer = GetFaceNormalAligned(startFace, endFace)
-            If startNormalAlinged = 0 Then
+            Dim startNormalAligned As Integer = GetFaceNormalAligned(startFace, endFace)
+            If startNormalAligned = 0 Then
                 offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(startFace, endFace) - offsetEnd / 10
             Else
                 offset1 = g_inventorApplication.MeasureTools.GetMinimumDistance(startFace, endFace) + offsetEnd / 10
