@@ -220,11 +220,11 @@ Partial Module Util
     Public Sub MoveTpOnBreak(oFace As FaceProxy, dis As Double, sName As String)
         Dim _Occurrence As ComponentOccurrence = oFace.ContainingOccurrence
         Dim oDef As SheetMetalComponentDefinition = _Occurrence.Definition
-        Dim _Cons1 As Integer = GetCons(_Occurrence.Constraints, "端部位置贴合")
-        Dim _Prop As AssemblyConstraint = _Occurrence.Constraints(_Cons1)
+        Dim _consIndex As Integer = GetCons(_Occurrence.Constraints, "端部位置贴合")
+        Dim _endCons As AssemblyConstraint = _Occurrence.Constraints(_consIndex)
         ' The end mate shifts by the length removed. For example, Length1 of 50 with dis 200 adds
         ' 30 to the offset.
-        _Prop.Offset.Value = _Prop.Offset.Value + oDef.Parameters(sName).Value - dis / 10
+        _endCons.Offset.Value = _endCons.Offset.Value + oDef.Parameters(sName).Value - dis / 10
     End Sub
 
     Public Function GetTopFace(oDef As PartComponentDefinition, oFace As FaceProxy, oEdge As Object) As Inventor.Face
@@ -288,9 +288,9 @@ Partial Module Util
         Dim _segPos As Integer = 0
         Dim _Occurrence As ComponentOccurrence = oFace.ContainingOccurrence
         If Not _Occurrence.Constraints.Count = 0 Then
-            Dim _Cons1 As Integer = GetCons(_Occurrence.Constraints, "开始位置贴合")
-            Dim _Prop As AssemblyConstraint = _Occurrence.Constraints(_Cons1)
-            Dim _tmpObj As Object = _Prop.EntityOne
+            Dim _consIndex As Integer = GetCons(_Occurrence.Constraints, "开始位置贴合")
+            Dim _startCons As AssemblyConstraint = _Occurrence.Constraints(_consIndex)
+            Dim _tmpObj As Object = _startCons.EntityOne
             If _tmpObj.Type = ObjectTypeEnum.kWorkPlaneProxyObject Then
                 Dim _face As Face = _tmpObj.NativeObject.Definition.Plane
                 ' Faces are matched by InternalName, not by object identity.

@@ -65,7 +65,7 @@ Partial Module Util
         Return aryLis
     End Function
     Public Function GetMiniEdgeConnectCylinder(oFace As Face) As Edge '获取与这个面连接过来的最小边
-        Dim oEdgeLis As Edge = Nothing
+        Dim oFoundEdge As Edge = Nothing
         Dim oLoop As EdgeLoop = Nothing
         Dim oObjCol As ObjectCollection
 
@@ -105,7 +105,7 @@ Partial Module Util
 
             For Each oFace1 In oObjCol.Item(1).faces
                 If oFace1.SurfaceType = SurfaceTypeEnum.kCylinderSurface Then
-                    oEdgeLis = oObjCol.Item(1)
+                    oFoundEdge = oObjCol.Item(1)
                     Exit For
                 End If
             Next
@@ -113,14 +113,14 @@ Partial Module Util
             ' one is returned.
             For Each oFace2 In oObjCol.Item(2).faces
                 If oFace2.SurfaceType = SurfaceTypeEnum.kCylinderSurface Then
-                    oEdgeLis = oObjCol.Item(2)
+                    oFoundEdge = oObjCol.Item(2)
                     Exit For
                 End If
             Next
         Else
-            oEdgeLis = Nothing
+            oFoundEdge = Nothing
         End If
-        GetMiniEdgeConnectCylinder = oEdgeLis
+        GetMiniEdgeConnectCylinder = oFoundEdge
     End Function
     Public Function GetMiniEdgeClosePt(oFace As Face, oPt As Point) As Edge
         Dim oLoop As EdgeLoop = Nothing
@@ -174,20 +174,20 @@ Partial Module Util
         Dim oIfeatureDef As iFeatureDefinition = oFea.iFeatures.CreateiFeatureDefinition(sPath)
         ' NativeObject turns the assembly proxies into part-space geometry, which the part-level
         ' iFeature and measurements need.
-        Dim oMinEdfe As Edge = GetOtherMinEdge(oFace.NativeObject, oEdge.NativeObject, False)
-        Dim minDis As Double = g_inventorApplication.MeasureTools.GetMinimumDistance(oMinEdfe.StartVertex, oMinEdfe.StopVertex)
+        Dim oMinEdge As Edge = GetOtherMinEdge(oFace.NativeObject, oEdge.NativeObject, False)
+        Dim minDis As Double = g_inventorApplication.MeasureTools.GetMinimumDistance(oMinEdge.StartVertex, oMinEdge.StopVertex)
         Dim edgeDirec As Integer
-        Dim bool As Boolean
+        Dim isCloseToMin As Boolean
         Dim oIfeatureInput As iFeatureInput
         Dim oIfeatureInputParam As iFeatureParameterInput
         Dim oIfeature As iFeature
 
-        edgeDirec = GetEdgeDirectionWithAxis(oMinEdfe)
+        edgeDirec = GetEdgeDirectionWithAxis(oMinEdge)
         ' dirType comes from the shortest edge's axis direction. If the chosen edge is not on the
         ' expected side, the parallel opposite edge is used, and the distance is later measured
         ' from that edge.
-        bool = IsCloseToMinPt(oFace.NativeObject, oEdge.NativeObject, edgeDirec)
-        If bool = False Then
+        isCloseToMin = IsCloseToMinPt(oFace.NativeObject, oEdge.NativeObject, edgeDirec)
+        If isCloseToMin = False Then
             oEdge = GetOtherMinEdge(oFace.NativeObject, oEdge.NativeObject, True)
         End If
         For Each oIfeatureInput In oIfeatureDef.iFeatureInputs
@@ -195,7 +195,7 @@ Partial Module Util
                 Case "参考直线1"
                     Dim oIfeatureInputLine As iFeatureEntityInput = oIfeatureInput
                     ' Still the picked proxy, unless the part's opposite edge replaced it above.
-                    oIfeatureInputLine.Entity = If(bool, oEdge.NativeObject, oEdge)
+                    oIfeatureInputLine.Entity = If(isCloseToMin, oEdge.NativeObject, oEdge)
                 Case "草图平面1"
                     Dim oIfeatureSketchInput As iFeatureSketchPlaneInput = oIfeatureInput
                     oIfeatureSketchInput.PlaneInput = oFace.NativeObject
@@ -213,7 +213,7 @@ Partial Module Util
                     oIfeatureInputParam.Expression = holeDis & "mm"
                 Case "距离"
                     oIfeatureInputParam = oIfeatureInput
-                    If bool = False Then
+                    If isCloseToMin = False Then
                         ' minDis is a model distance in Inventor's internal centimetres, while dis
                         ' is in millimetres, so this gives the millimetre offset from the opposite
                         ' edge: minDis 4, dis 15 gives (4 - 1.5) * 10 = 25mm.
@@ -224,7 +224,7 @@ Partial Module Util
             End Select
         Next
         oIfeature = oFea.iFeatures.Add(oIfeatureDef)
-        If bool = False Then
+        If isCloseToMin = False Then
             Dim oSketch As Sketch
             Dim oSketchLine As SketchLine
             Dim oTwoDis As TwoPointDistanceDimConstraint
@@ -233,7 +233,7 @@ Partial Module Util
             ' The last argument makes this a driven dimension. The distance parameter then becomes
             ' "width minus dis", so it follows the projected edge if the busbar width changes.
             oSketch = oIfeature.Sketches.Item(1)
-            oSketchLine = oSketch.AddByProjectingEntity(oMinEdfe)
+            oSketchLine = oSketch.AddByProjectingEntity(oMinEdge)
             oTwoDis = oSketch.DimensionConstraints.AddTwoPointDistance(oSketchLine.StartSketchPoint, oSketchLine.EndSketchPoint, DimensionOrientationEnum.kAlignedDim, oSketchLine.Geometry.MidPoint, True)
             oP1 = GetiFeatureParam(oIfeature)
             If Not oP1 Is Nothing Then
@@ -282,24 +282,24 @@ Partial Module Util
     End Function
     Public Function GetOtherMinEdge(oFace As Face, oEdge As Edge, isParallel As Boolean) As Edge
         Dim oLoop As EdgeLoop = Nothing
-        Dim bool As Boolean = False
+        Dim hasOuterLoop As Boolean = False
         Dim oDirect As UnitVector
-        Dim tpBool As Boolean
+        Dim isFound As Boolean
         Dim oEdgeS As Edge
 
         For Each oLoop In oFace.EdgeLoops
             If oLoop.IsOuterEdgeLoop Then
-                bool = True
+                hasOuterLoop = True
                 Exit For
             End If
         Next
-        If bool = False Then
+        If hasOuterLoop = False Then
             GetOtherMinEdge = Nothing
         Else
             ' Direction is read from the edge geometry, so oEdge and the loop edges are expected
             ' to be straight lines.
             oDirect = oEdge.Geometry.Direction
-            tpBool = False
+            isFound = False
             oEdgeS = Nothing
             ' Returns the first match in loop order other than oEdge itself, or Nothing when no
             ' edge qualifies or the face has no outer loop.
@@ -307,18 +307,18 @@ Partial Module Util
                 If Not oEdgeS.Equals(oEdge) Then
                     If isParallel = True Then
                         If oDirect.IsParallelTo(oEdgeS.Geometry.Direction) Then
-                            tpBool = True
+                            isFound = True
                             Exit For
                         End If
                     Else
                         If oDirect.IsPerpendicularTo(oEdgeS.Geometry.Direction) Then
-                            tpBool = True
+                            isFound = True
                             Exit For
                         End If
                     End If
                 End If
             Next
-            If tpBool = False Then
+            If isFound = False Then
                 oEdgeS = Nothing
             End If
             GetOtherMinEdge = oEdgeS

@@ -29,26 +29,26 @@ Partial Module Util
                 ' The target distance becomes the whole stack span. For example, a gap of 2 and
                 ' plates 10 thick give 2 + 2*10 = 22.
                 thickens = occdis + 2 * thickens
-                Dim farriveOcc As ComponentOccurrence = GetFarOcc(oFace, dpinfo)
+                Dim farOcc As ComponentOccurrence = GetFarOcc(oFace, dpinfo)
                 Dim oUnitNormal As UnitVector = oFace.Geometry.Normal
                 Dim tempFaceProxy As FaceProxy = Nothing
                 ' Only the first surface body of the far occurrence is searched. Faces are proxies
                 ' here, so distances are measured in assembly space across the two occurrences.
-                For Each tempFaceProxy In farriveOcc.SurfaceBodies.Item(1).Faces
+                For Each tempFaceProxy In farOcc.SurfaceBodies.Item(1).Faces
                     If tempFaceProxy.SurfaceType = SurfaceTypeEnum.kPlaneSurface Then
                         If oUnitNormal.IsParallelTo(tempFaceProxy.Geometry.Normal) Then
                             ' Distances are compared after rounding to five decimals, so a face
                             ' matches only if it lies at the target distance to that precision.
                             If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(tempFaceProxy, oFace), 5) = Math.Round(thickens, 5) Then
-                                Dim ometeEdgeloop As EdgeLoop
-                                For Each ometeEdgeloop In tempFaceProxy.EdgeLoops
-                                    If ometeEdgeloop.IsOuterEdgeLoop Then
+                                Dim outerEdgeLoop As EdgeLoop
+                                For Each outerEdgeLoop In tempFaceProxy.EdgeLoops
+                                    If outerEdgeLoop.IsOuterEdgeLoop Then
                                         Exit For
                                     End If
                                 Next
                                 ' If several edges match the same start edge, the last one in the
                                 ' loop wins.
-                                For Each oEdge As EdgeProxy In ometeEdgeloop.Edges
+                                For Each oEdge As EdgeProxy In outerEdgeLoop.Edges
                                     If oEdge.CurveType = CurveTypeEnum.kLineCurve Then
                                         Dim oStartEdgeV As UnitVector = startEdgeV.Geometry.direction
                                         Dim oStartEdgeH As UnitVector = startEdgeH.Geometry.direction
@@ -82,11 +82,11 @@ Partial Module Util
                 Dim newfaceProxy As FaceProxy = Nothing
                 Dim newEdge1Proxy As EdgeProxy = Nothing
                 Dim newEdge2Proxy As EdgeProxy = Nothing
-                ' This re-proxies the native geometry through farriveOcc, so that the returned
+                ' This re-proxies the native geometry through farOcc, so that the returned
                 ' objects are in the assembly context of the far part.
-                farriveOcc.CreateGeometryProxy(tempFace, newfaceProxy)
-                farriveOcc.CreateGeometryProxy(tempEdge1, newEdge1Proxy)
-                farriveOcc.CreateGeometryProxy(tempEdge2, newEdge2Proxy)
+                farOcc.CreateGeometryProxy(tempFace, newfaceProxy)
+                farOcc.CreateGeometryProxy(tempEdge1, newEdge1Proxy)
+                farOcc.CreateGeometryProxy(tempEdge2, newEdge2Proxy)
                 result.Add(newfaceProxy)
                 result.Add(newEdge1Proxy)
                 result.Add(newEdge2Proxy)
@@ -102,13 +102,13 @@ Partial Module Util
                     If tempFaceProxy.SurfaceType = SurfaceTypeEnum.kPlaneSurface And Not tempFaceProxy.Equals(oFace.NativeObject) Then
                         If oUnitNormal.IsParallelTo(tempFaceProxy.Geometry.Normal) Then
                             If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(tempFaceProxy, oFace.NativeObject), 5) = Math.Round(thickens, 5) Then
-                                Dim ometeEdgeloop As EdgeLoop
-                                For Each ometeEdgeloop In tempFaceProxy.EdgeLoops
-                                    If ometeEdgeloop.IsOuterEdgeLoop Then
+                                Dim outerEdgeLoop As EdgeLoop
+                                For Each outerEdgeLoop In tempFaceProxy.EdgeLoops
+                                    If outerEdgeLoop.IsOuterEdgeLoop Then
                                         Exit For
                                     End If
                                 Next
-                                For Each oEdge As Edge In ometeEdgeloop.Edges
+                                For Each oEdge As Edge In outerEdgeLoop.Edges
                                     If oEdge.CurveType = CurveTypeEnum.kLineCurve Then
                                         Dim oStartEdgeV As UnitVector = startEdgeV.NativeObject.Geometry.direction
                                         Dim oStartEdgeH As UnitVector = startEdgeH.NativeObject.Geometry.direction
@@ -176,13 +176,13 @@ Partial Module Util
                 Return result
             End If
 
-            Dim ometeEdgeloop As EdgeLoop = Nothing
-            For Each ometeEdgeloop In tempFace_B.EdgeLoops
-                If ometeEdgeloop.IsOuterEdgeLoop Then
+            Dim outerEdgeLoop As EdgeLoop = Nothing
+            For Each outerEdgeLoop In tempFace_B.EdgeLoops
+                If outerEdgeLoop.IsOuterEdgeLoop Then
                     Exit For
                 End If
             Next
-            For Each oEdge As Edge In ometeEdgeloop.Edges
+            For Each oEdge As Edge In outerEdgeLoop.Edges
                 If oEdge.CurveType = CurveTypeEnum.kLineCurve Then
                     Dim oStartEdgeV As UnitVector = startEdgeV.NativeObject.Geometry.direction
                     Dim oStartEdgeH As UnitVector = startEdgeH.NativeObject.Geometry.direction

@@ -207,7 +207,7 @@ Partial Module Util
     End Function
 
     '读取铜排配置
-    Public Function ReadExcelValue(ByVal sPath As String, ByVal sPtType As String, Optional ByVal sAdditonal As String = "", Optional ByVal np As Boolean = False) As ArrayList
+    Public Function ReadExcelValue(ByVal sPath As String, ByVal sPtType As String, Optional ByVal sAdditional As String = "", Optional ByVal np As Boolean = False) As ArrayList
         Dim xlApp As Microsoft.Office.Interop.Excel.Application = Nothing
         Dim xlBook As Microsoft.Office.Interop.Excel.Workbook = Nothing
 
@@ -231,10 +231,10 @@ Partial Module Util
                 If sPtType = "母线夹" Then '查找母线夹配置
                     If Trim(xlsheet.Cells(i, 1).Value) = "水平排母线夹" Then
                         Dim j As Integer = 2
-                        ' If no header matches sAdditonal, j stops at the first empty header
+                        ' If no header matches sAdditional, j stops at the first empty header
                         ' column, and the values below are then read from that empty column.
                         While xlsheet.Cells(i, j).Value <> ""
-                            If Trim(xlsheet.Cells(i, j).Value) = sAdditonal Then '去掉空格
+                            If Trim(xlsheet.Cells(i, j).Value) = sAdditional Then '去掉空格
                                 Exit While
                             End If
                             j = j + 1
@@ -266,7 +266,7 @@ Partial Module Util
                     If Trim(xlsheet.Cells(i, 1).Value) = "N排" Then '去掉空格
                         Dim j As Integer = 2
                         While xlsheet.Cells(i + 1, j).Value <> ""
-                            If Trim(xlsheet.Cells(i + 1, j).Value) = sAdditonal Then '去掉空格
+                            If Trim(xlsheet.Cells(i + 1, j).Value) = sAdditional Then '去掉空格
                                 Exit While
                             End If
                             j = j + 1
@@ -363,16 +363,16 @@ Partial Module Util
                     ' message stops the whole rename. A result equal to tmpNewName uses the generated
                     ' number, one equal to the current file name leaves the part alone, and any other
                     ' result reuses that number.
-                    Dim tmp As String = HasErpNum(oRefPartDoc, tmpNewName) '是否存在物料号（可复用）
-                    If tmp = "" Then
+                    Dim erpNum As String = HasErpNum(oRefPartDoc, tmpNewName) '是否存在物料号（可复用）
+                    If erpNum = "" Then
                         MsgBox(oRefPartDoc.FullFileName & "数据查询错误")
-                    ElseIf tmp = "无法连接到数据库获取信息" Then
+                    ElseIf erpNum = "无法连接到数据库获取信息" Then
                         MsgBox("无法连接到数据库获取信息")
                         ' This returns before oDoc.Save (the Finally block still sets SilentOperation
                         ' back to False), so parts renamed earlier in this run are already saved on
                         ' their own.
                         Exit Sub
-                    ElseIf tmp = tmpNewName Then
+                    ElseIf erpNum = tmpNewName Then
                         Dim strCheck As String = HasExistingFileNum(oRefPartDoc, tmpNewName)
                         If strCheck = tmpNewName Then
                             ' The file is moved on disk first, so that Replace below can point the
@@ -400,17 +400,17 @@ Partial Module Util
                             ' unchanged-name branch does not consume a number.
                             iCount = iCount + 1
                         End If
-                    ElseIf tmp = tmpName Then '不改
+                    ElseIf erpNum = tmpName Then '不改
                     Else
-                        Dim strCheck As String = HasExistingFileNum(oRefPartDoc, tmp)
-                        If strCheck = tmp Then
-                            Dim strFullFileName As String = ChangeDiskFileName(oRefPartDoc.FullFileName, tmp)
+                        Dim strCheck As String = HasExistingFileNum(oRefPartDoc, erpNum)
+                        If strCheck = erpNum Then
+                            Dim strFullFileName As String = ChangeDiskFileName(oRefPartDoc.FullFileName, erpNum)
                             For Each oRefOcc As ComponentOccurrence In oDoc.ComponentDefinition.Occurrences.AllReferencedOccurrences(oRefDoc)
                                 If oRefOcc.Definition.Document Is oRefDoc Then
                                     oRefOcc.Replace(strFullFileName, True)
                                     Dim oPd As Document = oRefOcc.Definition.Document
                                     Dim oPst As PropertySet = oPd.PropertySets.Item("Design Tracking Properties")
-                                    oPst.Item("Part Number").Value = tmp
+                                    oPst.Item("Part Number").Value = erpNum
 
                                     '修改分类
                                     Dim oPst1 As PropertySet = oPd.PropertySets.Item("Inventor Document Summary Information")
