@@ -161,20 +161,20 @@ Public Class PlaceHole
                 MsgBox("查询错误")
                 Return
             End If
-            Dim oPaRers As Dictionary(Of String, String) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, String))(oCS)
+            Dim holeParams As Dictionary(Of String, String) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, String))(oCS)
 
             Dim strHoleType As String
-            If oPaRers("孔径") <> oPaRers("孔长") Then
-                strHoleType = If(oPaRers("孔数") = "4", "HoleLongX2", "HoleLongX1")
-            ElseIf oPaRers("孔数") = "1" Then
+            If holeParams("孔径") <> holeParams("孔长") Then
+                strHoleType = If(holeParams("孔数") = "4", "HoleLongX2", "HoleLongX1")
+            ElseIf holeParams("孔数") = "1" Then
                 strHoleType = "HoleX1"
             Else
                 strHoleType = "HoleX2"
             End If
-            PlaceIfeature(faceTP, edgeTP, holePath & strHoleType & ".ide", oPaRers("孔径"), tbOffset.Text, widthTp, oPaRers("孔长"), oPaRers("孔距"))
+            PlaceIfeature(faceTP, edgeTP, holePath & strHoleType & ".ide", holeParams("孔径"), tbOffset.Text, widthTp, holeParams("孔长"), holeParams("孔距"))
             ' Four holes are two pairs, the second 孔距 further along the bar.
-            If oPaRers("孔数") = "4" Then
-                PlaceIfeature(faceTP, edgeTP, holePath & strHoleType & ".ide", oPaRers("孔径"), CDbl(tbOffset.Text) + CDbl(oPaRers("孔距")), widthTp, oPaRers("孔长"), oPaRers("孔距"))
+            If holeParams("孔数") = "4" Then
+                PlaceIfeature(faceTP, edgeTP, holePath & strHoleType & ".ide", holeParams("孔径"), CDbl(tbOffset.Text) + CDbl(holeParams("孔距")), widthTp, holeParams("孔长"), holeParams("孔距"))
             End If
         Catch ex As Exception
             MessageBox.Show("基于您的选择，放置搭接孔可能存在问题，请检查后确认是否重新放置!", "放置搭接孔")

@@ -1,6 +1,6 @@
 Imports Inventor
 Public Class SetDrawingViews
-    Dim oStart As Boolean = False
+    Dim isLoaded As Boolean = False
     Dim oIE As InteractionEvents
     ''' <summary>
     ''' WithEvents is needed so that OnSelect is wired when the interaction's SelectEvents is
@@ -111,7 +111,7 @@ Public Class SetDrawingViews
         g_inventorApplication.ActiveView.Update()
         ' This is set only after the grid is filled. Filling the grid raises CellValueChanged,
         ' which must not rebuild frames before the graphics exist.
-        oStart = True
+        isLoaded = True
         oIE = g_inventorApplication.CommandManager.CreateInteractionEvents()
         oSelEvents = oIE.SelectEvents
         oSelEvents.SingleSelectEnabled = True
@@ -149,7 +149,7 @@ Public Class SetDrawingViews
 
     Private Sub DataGridView2_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView2.CellValueChanged
         ' Edits made while the grid is being filled on load are ignored.
-        If oStart = True Then
+        If isLoaded = True Then
             Try
             Catch ex As Exception
             End Try

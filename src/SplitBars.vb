@@ -15,7 +15,7 @@ Public Class SplitBars
     Dim sBrown As Inventor.Color = g_inventorApplication.TransientObjects.CreateColor(221, 124, 15)
     Dim oCG As ClientGraphics
     Dim oGN As GraphicsNode
-    Dim oStart As Boolean = False
+    Dim isLoaded As Boolean = False
     Dim oDataSets As GraphicsDataSets
     ''' <summary>
     ''' Rebuilds the preview with one line per checked phase. Each line copies the reference line,
@@ -181,7 +181,7 @@ Public Class SplitBars
             oGN.Item(1).Delete()
         Catch ex As Exception
         End Try
-        Me.oStart = True
+        Me.isLoaded = True
 
     End Sub
 
@@ -719,20 +719,20 @@ Public Class SplitBars
         ' Every key read below must be present. A missing key or a non-numeric value throws, and
         ' the exception reaches the Try around SplitBar in btnOK_Click, so this bar keeps the
         ' features already built and the next bar is processed.
-        Dim oPaRers As Dictionary(Of String, String) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, String))(oCS)
+        Dim holeParams As Dictionary(Of String, String) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, String))(oCS)
 
         ' Both values are compared as strings, so 13 and 13.0 count as different and produce a
         ' slot.
-        If (oPaRers("孔径") <> oPaRers("孔长")) Then
+        If (holeParams("孔径") <> holeParams("孔长")) Then
             ' Lookup values are in millimetres; /10 gives centimetres and /20 gives half a value.
             ' With 孔径 13, 孔长 20 and positions 25 and 20, the centre is (-2.5, 2.0) and the end is
             ' (-2.85, 2.0). That is a straight half-length of 0.35 cm, or (20 - 13) / 2 mm, with a
             ' width of 1.3 cm.
-            Dim oLnsE As SketchEntitiesEnumerator = oSkL16.AddStraightSlotBySlotCenter(g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * oPaRers("初始孔长度方向位置") / 10, oPaRers("初始孔宽度方向位置") / 10),
-                                                             g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * oPaRers("初始孔长度方向位置") / 10 - oPaRers("孔长") / 20 + oPaRers("孔径") / 20, oPaRers("初始孔宽度方向位置") / 10), oPaRers("孔径") / 10)
+            Dim oLnsE As SketchEntitiesEnumerator = oSkL16.AddStraightSlotBySlotCenter(g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * holeParams("初始孔长度方向位置") / 10, holeParams("初始孔宽度方向位置") / 10),
+                                                             g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * holeParams("初始孔长度方向位置") / 10 - holeParams("孔长") / 20 + holeParams("孔径") / 20, holeParams("初始孔宽度方向位置") / 10), holeParams("孔径") / 10)
         Else
             ' The radius is half of 孔径, so 13 gives 0.65 cm.
-            Dim oCircle As SketchCircle = oSkL16.SketchCircles.AddByCenterRadius(g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * oPaRers("初始孔长度方向位置") / 10, oPaRers("初始孔宽度方向位置") / 10), oPaRers("孔径") / 20)
+            Dim oCircle As SketchCircle = oSkL16.SketchCircles.AddByCenterRadius(g_inventorApplication.TransientGeometry.CreatePoint2d(-1 * holeParams("初始孔长度方向位置") / 10, holeParams("初始孔宽度方向位置") / 10), holeParams("孔径") / 20)
         End If
 
         Dim oP As Profile = oSkL16.Profiles.AddForSolid(False)
@@ -758,18 +758,18 @@ Public Class SplitBars
         oFaceCol.Add(oETF2)
         ' Any count other than 1 builds a 2 × 2 grid with 孔距 spacing in both directions (孔距 40
         ' gives 4 cm). A count of 2 then suppresses elements 2 and 3, leaving 1 and 4.
-        If oPaRers("孔数") <> "1" Then
-            Dim oPdf As RectangularPatternFeatureDefinition = oDoc.ComponentDefinition.Features.RectangularPatternFeatures.CreateDefinition(oFaceCol, oFcd, False, 2, oPaRers("孔距") / 10, PatternSpacingTypeEnum.kDefault)
+        If holeParams("孔数") <> "1" Then
+            Dim oPdf As RectangularPatternFeatureDefinition = oDoc.ComponentDefinition.Features.RectangularPatternFeatures.CreateDefinition(oFaceCol, oFcd, False, 2, holeParams("孔距") / 10, PatternSpacingTypeEnum.kDefault)
             oPdf.YDirectionEntity = oFcF
             oPdf.NaturalYDirection = False
-            oPdf.YSpacing = oPaRers("孔距") / 10
+            oPdf.YSpacing = holeParams("孔距") / 10
             oPdf.YCount = 2
             Dim oEfC1 As ObjectCollection = g_inventorApplication.TransientObjects.CreateObjectCollection
             oEfC1.Add(oBD)
             oEfC1.Add(oBD2)
             oPdf.AffectedBodies = oEfC1
             Dim oPattern As RectangularPatternFeature = oDoc.ComponentDefinition.Features.RectangularPatternFeatures.AddByDefinition(oPdf)
-            If oPaRers("孔数") = "2" Then
+            If holeParams("孔数") = "2" Then
                 oPattern.PatternElements.Item(3).Suppressed = True
                 oPattern.PatternElements.Item(2).Suppressed = True
             End If
@@ -789,63 +789,63 @@ Public Class SplitBars
 
     Private Sub cbXSA_CheckedChanged(sender As Object, e As EventArgs) Handles cbXSA.CheckedChanged
         ' CheckedChanged also fires while InitializeComponent sets Checked = True, before Load has
-        ' created the data sets and the graphics node. oStart stays False until Load finishes, so
+        ' created the data sets and the graphics node. isLoaded stays False until Load finishes, so
         ' those early events draw nothing.
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub AOffset_LostFocus(sender As Object, e As EventArgs) Handles AOffset.LostFocus
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub cbXSB_CheckedChanged(sender As Object, e As EventArgs) Handles cbXSB.CheckedChanged
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub BOffset_LostFocus(sender As Object, e As EventArgs) Handles BOffset.LostFocus
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub cbXSC_CheckedChanged(sender As Object, e As EventArgs) Handles cbXSC.CheckedChanged
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub COffset_LostFocus(sender As Object, e As EventArgs) Handles COffset.LostFocus
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub cbXSN_CheckedChanged(sender As Object, e As EventArgs) Handles cbXSN.CheckedChanged
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub NOffset_LostFocus(sender As Object, e As EventArgs) Handles NOffset.LostFocus
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub cbXSP_CheckedChanged(sender As Object, e As EventArgs) Handles cbXSP.CheckedChanged
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
 
     Private Sub POffset_LostFocus(sender As Object, e As EventArgs) Handles POffset.LostFocus
-        If Me.oStart = True Then
+        If Me.isLoaded = True Then
             RefGLine()
         End If
     End Sub
