@@ -125,7 +125,7 @@ Public Class PlaceMX
             Dim newPath As String = UpdatePart(1, WholePath & "TP_I.ipt", lisPos, lisTP.Item(0), lisTP.Item(1), cbxStyle.Text.Split(" ")(1))
 
             ' A start face that looks towards the end face takes a mate, one looking away a flush.
-            Dim cosType As String = If(GetTwoFacePos(startFace, endFace), "Flush", "Mate")
+            Dim constraintType As String = If(GetTwoFacePos(startFace, endFace), "Flush", "Mate")
             ' Each bar is placed turned as it lies in the clamps, so that the constraints only move
             ' it: TP_I's length (Y) along the start face's normal towards the end face, its width (Z)
             ' up from the clamp's WP_Bottom, its thickness (X) across WP_Top, along whose normal the
@@ -133,7 +133,7 @@ Public Class PlaceMX
             Dim wpTop As WorkPlaneProxy = GetWPForConstraint(startFace, "WP_Top")
             Dim wpBottom As WorkPlaneProxy = GetWPForConstraint(startFace, "WP_Bottom")
             Dim along As Vector = startFace.Geometry.Normal.AsVector
-            If cosType = "Flush" Then along.ScaleBy(-1)
+            If constraintType = "Flush" Then along.ScaleBy(-1)
             Dim up As Vector = wpBottom.Plane.Normal.AsVector
             Dim across As Vector = along.CrossProduct(up)
             Dim oMatrix As Matrix = g_inventorApplication.TransientGeometry.CreateMatrix
@@ -147,7 +147,7 @@ Public Class PlaceMX
                 For j As Integer = 0 To lisClamp.Item(2) - 1
                     Dim oOcc As ComponentOccurrence = g_inventorApplication.ActiveDocument.ComponentDefinition.Occurrences.Add(newPath, oMatrix)
                     ' The bar starts the start offset before the start face.
-                    AddConstraint(GetObjForConstraint(oOcc, "WA_Mate", "工作面"), startFace, cosType, -CDbl(tbOffsetStart.Text) / 10)
+                    AddConstraint(GetObjForConstraint(oOcc, "WA_Mate", "工作面"), startFace, constraintType, -CDbl(tbOffsetStart.Text) / 10)
                     ' Its side nearer WP_Top at phase × 铜排相距 + piece × (thickness + 叠排间距)
                     ' from it.
                     AddConstraint(wpTop, GetObjForConstraint(oOcc, "WP_Mate", "工作面"), If(facing, "Mate", "Flush"), i * lisClamp.Item(1) + j * (tpT + lisClamp.Item(3)) + If(facing, 0, tpT))

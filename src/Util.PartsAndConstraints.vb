@@ -292,24 +292,24 @@ Partial Module Util
         oOcc.CreateGeometryProxy(face1, GetSideFaceForConstraint)
 
     End Function
-    Public Function AddConstraint(ByVal oBrepEnt1 As Object, ByVal oBrepEnt2 As Object, ByVal cosType As String, ByVal dis As Double) As Inventor.AssemblyConstraint
+    Public Function AddConstraint(ByVal oBrepEnt1 As Object, ByVal oBrepEnt2 As Object, ByVal constraintType As String, ByVal dis As Double) As Inventor.AssemblyConstraint
         Dim oAsmDoc1 As Inventor.AssemblyDocument = (g_inventorApplication.ActiveDocument)
         Dim oAsm As Inventor.AssemblyComponentDefinition = oAsmDoc1.ComponentDefinition
         Dim oConstraint As Inventor.AssemblyConstraint = Nothing
-        If cosType = "Flush" Then
+        If constraintType = "Flush" Then
             oConstraint = oAsm.Constraints.AddFlushConstraint(oBrepEnt1, oBrepEnt2, dis)
             ' If the flush comes out inconsistent, it is turned into a mate with the same offset.
-            ' Mate works the other way round, and "Mate2" never falls back. An unknown cosType
+            ' Mate works the other way round, and "Mate2" never falls back. An unknown constraintType
             ' returns Nothing.
             If (oConstraint.HealthStatus = Inventor.HealthStatusEnum.kInconsistentHealth) Then
                 oConstraint = oConstraint.ConvertToMateConstraint(oBrepEnt1, oBrepEnt2, dis, InferredTypeEnum.kNoInference, InferredTypeEnum.kNoInference)
             End If
-        ElseIf cosType = "Mate" Then
+        ElseIf constraintType = "Mate" Then
             oConstraint = oAsm.Constraints.AddMateConstraint(oBrepEnt1, oBrepEnt2, dis, InferredTypeEnum.kNoInference, InferredTypeEnum.kNoInference)
             If (oConstraint.HealthStatus = Inventor.HealthStatusEnum.kInconsistentHealth) Then
                 oConstraint = oConstraint.ConvertToFlushConstraint(oBrepEnt1, oBrepEnt2, dis)
             End If
-        ElseIf cosType = "Mate2" Then
+        ElseIf constraintType = "Mate2" Then
             oConstraint = oAsm.Constraints.AddMateConstraint(oBrepEnt1, oBrepEnt2, dis, InferredTypeEnum.kNoInference, InferredTypeEnum.kNoInference)
         End If
         AddConstraint = oConstraint
