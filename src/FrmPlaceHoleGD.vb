@@ -231,7 +231,7 @@ Public Class frmPlaceHoleGD
                 If jyzHole IsNot Nothing Then
                     Dim holeAxes As ArrayList = CreateWaOnPt(faceTP, jyzHole)
                     Dim thick As String = partDef.Parameters.Item("厚度").Value
-                    PlaceJWZ(g_inventorApplication.ActiveDocument, faceTP, jyzPath & cbxJYZStyle.SelectedItem.ToString() & ".ipt", holeAxes, thick)
+                    PlaceJYZ(g_inventorApplication.ActiveDocument, faceTP, jyzPath & cbxJYZStyle.SelectedItem.ToString() & ".ipt", holeAxes, thick)
                 End If
 
 

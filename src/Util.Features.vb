@@ -345,7 +345,7 @@ Partial Module Util
         Next
         CreateWaOnPt = aryLis
     End Function
-    Public Sub PlaceJWZ(oDoc As AssemblyDocument, oFace As Face, jyzPath As String, waLis As ArrayList, tpT As Double)
+    Public Sub PlaceJYZ(oDoc As AssemblyDocument, oFace As Face, jyzPath As String, waLis As ArrayList, tpT As Double)
         Dim oAssy As AssemblyComponentDefinition = oDoc.ComponentDefinition
         Dim oTrans As TransientGeometry = g_inventorApplication.TransientGeometry
         Dim oMtx As Matrix = oTrans.CreateMatrix()
