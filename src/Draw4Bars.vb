@@ -168,25 +168,25 @@ ENDEXPORT:
                                     Dim oDrawingCurves As DrawingCurvesEnumerator = oDrawingView.DrawingCurves(oOcc)
                                     '创建尺寸
                                     Dim oDrawingCurve As DrawingCurve
-                                    ' minx ends holding the largest X of a vertical line and maxx
+                                    ' rightX ends holding the largest X of a vertical line and leftX
                                     ' the smallest, which must lie below 60. The dimension spans
                                     ' these two lines.
-                                    Dim minx As Double
-                                    minx = 0
-                                    Dim maxx As Double
-                                    maxx = 60
+                                    Dim rightX As Double
+                                    rightX = 0
+                                    Dim leftX As Double
+                                    leftX = 60
                                     Dim lefttop As DrawingCurve = Nothing, rightbottom As DrawingCurve = Nothing
                                     Try
                                         For Each oDrawingCurve In oDrawingCurves
                                             If oDrawingCurve.CurveType = CurveTypeEnum.kLineSegmentCurve Then
                                                 If Math.Round(oDrawingCurve.StartPoint.X, 5) = Math.Round(oDrawingCurve.EndPoint.X, 5) Then
-                                                    If oDrawingCurve.StartPoint.X > minx Then
+                                                    If oDrawingCurve.StartPoint.X > rightX Then
                                                         rightbottom = oDrawingCurve
-                                                        minx = oDrawingCurve.StartPoint.X
+                                                        rightX = oDrawingCurve.StartPoint.X
                                                     End If
-                                                    If oDrawingCurve.StartPoint.X < maxx Then
+                                                    If oDrawingCurve.StartPoint.X < leftX Then
                                                         lefttop = oDrawingCurve
-                                                        maxx = oDrawingCurve.StartPoint.X
+                                                        leftX = oDrawingCurve.StartPoint.X
                                                     End If
                                                 End If
                                             End If
@@ -197,7 +197,7 @@ ENDEXPORT:
                                         Dim geoint2 As GeometryIntent = oDrawingSht.CreateGeometryIntent(rightbottom)
                                         ' The text sits midway in X and 1 above lefttop's
                                         ' mid-height. For ends at Y 10 and 14, it sits at 13.
-                                        oDrawingSht.DrawingDimensions.GeneralDimensions.AddLinear(g_inventorApplication.TransientGeometry.CreatePoint2d((minx + maxx) / 2, (lefttop.StartPoint.Y + lefttop.EndPoint.Y + 2) / 2), geoint1, geoint2, DimensionTypeEnum.kAlignedDimensionType)
+                                        oDrawingSht.DrawingDimensions.GeneralDimensions.AddLinear(g_inventorApplication.TransientGeometry.CreatePoint2d((rightX + leftX) / 2, (lefttop.StartPoint.Y + lefttop.EndPoint.Y + 2) / 2), geoint1, geoint2, DimensionTypeEnum.kAlignedDimensionType)
                                     Catch ex As Exception
 
                                     End Try
