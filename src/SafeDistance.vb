@@ -12,7 +12,7 @@ Public Class SafeDistance
         Dim outD2 As New List(Of Point)
         Dim PartList1 As New List(Of Object)
         Dim PartList2 As New List(Of Object)
-        Dim outdistence As New List(Of Double)
+        Dim outDistance As New List(Of Double)
         Dim oList As New List(Of ObjectCollection)
         Dim oColl1 As ObjectCollection = g_inventorApplication.TransientObjects.CreateObjectCollection()
         Dim oColl2 As ObjectCollection = g_inventorApplication.TransientObjects.CreateObjectCollection()
@@ -134,7 +134,7 @@ PairDone:
                 outD2.Add(Pt2)
                 PartList1.Add(oPart1)
                 PartList2.Add(oPart2)
-                outdistence.Add(tempdis)
+                outDistance.Add(tempdis)
 
             Next
         Next
@@ -168,7 +168,7 @@ PairDone:
         For iLines As Integer = 0 To outD1.Count - 1
             Try
                 ' Lines are drawn only when end points were returned and a distance was measured.
-                If outD1(iLines) IsNot Nothing And outdistence(iLines) <> 999.9 Then
+                If outD1(iLines) IsNot Nothing And outDistance(iLines) <> 999.9 Then
                     Dim oCrv As GraphicsCoordinateSet = oGdss.CreateCoordinateSet(iLines + 1)
                     Dim oCoords(5) As Double
                     oCoords(0) = outD1(iLines).X
@@ -203,7 +203,7 @@ PairDone:
                     Dim oTextG As TextGraphics = ctextoNode.AddTextGraphics
                     ' Inventor API lengths are in centimetres, so ×10 gives millimetres. For
                     ' example, 1.23456 rounds to 1.235 and shows as 12.35.
-                    oTextG.Text = Math.Round(outdistence(iLines), 3) * 10
+                    oTextG.Text = Math.Round(outDistance(iLines), 3) * 10
                     oTextG.Anchor = oPt1
                     oTextG.Bold = True
                     oTextG.Font = "Arial"
@@ -233,31 +233,31 @@ PairDone:
         Dim itemno As Integer = DataGridView2.Rows.Add
         DataGridView2.Rows(itemno).Cells(0).Value = "A" '相序
         DataGridView2.Rows(itemno).Cells(1).Value = "-"
-        DataGridView2.Rows(itemno).Cells(2).Value = Math.Round(outdistence(0), 3) * 10
-        DataGridView2.Rows(itemno).Cells(3).Value = Math.Round(outdistence(1), 3) * 10
-        DataGridView2.Rows(itemno).Cells(4).Value = Math.Round(outdistence(2), 3) * 10
-        DataGridView2.Rows(itemno).Cells(5).Value = Math.Round(outdistence(3), 3) * 10
+        DataGridView2.Rows(itemno).Cells(2).Value = Math.Round(outDistance(0), 3) * 10
+        DataGridView2.Rows(itemno).Cells(3).Value = Math.Round(outDistance(1), 3) * 10
+        DataGridView2.Rows(itemno).Cells(4).Value = Math.Round(outDistance(2), 3) * 10
+        DataGridView2.Rows(itemno).Cells(5).Value = Math.Round(outDistance(3), 3) * 10
         itemno = DataGridView2.Rows.Add
         DataGridView2.Rows(itemno).Cells(0).Value = "B"
-        DataGridView2.Rows(itemno).Cells(1).Value = Math.Round(outdistence(0), 3) * 10
+        DataGridView2.Rows(itemno).Cells(1).Value = Math.Round(outDistance(0), 3) * 10
         DataGridView2.Rows(itemno).Cells(2).Value = "-"
-        DataGridView2.Rows(itemno).Cells(3).Value = Math.Round(outdistence(4), 3) * 10
-        DataGridView2.Rows(itemno).Cells(4).Value = Math.Round(outdistence(5), 3) * 10
-        DataGridView2.Rows(itemno).Cells(5).Value = Math.Round(outdistence(6), 3) * 10
+        DataGridView2.Rows(itemno).Cells(3).Value = Math.Round(outDistance(4), 3) * 10
+        DataGridView2.Rows(itemno).Cells(4).Value = Math.Round(outDistance(5), 3) * 10
+        DataGridView2.Rows(itemno).Cells(5).Value = Math.Round(outDistance(6), 3) * 10
         itemno = DataGridView2.Rows.Add
         DataGridView2.Rows(itemno).Cells(0).Value = "C"
-        DataGridView2.Rows(itemno).Cells(1).Value = Math.Round(outdistence(1), 3) * 10
-        DataGridView2.Rows(itemno).Cells(2).Value = Math.Round(outdistence(4), 3) * 10
+        DataGridView2.Rows(itemno).Cells(1).Value = Math.Round(outDistance(1), 3) * 10
+        DataGridView2.Rows(itemno).Cells(2).Value = Math.Round(outDistance(4), 3) * 10
         DataGridView2.Rows(itemno).Cells(3).Value = "-"
-        DataGridView2.Rows(itemno).Cells(4).Value = Math.Round(outdistence(7), 3) * 10
-        DataGridView2.Rows(itemno).Cells(5).Value = Math.Round(outdistence(8), 3) * 10
+        DataGridView2.Rows(itemno).Cells(4).Value = Math.Round(outDistance(7), 3) * 10
+        DataGridView2.Rows(itemno).Cells(5).Value = Math.Round(outDistance(8), 3) * 10
         itemno = DataGridView2.Rows.Add
         DataGridView2.Rows(itemno).Cells(0).Value = "N"
-        DataGridView2.Rows(itemno).Cells(1).Value = Math.Round(outdistence(2), 3) * 10
-        DataGridView2.Rows(itemno).Cells(2).Value = Math.Round(outdistence(5), 3) * 10
-        DataGridView2.Rows(itemno).Cells(3).Value = Math.Round(outdistence(7), 3) * 10
+        DataGridView2.Rows(itemno).Cells(1).Value = Math.Round(outDistance(2), 3) * 10
+        DataGridView2.Rows(itemno).Cells(2).Value = Math.Round(outDistance(5), 3) * 10
+        DataGridView2.Rows(itemno).Cells(3).Value = Math.Round(outDistance(7), 3) * 10
         DataGridView2.Rows(itemno).Cells(4).Value = "-"
-        DataGridView2.Rows(itemno).Cells(5).Value = Math.Round(outdistence(9), 3) * 10
+        DataGridView2.Rows(itemno).Cells(5).Value = Math.Round(outDistance(9), 3) * 10
         For a As Integer = 0 To DataGridView2.RowCount - 1
             For b As Integer = 1 To 5
                 Try

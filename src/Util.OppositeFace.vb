@@ -15,20 +15,20 @@ Partial Module Util
         ' This flag selects the stacked-part search, where the opposite face is looked for in
         ' another occurrence rather than in this part.
         Dim isDp As Boolean = Util.IsDpInfoAttr(oOcc)
-        Dim thickens As Double = Nothing
-        thickens = GetThickness(oFace, startEdgeV, startEdgeH)
+        Dim thickness As Double = Nothing
+        thickness = GetThickness(oFace, startEdgeV, startEdgeH)
         Dim tempFace As Face = Nothing
         Dim tempEdge1 As Edge = Nothing
         Dim tempEdge2 As Edge = Nothing
         Dim result As New ArrayList
         If (isDp) Then
             Dim oPartCompDef = CType(oOcc.Definition, PartComponentDefinition)
-            If thickens <> tpT Then         '函数内使用上边计算的厚度。
+            If thickness <> tpT Then         '函数内使用上边计算的厚度。
                 Dim dpinfo As ArrayList = GetDpInfoOcc(oFace)
                 Dim occdis As Double = GetOccDis(dpinfo)
                 ' The target distance becomes the whole stack span. For example, a gap of 2 and
                 ' plates 10 thick give 2 + 2*10 = 22.
-                thickens = occdis + 2 * thickens
+                thickness = occdis + 2 * thickness
                 Dim farOcc As ComponentOccurrence = GetFarOcc(oFace, dpinfo)
                 Dim oUnitNormal As UnitVector = oFace.Geometry.Normal
                 Dim tempFaceProxy As FaceProxy = Nothing
@@ -39,7 +39,7 @@ Partial Module Util
                         If oUnitNormal.IsParallelTo(tempFaceProxy.Geometry.Normal) Then
                             ' Distances are compared after rounding to five decimals, so a face
                             ' matches only if it lies at the target distance to that precision.
-                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(tempFaceProxy, oFace), 5) = Math.Round(thickens, 5) Then
+                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(tempFaceProxy, oFace), 5) = Math.Round(thickness, 5) Then
                                 Dim outerEdgeLoop As EdgeLoop
                                 For Each outerEdgeLoop In tempFaceProxy.EdgeLoops
                                     If outerEdgeLoop.IsOuterEdgeLoop Then
@@ -54,7 +54,7 @@ Partial Module Util
                                         Dim oStartEdgeH As UnitVector = startEdgeH.Geometry.direction
                                         Dim direction As UnitVector = oEdge.Geometry.direction
                                         If direction.IsParallelTo(oStartEdgeV) Then
-                                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeV), 5) = Math.Round(thickens, 5) Then
+                                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeV), 5) = Math.Round(thickness, 5) Then
                                                 ' The native edge is stored so that it can be
                                                 ' wrapped again in the far occurrence's context
                                                 ' below.
@@ -62,7 +62,7 @@ Partial Module Util
                                             End If
                                         End If
                                         If direction.IsParallelTo(oStartEdgeH) Then
-                                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeH), 5) = Math.Round(thickens, 5) Then
+                                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeH), 5) = Math.Round(thickness, 5) Then
                                                 tempEdge2 = oEdge.NativeObject
                                             End If
                                         End If
@@ -91,7 +91,7 @@ Partial Module Util
                 result.Add(newEdge1Proxy)
                 result.Add(newEdge2Proxy)
                 ' In this branch the fourth item is the stack span, not a single plate thickness.
-                result.Add(Math.Round(thickens, 5))
+                result.Add(Math.Round(thickness, 5))
             Else
                 ' Native geometry is used because the search stays inside this part's own
                 ' definition, in part coordinates.
@@ -101,7 +101,7 @@ Partial Module Util
                     ' The selected face itself is excluded, so a zero thickness cannot match it.
                     If tempFaceProxy.SurfaceType = SurfaceTypeEnum.kPlaneSurface And Not tempFaceProxy.Equals(oFace.NativeObject) Then
                         If oUnitNormal.IsParallelTo(tempFaceProxy.Geometry.Normal) Then
-                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(tempFaceProxy, oFace.NativeObject), 5) = Math.Round(thickens, 5) Then
+                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(tempFaceProxy, oFace.NativeObject), 5) = Math.Round(thickness, 5) Then
                                 Dim outerEdgeLoop As EdgeLoop
                                 For Each outerEdgeLoop In tempFaceProxy.EdgeLoops
                                     If outerEdgeLoop.IsOuterEdgeLoop Then
@@ -114,12 +114,12 @@ Partial Module Util
                                         Dim oStartEdgeH As UnitVector = startEdgeH.NativeObject.Geometry.direction
                                         Dim direction As UnitVector = oEdge.Geometry.direction
                                         If direction.IsParallelTo(oStartEdgeV) Then
-                                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeV.NativeObject), 5) = Math.Round(thickens, 5) Then
+                                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeV.NativeObject), 5) = Math.Round(thickness, 5) Then
                                                 tempEdge1 = oEdge
                                             End If
                                         End If
                                         If direction.IsParallelTo(oStartEdgeH) Then
-                                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeH.NativeObject), 5) = Math.Round(thickens, 5) Then
+                                            If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeH.NativeObject), 5) = Math.Round(thickness, 5) Then
                                                 tempEdge2 = oEdge
                                             End If
                                         End If
@@ -140,7 +140,7 @@ Partial Module Util
                 result.Add(newfaceProxy)
                 result.Add(newEdge1Proxy)
                 result.Add(newEdge2Proxy)
-                result.Add(Math.Round(thickens, 5))
+                result.Add(Math.Round(thickness, 5))
             End If
         Else
             Dim oUnitNormal As UnitVector = oFace.NativeObject.Geometry.Normal
@@ -150,7 +150,7 @@ Partial Module Util
             For Each tempFaceProxy As Face In oOcc.Definition.SurfaceBodies.Item(1).Faces
                 If tempFaceProxy.SurfaceType = SurfaceTypeEnum.kPlaneSurface And Not tempFaceProxy.Equals(oFace.NativeObject) Then
                     If oUnitNormal.IsParallelTo(tempFaceProxy.Geometry.Normal) Then
-                        If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(tempFaceProxy, oFace.NativeObject), 5) = Math.Round(thickens, 5) Then
+                        If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(tempFaceProxy, oFace.NativeObject), 5) = Math.Round(thickness, 5) Then
                             faceCol.Add(tempFaceProxy)
                         End If
                     End If
@@ -188,12 +188,12 @@ Partial Module Util
                     Dim oStartEdgeH As UnitVector = startEdgeH.NativeObject.Geometry.direction
                     Dim direction As UnitVector = oEdge.Geometry.direction
                     If direction.IsParallelTo(oStartEdgeV) Then
-                        If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeV.NativeObject), 5) = Math.Round(thickens, 5) Then
+                        If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeV.NativeObject), 5) = Math.Round(thickness, 5) Then
                             tempEdge1 = oEdge
                         End If
                     End If
                     If direction.IsParallelTo(oStartEdgeH) Then
-                        If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeH.NativeObject), 5) = Math.Round(thickens, 5) Then
+                        If Math.Round(g_inventorApplication.MeasureTools.GetMinimumDistance(oEdge, startEdgeH.NativeObject), 5) = Math.Round(thickness, 5) Then
                             tempEdge2 = oEdge
                         End If
                     End If
@@ -209,7 +209,7 @@ Partial Module Util
             result.Add(newfaceProxy)
             result.Add(newEdge1Proxy)
             result.Add(newEdge2Proxy)
-            result.Add(Math.Round(thickens, 5))
+            result.Add(Math.Round(thickness, 5))
         End If
         Return result
     End Function
