@@ -467,29 +467,21 @@ Public Class StandardAddInServer
                         ' entry has already been added to the menu.
                         Select Case tpXingHao
                             Case 1
-                                Dim s As String = "Length"
-                                lisParamName = GetParamLis(s)
+                                lisParamName = GetParamLis("Length")
                             Case 2
-                                Dim s As String = "Length;Height"
-                                lisParamName = GetParamLis(s)
+                                lisParamName = GetParamLis("Length;Height")
                             Case 3
-                                Dim s As String = "Length1;Height;Length"
-                                lisParamName = GetParamLis(s)
+                                lisParamName = GetParamLis("Length1;Height;Length")
                             Case 4
-                                Dim s As String = "Length1;Height;Length;Length2"
-                                lisParamName = GetParamLis(s)
+                                lisParamName = GetParamLis("Length1;Height;Length;Length2")
                             Case 51
-                                Dim s As String = "Length4;Length1;Length2;Length;Height"
-                                lisParamName = GetParamLis(s)
+                                lisParamName = GetParamLis("Length4;Length1;Length2;Length;Height")
                             Case 52
-                                Dim s As String = "Length4;Length1;Length2;Length;Height"
-                                lisParamName = GetParamLis(s)
+                                lisParamName = GetParamLis("Length4;Length1;Length2;Length;Height")
                             Case 6
-                                Dim s As String = "Length4;Length1;Length;Height"
-                                lisParamName = GetParamLis(s)
+                                lisParamName = GetParamLis("Length4;Length1;Length;Height")
                             Case 7
-                                Dim s As String = "Height;Length;Height2"
-                                lisParamName = GetParamLis(s)
+                                lisParamName = GetParamLis("Height;Length;Height2")
 
                         End Select
                         If lisParamName.Count > 0 Then
