@@ -90,8 +90,8 @@ Public Class DsnChkPart
             ' reported. For example, an unsaved part has an empty file name, and Left then gets a
             ' negative length.
             Try
-                Dim PartNumer As String
-                PartNumer = dtProps.Item("Part Number").Value
+                Dim sPartNumber As String
+                sPartNumber = dtProps.Item("Part Number").Value
                 Dim Partname1, name1 As String
                 ' Keeps the text after the last "\" and then drops the last 4 characters. For
                 ' example, "C:\work\AB-100.ipt" gives "AB-100.ipt" and then "AB-100", which
@@ -99,7 +99,7 @@ Public Class DsnChkPart
                 Partname1 = Microsoft.VisualBasic.Right(oDoc.FullFileName, Len(oDoc.FullFileName) - InStrRev(oDoc.FullFileName, "\"))
                 name1 = Microsoft.VisualBasic.Left(Partname1, Len(Partname1) - 4)
                 ' The comparison is case-sensitive and exact, so "ab-100" does not match "AB-100".
-                If name1 <> PartNumer Then
+                If name1 <> sPartNumber Then
                     Row.DefaultCellStyle.BackColor = System.Drawing.Color.Orange
                     oDoc.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}").Item("2Time").Value = ""
                     oerrorcountP = oerrorcountP + 1
